@@ -788,7 +788,7 @@ Public Class CElmMgr
         Next iLoopL
 
         '  ブロック自身にリンクしている矢線アイテムを確認
-        For Each oArw As CElmLine In v_blk.LinkArrow(v_eLinkPos)
+        For Each oArw As CElmLine In v_blk.LinkArrows(v_eLinkPos)
             ' Adding an arrow name already in the list makes Collection.Add throw an
             ' ArgumentException.
             v_colArwList.Add(oArw, oArw.Nm)
@@ -807,9 +807,9 @@ Public Class CElmMgr
         With v_blk
             ' The index only advances while the arrow stays linked here. After a break the same
             ' index is read again, so this loop ends only if LinkBreakWithArrow takes the arrow
-            ' out of this block's LinkArrow list.
-            Do While iArwIdx < .LinkArrow(v_eLinkPos).Count
-                oArw = CType(.LinkArrow(v_eLinkPos).Item(iArwIdx + 1), CElmLine)
+            ' out of this block's LinkArrows list.
+            Do While iArwIdx < .LinkArrows(v_eLinkPos).Count
+                oArw = CType(.LinkArrows(v_eLinkPos).Item(iArwIdx + 1), CElmLine)
 
                 '  矢線の端の位置を求める
                 Dim pntArwLinkPnt As Point

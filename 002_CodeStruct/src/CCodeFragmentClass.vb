@@ -269,7 +269,7 @@ Public Class CCodeFragmentMethod
         End If
 
         '関数内容
-        oCurElm = v_oFuncNmElm.ElmNext()
+        oCurElm = v_oFuncNmElm.ElmNext
 
         Dim oBlockIn As CCodeFragment = Nothing
         ' The body is found one of three ways: after an initializer list, as the next node in the
@@ -277,7 +277,7 @@ Public Class CCodeFragmentMethod
         ' PostAttr.
         If Me.pChkSpecialDef(v_oFuncNmElm) Then
             'デストラクタなど、特殊な定義の場合
-            oBlockIn = v_oFuncNmElm.ElmNext()
+            oBlockIn = v_oFuncNmElm.ElmNext
 
             Do While oBlockIn IsNot Nothing
                 If pChkBlockBracket(oBlockIn) Then
@@ -294,7 +294,7 @@ Public Class CCodeFragmentMethod
         Else
             '関数名の子どもがない場合、子供を探す
 
-            oBlockIn = v_oFuncNmElm.ElmNext()
+            oBlockIn = v_oFuncNmElm.ElmNext
 
             Do While oBlockIn IsNot Nothing
 
@@ -310,7 +310,7 @@ Public Class CCodeFragmentMethod
             Loop
         End If
 
-        Me.Conts = oBlockIn.ElmChild()
+        Me.Conts = oBlockIn.ElmChild
         Me.PostAttr = Me.PostAttr.Trim()
 
         '本体を切り取ってしまう

@@ -1031,7 +1031,7 @@ Public Class CMakeFragment
                 If oElm Is Nothing = False Then '直前のコードを調査
                     Dim sLastLine As String
                     Select Case oElm.Mode
-                        Case CCodeFragment.EMode.COMMENT_MULTI
+                        Case CCodeFragment.EMode.COMMENT
                             sLastLine = oElm.Code
                             If sLastLine.Substring(0, 2) = m_sMultiCommentStart AndAlso _
                                 sLastLine.Substring(sLastLine.Length - 2, 2) <> m_sMultiCommentEnd Then

@@ -311,11 +311,11 @@ Finish:
       Dim sComment As String = ""
       Dim ElmSub As CCodeFragment = Elm
       Dim FirstFlag = True
-      ' First pass over the whole sibling chain. NORMAL fragments are gathered into sComment and
+      ' First pass over the whole sibling chain. COMMENT fragments are gathered into sComment and
       ' deleted. The gathered text is attached to a case or default label, or otherwise to the
       ' fragment before.
       While (ElmSub IsNot Nothing)
-        If (ElmSub.Mode = CCodeFragment.EMode.NORMAL) Then
+        If (ElmSub.Mode = CCodeFragment.EMode.COMMENT) Then
           sComment &= ElmSub.Code
           Dim ElmTmp As CCodeFragment = ElmSub
           ' The next fragment is taken before Delete so the walk can continue past the removed

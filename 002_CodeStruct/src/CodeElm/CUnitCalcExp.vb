@@ -316,7 +316,7 @@ Public Class CUnitCalcElm
                 If v_oCur.Code = "(" Then
                     ' A parenthesis is parsed again from its child run, and the parenthesis itself
                     ' is kept as decoration.
-                    Dim oChild As CCodeFragment = v_oCur.ElmChild()
+                    Dim oChild As CCodeFragment = v_oCur.ElmChild
                     Me.Val = CUnitCalcExp.MakeLogic(oChild, oChild.GetNextEnd())
                     Me.SetDecorateInfo(v_oCur)
                 Else

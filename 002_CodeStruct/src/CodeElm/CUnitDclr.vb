@@ -29,7 +29,7 @@ Public Class CUnitAryVal
     End Function
 
     Public Overrides Function Parse(v_oRootElm As CCodeFragment) As CCodeFragment
-        If v_oRootElm.IsCommaNode() Then
+        If v_oRootElm.IsCommaNode Then
             Return Me.ParseByCommaNode(v_oRootElm)
         Else
             Return Me.ParseByNode(v_oRootElm)
@@ -245,8 +245,8 @@ Public Class CUnitVarDeclr
     Public Sub SetUnit(v_oUnit As CUnit)
         Me.VarNm = v_oUnit.Code
 
-        ' A unit of kind NONE is only text, so it is written through VarNm.
-        If v_oUnit.UnitKind <> EUnitKind.NONE Then
+        ' A unit of kind NORM is only text, so it is written through VarNm.
+        If v_oUnit.UnitKind <> EUnitKind.NORM Then
             Me.VarElm = v_oUnit
         End If
 
