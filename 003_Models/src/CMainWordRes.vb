@@ -8,7 +8,7 @@ Imports Util.CLanguageUtil
 ''' two-element assignment in New in that order, and a getter that indexes it with m_oRes.pLang.
 ''' </summary>
 Public Class CMainWordRes
-        Inherits Util.CComResBase
+        Inherits CComResBase
 
         ''' <summary>
         ''' This is the one instance that every getter reads from, and Inst is the only place it is

@@ -30,16 +30,16 @@ Partial Class FApOption
 	Private Sub InitializeComponent()
 		Me.tabCtrl = New System.Windows.Forms.TabControl()
 		Me.tpgEnv = New System.Windows.Forms.TabPage()
-		Me.cmbArwDefShapeMode = New Util.TComCmbEnum()
-		Me.lblArwDefShapeMode = New Util.TComLblDef()
-		Me.cmbFontSize = New Util.TComCmbEnum()
-		Me.cmbFontNm = New Util.TComCmbEnum()
-		Me.cmbFontTarget = New Util.TComCmbEnum()
-		Me.lblFont = New Util.TComLblDef()
-		Me.cmbTabCnt = New Util.TComCmbEnum()
-		Me.lblTabClm = New Util.TComLblDef()
-		Me.lblTitleBy = New Util.TComLblDef()
-		Me.cmbTitleBy = New Util.TComCmbEnum()
+		Me.cmbArwDefShapeMode = New TComCmbEnum()
+		Me.lblArwDefShapeMode = New TComLblDef()
+		Me.cmbFontSize = New TComCmbEnum()
+		Me.cmbFontNm = New TComCmbEnum()
+		Me.cmbFontTarget = New TComCmbEnum()
+		Me.lblFont = New TComLblDef()
+		Me.cmbTabCnt = New TComCmbEnum()
+		Me.lblTabClm = New TComLblDef()
+		Me.lblTitleBy = New TComLblDef()
+		Me.cmbTitleBy = New TComCmbEnum()
 		Me.tabCtrl.SuspendLayout
 		Me.tpgEnv.SuspendLayout
 		Me.SuspendLayout
@@ -102,8 +102,8 @@ Partial Class FApOption
 		Me.lblArwDefShapeMode.TabIndex = 24
 		Me.lblArwDefShapeMode.TabStop = false
 		Me.lblArwDefShapeMode.Text = "Arrow item default shape"
-		Me.lblArwDefShapeMode.TextAlign = Util.TComLblDef.ETextAlign.LEFT
-		Me.lblArwDefShapeMode.TextAlignV = Util.TComLblDef.ETextAlignV.TOP
+		Me.lblArwDefShapeMode.TextAlign = TComLblDef.ETextAlign.LEFT
+		Me.lblArwDefShapeMode.TextAlignV = TComLblDef.ETextAlignV.TOP
 		Me.lblArwDefShapeMode.TextBackColor = System.Drawing.Color.Transparent
 		Me.lblArwDefShapeMode.Val = "Arrow item default shape"
 		'
@@ -162,8 +162,8 @@ Partial Class FApOption
 		Me.lblFont.TabIndex = 20
 		Me.lblFont.TabStop = false
 		Me.lblFont.Text = "Font"
-		Me.lblFont.TextAlign = Util.TComLblDef.ETextAlign.LEFT
-		Me.lblFont.TextAlignV = Util.TComLblDef.ETextAlignV.TOP
+		Me.lblFont.TextAlign = TComLblDef.ETextAlign.LEFT
+		Me.lblFont.TextAlignV = TComLblDef.ETextAlignV.TOP
 		Me.lblFont.TextBackColor = System.Drawing.Color.Transparent
 		Me.lblFont.Val = "Font"
 		'
@@ -192,8 +192,8 @@ Partial Class FApOption
 		Me.lblTabClm.TabIndex = 18
 		Me.lblTabClm.TabStop = false
 		Me.lblTabClm.Text = "Tab Column Count"
-		Me.lblTabClm.TextAlign = Util.TComLblDef.ETextAlign.LEFT
-		Me.lblTabClm.TextAlignV = Util.TComLblDef.ETextAlignV.TOP
+		Me.lblTabClm.TextAlign = TComLblDef.ETextAlign.LEFT
+		Me.lblTabClm.TextAlignV = TComLblDef.ETextAlignV.TOP
 		Me.lblTabClm.TextBackColor = System.Drawing.Color.Transparent
 		Me.lblTabClm.Val = "Tab Column Count"
 		'
@@ -207,8 +207,8 @@ Partial Class FApOption
 		Me.lblTitleBy.TabIndex = 26
 		Me.lblTitleBy.TabStop = false
 		Me.lblTitleBy.Text = "Title by"
-		Me.lblTitleBy.TextAlign = Util.TComLblDef.ETextAlign.LEFT
-		Me.lblTitleBy.TextAlignV = Util.TComLblDef.ETextAlignV.TOP
+		Me.lblTitleBy.TextAlign = TComLblDef.ETextAlign.LEFT
+		Me.lblTitleBy.TextAlignV = TComLblDef.ETextAlignV.TOP
 		Me.lblTitleBy.TextBackColor = System.Drawing.Color.Transparent
 		Me.lblTitleBy.Val = "Title by"
 		'
@@ -245,14 +245,14 @@ Partial Class FApOption
 End Sub
 	Private WithEvents tabCtrl As System.Windows.Forms.TabControl
 	Private WithEvents tpgEnv As System.Windows.Forms.TabPage
-	Private WithEvents cmbTabCnt As Util.TComCmbEnum
-	Private WithEvents lblTabClm As Util.TComLblDef
-	Private WithEvents cmbFontTarget As Util.TComCmbEnum
-	Private WithEvents lblFont As Util.TComLblDef
-	Private WithEvents cmbFontSize As Util.TComCmbEnum
-	Private WithEvents cmbFontNm As Util.TComCmbEnum
-	Private WithEvents cmbArwDefShapeMode As Util.TComCmbEnum
-	Private WithEvents lblArwDefShapeMode As Util.TComLblDef
-	Private WithEvents lblTitleBy As Util.TComLblDef
-	Private WithEvents cmbTitleBy As Util.TComCmbEnum
+	Private WithEvents cmbTabCnt As TComCmbEnum
+	Private WithEvents lblTabClm As TComLblDef
+	Private WithEvents cmbFontTarget As TComCmbEnum
+	Private WithEvents lblFont As TComLblDef
+	Private WithEvents cmbFontSize As TComCmbEnum
+	Private WithEvents cmbFontNm As TComCmbEnum
+	Private WithEvents cmbArwDefShapeMode As TComCmbEnum
+	Private WithEvents lblArwDefShapeMode As TComLblDef
+	Private WithEvents lblTitleBy As TComLblDef
+	Private WithEvents cmbTitleBy As TComCmbEnum
 End Class

@@ -25,70 +25,70 @@ Partial Class FPrjInfo
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.tpgLoadCmd = New System.Windows.Forms.TabPage
-        Me.btnLoadCmdHelp = New Util.TComBtnS
-        Me.btnLoadCmdWkDir = New Util.TComBtnS
-        Me.txtLoadCmdWkDir = New Util.TComTxtSngl
-        Me.lblLoadCmdWkDir = New Util.TComLblDef
-        Me.btnLoadCmdToFile = New Util.TComBtnS
-        Me.lblLoadCmdToFile = New Util.TComLblDef
-        Me.btnLoadCmdFromFile = New Util.TComBtnS
-        Me.lblLoadCmdFromFile = New Util.TComLblDef
-        Me.grdLoadCmd = New Util.TComGrdDef
+        Me.btnLoadCmdHelp = New TComBtnS
+        Me.btnLoadCmdWkDir = New TComBtnS
+        Me.txtLoadCmdWkDir = New TComTxtSngl
+        Me.lblLoadCmdWkDir = New TComLblDef
+        Me.btnLoadCmdToFile = New TComBtnS
+        Me.lblLoadCmdToFile = New TComLblDef
+        Me.btnLoadCmdFromFile = New TComBtnS
+        Me.lblLoadCmdFromFile = New TComLblDef
+        Me.grdLoadCmd = New TComGrdDef
         Me.tabCtrl = New System.Windows.Forms.TabControl
         Me.tpgEnv = New System.Windows.Forms.TabPage
-        Me.lblDefEnc = New Util.TComLblDef
-        Me.lblDefEncTitle = New Util.TComLblDef
-        Me.cmbEncoding = New Util.TComCmbDef
-        Me.lblEncoding = New Util.TComLblDef
-        Me.cmbDocPath = New Util.TComCmbEnum
-        Me.btnDocPath = New Util.TComBtnS
-        Me.txtDocPath = New Util.TComTxtSngl
-        Me.lblDocPath = New Util.TComLblDef
-        Me.lblPfSelect = New Util.TComLblDef
-        Me.cmbPlatform = New Util.TComCmbEnum
-        Me.lblPriortyRange = New Util.TComLblDef
-        Me.pnlIntLvl = New Util.TComPnlIntLvlRng
-        Me.txtPrjPath = New Util.TComTxtSngl
-        Me.lblPrjPath = New Util.TComLblDef
-        Me.btnGenPathDialg = New Util.TComBtnS
-        Me.btnGenFileNmDialg = New Util.TComBtnS
-        Me.txtGenFileNm = New Util.TComTxtSngl
-        Me.txtGenDirPath = New Util.TComTxtSngl
-        Me.txtPrjNm = New Util.TComTxtSngl
-        Me.lblPrjNm = New Util.TComLblDef
-        Me.lblCodeGenNm = New Util.TComLblDef
-        Me.lblCodeGenPath = New Util.TComLblDef
+        Me.lblDefEnc = New TComLblDef
+        Me.lblDefEncTitle = New TComLblDef
+        Me.cmbEncoding = New TComCmbDef
+        Me.lblEncoding = New TComLblDef
+        Me.cmbDocPath = New TComCmbEnum
+        Me.btnDocPath = New TComBtnS
+        Me.txtDocPath = New TComTxtSngl
+        Me.lblDocPath = New TComLblDef
+        Me.lblPfSelect = New TComLblDef
+        Me.cmbPlatform = New TComCmbEnum
+        Me.lblPriortyRange = New TComLblDef
+        Me.pnlIntLvl = New TComPnlIntLvlRng
+        Me.txtPrjPath = New TComTxtSngl
+        Me.lblPrjPath = New TComLblDef
+        Me.btnGenPathDialg = New TComBtnS
+        Me.btnGenFileNmDialg = New TComBtnS
+        Me.txtGenFileNm = New TComTxtSngl
+        Me.txtGenDirPath = New TComTxtSngl
+        Me.txtPrjNm = New TComTxtSngl
+        Me.lblPrjNm = New TComLblDef
+        Me.lblCodeGenNm = New TComLblDef
+        Me.lblCodeGenPath = New TComLblDef
         Me.tpgGen = New System.Windows.Forms.TabPage
-        Me.chkNoPf = New Util.TComChkDef
-        Me.chkUseChar = New Util.TComChkDef
-        Me.chkOutputMemo = New Util.TComChkDef
-        Me.lblInclude = New Util.TComLblDef
-        Me.grdInclude = New Util.TComGrdDef
-        Me.btnCodeGenTree = New Util.TComBtnM
-        Me.chkMainFuncIsVoid = New Util.TComChkDef
-        Me.chkGenTaskPrcMacro = New Util.TComChkDef
-        Me.chkUseDbl = New Util.TComChkDef
-        Me.cmbGenerateBy = New Util.TComCmbDef
-        Me.lblGenerateBy = New Util.TComLblDef
-        Me.btnViewTypeDef = New Util.TComBtnM
-        Me.chkUseS8U8 = New Util.TComChkDef
-        Me.chkGenTypeDef = New Util.TComChkDef
-        Me.chkAddIdleTask = New Util.TComChkDef
+        Me.chkNoPf = New TComChkDef
+        Me.chkUseChar = New TComChkDef
+        Me.chkOutputMemo = New TComChkDef
+        Me.lblInclude = New TComLblDef
+        Me.grdInclude = New TComGrdDef
+        Me.btnCodeGenTree = New TComBtnM
+        Me.chkMainFuncIsVoid = New TComChkDef
+        Me.chkGenTaskPrcMacro = New TComChkDef
+        Me.chkUseDbl = New TComChkDef
+        Me.cmbGenerateBy = New TComCmbDef
+        Me.lblGenerateBy = New TComLblDef
+        Me.btnViewTypeDef = New TComBtnM
+        Me.chkUseS8U8 = New TComChkDef
+        Me.chkGenTypeDef = New TComChkDef
+        Me.chkAddIdleTask = New TComChkDef
         Me.tpgStartCode = New System.Windows.Forms.TabPage
-        Me.btnInsertToStartCode = New Util.TComBtnS
+        Me.btnInsertToStartCode = New TComBtnS
         Me.txtStartCode = New Models.TComMdlCodeEdit
         Me.tpgBldCmd = New System.Windows.Forms.TabPage
-        Me.txtBuildDelay = New Util.TComTxtNum
-        Me.lblBuildDelay = New Util.TComLblDef
-        Me.btnBldCmdHelp = New Util.TComBtnS
-        Me.btnBldCmdWkDir = New Util.TComBtnS
-        Me.txtBldCmdWkDir = New Util.TComTxtSngl
-        Me.lblBldCmdWkDir = New Util.TComLblDef
-        Me.btnBldCmdToFile = New Util.TComBtnS
-        Me.lblBldCmdToFile = New Util.TComLblDef
-        Me.btnBldCmdFromFile = New Util.TComBtnS
-        Me.lblBldCmdFromFile = New Util.TComLblDef
-        Me.grdBldCmd = New Util.TComGrdDef
+        Me.txtBuildDelay = New TComTxtNum
+        Me.lblBuildDelay = New TComLblDef
+        Me.btnBldCmdHelp = New TComBtnS
+        Me.btnBldCmdWkDir = New TComBtnS
+        Me.txtBldCmdWkDir = New TComTxtSngl
+        Me.lblBldCmdWkDir = New TComLblDef
+        Me.btnBldCmdToFile = New TComBtnS
+        Me.lblBldCmdToFile = New TComLblDef
+        Me.btnBldCmdFromFile = New TComBtnS
+        Me.lblBldCmdFromFile = New TComLblDef
+        Me.grdBldCmd = New TComGrdDef
         Me.tpgLoadCmd.SuspendLayout()
         Me.tabCtrl.SuspendLayout()
         Me.tpgEnv.SuspendLayout()
@@ -122,8 +122,8 @@ Partial Class FPrjInfo
         '
         'btnLoadCmdHelp
         '
-        Me.btnLoadCmdHelp.BtnKind = Util.TComBtnS.EBtnKind.BTN_HELP
-        Me.btnLoadCmdHelp.BtnSize = Util.TComBtnDef.EBtnSize.SIZE_S
+        Me.btnLoadCmdHelp.BtnKind = TComBtnS.EBtnKind.BTN_HELP
+        Me.btnLoadCmdHelp.BtnSize = TComBtnDef.EBtnSize.SIZE_S
         Me.btnLoadCmdHelp.Location = New System.Drawing.Point(520, 2)
         Me.btnLoadCmdHelp.Name = "btnLoadCmdHelp"
         Me.btnLoadCmdHelp.Size = New System.Drawing.Size(41, 26)
@@ -134,8 +134,8 @@ Partial Class FPrjInfo
         '
         'btnLoadCmdWkDir
         '
-        Me.btnLoadCmdWkDir.BtnKind = Util.TComBtnS.EBtnKind.BTN_FILE
-        Me.btnLoadCmdWkDir.BtnSize = Util.TComBtnDef.EBtnSize.SIZE_S
+        Me.btnLoadCmdWkDir.BtnKind = TComBtnS.EBtnKind.BTN_FILE
+        Me.btnLoadCmdWkDir.BtnSize = TComBtnDef.EBtnSize.SIZE_S
         Me.btnLoadCmdWkDir.Location = New System.Drawing.Point(478, 2)
         Me.btnLoadCmdWkDir.Name = "btnLoadCmdWkDir"
         Me.btnLoadCmdWkDir.Size = New System.Drawing.Size(41, 25)
@@ -152,7 +152,7 @@ Partial Class FPrjInfo
         Me.txtLoadCmdWkDir.Size = New System.Drawing.Size(110, 23)
         Me.txtLoadCmdWkDir.TabIndex = 6
         Me.txtLoadCmdWkDir.TextBackColor = System.Drawing.SystemColors.Window
-        Me.txtLoadCmdWkDir.TextKind = Util.TComTxtSngl.ETextKind.ANY_E
+        Me.txtLoadCmdWkDir.TextKind = TComTxtSngl.ETextKind.ANY_E
         Me.txtLoadCmdWkDir.Val = ""
         '
         'lblLoadCmdWkDir
@@ -164,15 +164,15 @@ Partial Class FPrjInfo
         Me.lblLoadCmdWkDir.TabIndex = 5
         Me.lblLoadCmdWkDir.TabStop = False
         Me.lblLoadCmdWkDir.Text = "Working Directory"
-        Me.lblLoadCmdWkDir.TextAlign = Util.TComLblDef.ETextAlign.LEFT
-        Me.lblLoadCmdWkDir.TextAlignV = Util.TComLblDef.ETextAlignV.TOP
+        Me.lblLoadCmdWkDir.TextAlign = TComLblDef.ETextAlign.LEFT
+        Me.lblLoadCmdWkDir.TextAlignV = TComLblDef.ETextAlignV.TOP
         Me.lblLoadCmdWkDir.TextBackColor = System.Drawing.Color.Transparent
         Me.lblLoadCmdWkDir.Val = "Working Directory"
         '
         'btnLoadCmdToFile
         '
-        Me.btnLoadCmdToFile.BtnKind = Util.TComBtnS.EBtnKind.BTN_FILE
-        Me.btnLoadCmdToFile.BtnSize = Util.TComBtnDef.EBtnSize.SIZE_S
+        Me.btnLoadCmdToFile.BtnKind = TComBtnS.EBtnKind.BTN_FILE
+        Me.btnLoadCmdToFile.BtnSize = TComBtnDef.EBtnSize.SIZE_S
         Me.btnLoadCmdToFile.Location = New System.Drawing.Point(218, 2)
         Me.btnLoadCmdToFile.Name = "btnLoadCmdToFile"
         Me.btnLoadCmdToFile.Size = New System.Drawing.Size(41, 24)
@@ -190,15 +190,15 @@ Partial Class FPrjInfo
         Me.lblLoadCmdToFile.TabIndex = 3
         Me.lblLoadCmdToFile.TabStop = False
         Me.lblLoadCmdToFile.Text = "Output to file"
-        Me.lblLoadCmdToFile.TextAlign = Util.TComLblDef.ETextAlign.LEFT
-        Me.lblLoadCmdToFile.TextAlignV = Util.TComLblDef.ETextAlignV.TOP
+        Me.lblLoadCmdToFile.TextAlign = TComLblDef.ETextAlign.LEFT
+        Me.lblLoadCmdToFile.TextAlignV = TComLblDef.ETextAlignV.TOP
         Me.lblLoadCmdToFile.TextBackColor = System.Drawing.Color.Transparent
         Me.lblLoadCmdToFile.Val = "Output to file"
         '
         'btnLoadCmdFromFile
         '
-        Me.btnLoadCmdFromFile.BtnKind = Util.TComBtnS.EBtnKind.BTN_FILE
-        Me.btnLoadCmdFromFile.BtnSize = Util.TComBtnDef.EBtnSize.SIZE_S
+        Me.btnLoadCmdFromFile.BtnKind = TComBtnS.EBtnKind.BTN_FILE
+        Me.btnLoadCmdFromFile.BtnSize = TComBtnDef.EBtnSize.SIZE_S
         Me.btnLoadCmdFromFile.Location = New System.Drawing.Point(88, 2)
         Me.btnLoadCmdFromFile.Name = "btnLoadCmdFromFile"
         Me.btnLoadCmdFromFile.Size = New System.Drawing.Size(41, 24)
@@ -216,8 +216,8 @@ Partial Class FPrjInfo
         Me.lblLoadCmdFromFile.TabIndex = 1
         Me.lblLoadCmdFromFile.TabStop = False
         Me.lblLoadCmdFromFile.Text = "Input from file"
-        Me.lblLoadCmdFromFile.TextAlign = Util.TComLblDef.ETextAlign.LEFT
-        Me.lblLoadCmdFromFile.TextAlignV = Util.TComLblDef.ETextAlignV.TOP
+        Me.lblLoadCmdFromFile.TextAlign = TComLblDef.ETextAlign.LEFT
+        Me.lblLoadCmdFromFile.TextAlignV = TComLblDef.ETextAlignV.TOP
         Me.lblLoadCmdFromFile.TextBackColor = System.Drawing.Color.Transparent
         Me.lblLoadCmdFromFile.Val = "Input from file"
         '
@@ -227,7 +227,7 @@ Partial Class FPrjInfo
         Me.grdLoadCmd.ClmHeaderSelect = False
         Me.grdLoadCmd.ClmHeaderVisible = True
         Me.grdLoadCmd.Font = New System.Drawing.Font("ＭＳ ゴシック", 9.0!)
-        Me.grdLoadCmd.GridEditMode = Util.TComGrdDef.EGridEditMode.FULL_EDITABLE
+        Me.grdLoadCmd.GridEditMode = TComGrdDef.EGridEditMode.FULL_EDITABLE
         Me.grdLoadCmd.Location = New System.Drawing.Point(6, 28)
         Me.grdLoadCmd.MultiSelect = False
         Me.grdLoadCmd.Name = "grdLoadCmd"
@@ -294,8 +294,8 @@ Partial Class FPrjInfo
         Me.lblDefEnc.Size = New System.Drawing.Size(122, 18)
         Me.lblDefEnc.TabIndex = 22
         Me.lblDefEnc.TabStop = False
-        Me.lblDefEnc.TextAlign = Util.TComLblDef.ETextAlign.LEFT
-        Me.lblDefEnc.TextAlignV = Util.TComLblDef.ETextAlignV.TOP
+        Me.lblDefEnc.TextAlign = TComLblDef.ETextAlign.LEFT
+        Me.lblDefEnc.TextAlignV = TComLblDef.ETextAlignV.TOP
         Me.lblDefEnc.TextBackColor = System.Drawing.Color.Transparent
         Me.lblDefEnc.Val = ""
         '
@@ -308,8 +308,8 @@ Partial Class FPrjInfo
         Me.lblDefEncTitle.TabIndex = 21
         Me.lblDefEncTitle.TabStop = False
         Me.lblDefEncTitle.Text = "デフォルト:"
-        Me.lblDefEncTitle.TextAlign = Util.TComLblDef.ETextAlign.LEFT
-        Me.lblDefEncTitle.TextAlignV = Util.TComLblDef.ETextAlignV.TOP
+        Me.lblDefEncTitle.TextAlign = TComLblDef.ETextAlign.LEFT
+        Me.lblDefEncTitle.TextAlignV = TComLblDef.ETextAlignV.TOP
         Me.lblDefEncTitle.TextBackColor = System.Drawing.Color.Transparent
         Me.lblDefEncTitle.Val = "デフォルト:"
         '
@@ -336,8 +336,8 @@ Partial Class FPrjInfo
         Me.lblEncoding.TabIndex = 19
         Me.lblEncoding.TabStop = False
         Me.lblEncoding.Text = "Encoding"
-        Me.lblEncoding.TextAlign = Util.TComLblDef.ETextAlign.LEFT
-        Me.lblEncoding.TextAlignV = Util.TComLblDef.ETextAlignV.TOP
+        Me.lblEncoding.TextAlign = TComLblDef.ETextAlign.LEFT
+        Me.lblEncoding.TextAlignV = TComLblDef.ETextAlignV.TOP
         Me.lblEncoding.TextBackColor = System.Drawing.Color.Transparent
         Me.lblEncoding.Val = "Encoding"
         '
@@ -359,8 +359,8 @@ Partial Class FPrjInfo
         '
         'btnDocPath
         '
-        Me.btnDocPath.BtnKind = Util.TComBtnS.EBtnKind.BTN_FILE
-        Me.btnDocPath.BtnSize = Util.TComBtnDef.EBtnSize.SIZE_S
+        Me.btnDocPath.BtnKind = TComBtnS.EBtnKind.BTN_FILE
+        Me.btnDocPath.BtnSize = TComBtnDef.EBtnSize.SIZE_S
         Me.btnDocPath.Font = New System.Drawing.Font("MS UI Gothic", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.btnDocPath.Location = New System.Drawing.Point(496, 225)
         Me.btnDocPath.Name = "btnDocPath"
@@ -379,7 +379,7 @@ Partial Class FPrjInfo
         Me.txtDocPath.Size = New System.Drawing.Size(209, 23)
         Me.txtDocPath.TabIndex = 16
         Me.txtDocPath.TextBackColor = System.Drawing.SystemColors.Window
-        Me.txtDocPath.TextKind = Util.TComTxtSngl.ETextKind.ANY_E
+        Me.txtDocPath.TextKind = TComTxtSngl.ETextKind.ANY_E
         Me.txtDocPath.Val = ""
         Me.txtDocPath.Visible = False
         '
@@ -393,8 +393,8 @@ Partial Class FPrjInfo
         Me.lblDocPath.TabIndex = 14
         Me.lblDocPath.TabStop = False
         Me.lblDocPath.Text = "Document File output path"
-        Me.lblDocPath.TextAlign = Util.TComLblDef.ETextAlign.LEFT
-        Me.lblDocPath.TextAlignV = Util.TComLblDef.ETextAlignV.TOP
+        Me.lblDocPath.TextAlign = TComLblDef.ETextAlign.LEFT
+        Me.lblDocPath.TextAlignV = TComLblDef.ETextAlignV.TOP
         Me.lblDocPath.TextBackColor = System.Drawing.Color.Transparent
         Me.lblDocPath.Val = "Document File output path"
         Me.lblDocPath.Visible = False
@@ -409,8 +409,8 @@ Partial Class FPrjInfo
         Me.lblPfSelect.TabIndex = 10
         Me.lblPfSelect.TabStop = False
         Me.lblPfSelect.Text = "Platoform"
-        Me.lblPfSelect.TextAlign = Util.TComLblDef.ETextAlign.LEFT
-        Me.lblPfSelect.TextAlignV = Util.TComLblDef.ETextAlignV.TOP
+        Me.lblPfSelect.TextAlign = TComLblDef.ETextAlign.LEFT
+        Me.lblPfSelect.TextAlignV = TComLblDef.ETextAlignV.TOP
         Me.lblPfSelect.TextBackColor = System.Drawing.Color.Transparent
         Me.lblPfSelect.Val = "Platoform"
         '
@@ -439,8 +439,8 @@ Partial Class FPrjInfo
         Me.lblPriortyRange.TabIndex = 12
         Me.lblPriortyRange.TabStop = False
         Me.lblPriortyRange.Text = "Set priority range"
-        Me.lblPriortyRange.TextAlign = Util.TComLblDef.ETextAlign.LEFT
-        Me.lblPriortyRange.TextAlignV = Util.TComLblDef.ETextAlignV.TOP
+        Me.lblPriortyRange.TextAlign = TComLblDef.ETextAlign.LEFT
+        Me.lblPriortyRange.TextAlignV = TComLblDef.ETextAlignV.TOP
         Me.lblPriortyRange.TextBackColor = System.Drawing.Color.Transparent
         Me.lblPriortyRange.Val = "Set priority range"
         Me.lblPriortyRange.Visible = False
@@ -464,7 +464,7 @@ Partial Class FPrjInfo
         Me.txtPrjPath.Size = New System.Drawing.Size(275, 20)
         Me.txtPrjPath.TabIndex = 3
         Me.txtPrjPath.TextBackColor = System.Drawing.SystemColors.Window
-        Me.txtPrjPath.TextKind = Util.TComTxtSngl.ETextKind.FILE_NM
+        Me.txtPrjPath.TextKind = TComTxtSngl.ETextKind.FILE_NM
         Me.txtPrjPath.Val = ""
         '
         'lblPrjPath
@@ -477,15 +477,15 @@ Partial Class FPrjInfo
         Me.lblPrjPath.TabIndex = 2
         Me.lblPrjPath.TabStop = False
         Me.lblPrjPath.Text = "Project File Path"
-        Me.lblPrjPath.TextAlign = Util.TComLblDef.ETextAlign.LEFT
-        Me.lblPrjPath.TextAlignV = Util.TComLblDef.ETextAlignV.TOP
+        Me.lblPrjPath.TextAlign = TComLblDef.ETextAlign.LEFT
+        Me.lblPrjPath.TextAlignV = TComLblDef.ETextAlignV.TOP
         Me.lblPrjPath.TextBackColor = System.Drawing.Color.Transparent
         Me.lblPrjPath.Val = "Project File Path"
         '
         'btnGenPathDialg
         '
-        Me.btnGenPathDialg.BtnKind = Util.TComBtnS.EBtnKind.BTN_FILE
-        Me.btnGenPathDialg.BtnSize = Util.TComBtnDef.EBtnSize.SIZE_S
+        Me.btnGenPathDialg.BtnKind = TComBtnS.EBtnKind.BTN_FILE
+        Me.btnGenPathDialg.BtnSize = TComBtnDef.EBtnSize.SIZE_S
         Me.btnGenPathDialg.Font = New System.Drawing.Font("MS UI Gothic", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.btnGenPathDialg.Location = New System.Drawing.Point(436, 56)
         Me.btnGenPathDialg.Name = "btnGenPathDialg"
@@ -497,8 +497,8 @@ Partial Class FPrjInfo
         '
         'btnGenFileNmDialg
         '
-        Me.btnGenFileNmDialg.BtnKind = Util.TComBtnS.EBtnKind.BTN_FILE
-        Me.btnGenFileNmDialg.BtnSize = Util.TComBtnDef.EBtnSize.SIZE_S
+        Me.btnGenFileNmDialg.BtnKind = TComBtnS.EBtnKind.BTN_FILE
+        Me.btnGenFileNmDialg.BtnSize = TComBtnDef.EBtnSize.SIZE_S
         Me.btnGenFileNmDialg.Font = New System.Drawing.Font("MS UI Gothic", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.btnGenFileNmDialg.Location = New System.Drawing.Point(436, 156)
         Me.btnGenFileNmDialg.Name = "btnGenFileNmDialg"
@@ -517,7 +517,7 @@ Partial Class FPrjInfo
         Me.txtGenFileNm.Size = New System.Drawing.Size(281, 23)
         Me.txtGenFileNm.TabIndex = 8
         Me.txtGenFileNm.TextBackColor = System.Drawing.SystemColors.Window
-        Me.txtGenFileNm.TextKind = Util.TComTxtSngl.ETextKind.FILE_NM
+        Me.txtGenFileNm.TextKind = TComTxtSngl.ETextKind.FILE_NM
         Me.txtGenFileNm.Val = ""
         Me.txtGenFileNm.Visible = False
         '
@@ -529,7 +529,7 @@ Partial Class FPrjInfo
         Me.txtGenDirPath.Size = New System.Drawing.Size(281, 23)
         Me.txtGenDirPath.TabIndex = 5
         Me.txtGenDirPath.TextBackColor = System.Drawing.SystemColors.Window
-        Me.txtGenDirPath.TextKind = Util.TComTxtSngl.ETextKind.FILE_NM
+        Me.txtGenDirPath.TextKind = TComTxtSngl.ETextKind.FILE_NM
         Me.txtGenDirPath.Val = ""
         '
         'txtPrjNm
@@ -540,7 +540,7 @@ Partial Class FPrjInfo
         Me.txtPrjNm.Size = New System.Drawing.Size(314, 21)
         Me.txtPrjNm.TabIndex = 1
         Me.txtPrjNm.TextBackColor = System.Drawing.SystemColors.Window
-        Me.txtPrjNm.TextKind = Util.TComTxtSngl.ETextKind.NM
+        Me.txtPrjNm.TextKind = TComTxtSngl.ETextKind.NM
         Me.txtPrjNm.Val = ""
         '
         'lblPrjNm
@@ -553,8 +553,8 @@ Partial Class FPrjInfo
         Me.lblPrjNm.TabIndex = 0
         Me.lblPrjNm.TabStop = False
         Me.lblPrjNm.Text = "Name"
-        Me.lblPrjNm.TextAlign = Util.TComLblDef.ETextAlign.LEFT
-        Me.lblPrjNm.TextAlignV = Util.TComLblDef.ETextAlignV.TOP
+        Me.lblPrjNm.TextAlign = TComLblDef.ETextAlign.LEFT
+        Me.lblPrjNm.TextAlignV = TComLblDef.ETextAlignV.TOP
         Me.lblPrjNm.TextBackColor = System.Drawing.Color.Transparent
         Me.lblPrjNm.Val = "Name"
         '
@@ -568,8 +568,8 @@ Partial Class FPrjInfo
         Me.lblCodeGenNm.TabIndex = 7
         Me.lblCodeGenNm.TabStop = False
         Me.lblCodeGenNm.Text = "Source File Name (.c.h)"
-        Me.lblCodeGenNm.TextAlign = Util.TComLblDef.ETextAlign.LEFT
-        Me.lblCodeGenNm.TextAlignV = Util.TComLblDef.ETextAlignV.TOP
+        Me.lblCodeGenNm.TextAlign = TComLblDef.ETextAlign.LEFT
+        Me.lblCodeGenNm.TextAlignV = TComLblDef.ETextAlignV.TOP
         Me.lblCodeGenNm.TextBackColor = System.Drawing.Color.Transparent
         Me.lblCodeGenNm.Val = "Source File Name (.c.h)"
         Me.lblCodeGenNm.Visible = False
@@ -584,8 +584,8 @@ Partial Class FPrjInfo
         Me.lblCodeGenPath.TabIndex = 4
         Me.lblCodeGenPath.TabStop = False
         Me.lblCodeGenPath.Text = "Source File output path"
-        Me.lblCodeGenPath.TextAlign = Util.TComLblDef.ETextAlign.LEFT
-        Me.lblCodeGenPath.TextAlignV = Util.TComLblDef.ETextAlignV.TOP
+        Me.lblCodeGenPath.TextAlign = TComLblDef.ETextAlign.LEFT
+        Me.lblCodeGenPath.TextAlignV = TComLblDef.ETextAlignV.TOP
         Me.lblCodeGenPath.TextBackColor = System.Drawing.Color.Transparent
         Me.lblCodeGenPath.Val = "Source File output path"
         '
@@ -664,8 +664,8 @@ Partial Class FPrjInfo
         Me.lblInclude.TabIndex = 6
         Me.lblInclude.TabStop = False
         Me.lblInclude.Text = "Include"
-        Me.lblInclude.TextAlign = Util.TComLblDef.ETextAlign.LEFT
-        Me.lblInclude.TextAlignV = Util.TComLblDef.ETextAlignV.TOP
+        Me.lblInclude.TextAlign = TComLblDef.ETextAlign.LEFT
+        Me.lblInclude.TextAlignV = TComLblDef.ETextAlignV.TOP
         Me.lblInclude.TextBackColor = System.Drawing.Color.Transparent
         Me.lblInclude.Val = "Include"
         '
@@ -675,7 +675,7 @@ Partial Class FPrjInfo
         Me.grdInclude.ClmHeaderSelect = False
         Me.grdInclude.ClmHeaderVisible = True
         Me.grdInclude.Font = New System.Drawing.Font("ＭＳ ゴシック", 9.0!)
-        Me.grdInclude.GridEditMode = Util.TComGrdDef.EGridEditMode.FULL_EDITABLE
+        Me.grdInclude.GridEditMode = TComGrdDef.EGridEditMode.FULL_EDITABLE
         Me.grdInclude.Location = New System.Drawing.Point(93, 47)
         Me.grdInclude.MultiSelect = False
         Me.grdInclude.Name = "grdInclude"
@@ -690,8 +690,8 @@ Partial Class FPrjInfo
         '
         'btnCodeGenTree
         '
-        Me.btnCodeGenTree.BtnKind = Util.TComBtnM.EBtnKind.BTN_SET
-        Me.btnCodeGenTree.BtnSize = Util.TComBtnDef.EBtnSize.SIZE_M
+        Me.btnCodeGenTree.BtnKind = TComBtnM.EBtnKind.BTN_SET
+        Me.btnCodeGenTree.BtnSize = TComBtnDef.EBtnSize.SIZE_M
         Me.btnCodeGenTree.Location = New System.Drawing.Point(294, 2)
         Me.btnCodeGenTree.Name = "btnCodeGenTree"
         Me.btnCodeGenTree.Size = New System.Drawing.Size(65, 24)
@@ -760,15 +760,15 @@ Partial Class FPrjInfo
         Me.lblGenerateBy.TabIndex = 2
         Me.lblGenerateBy.TabStop = False
         Me.lblGenerateBy.Text = "Generate by"
-        Me.lblGenerateBy.TextAlign = Util.TComLblDef.ETextAlign.LEFT
-        Me.lblGenerateBy.TextAlignV = Util.TComLblDef.ETextAlignV.TOP
+        Me.lblGenerateBy.TextAlign = TComLblDef.ETextAlign.LEFT
+        Me.lblGenerateBy.TextAlignV = TComLblDef.ETextAlignV.TOP
         Me.lblGenerateBy.TextBackColor = System.Drawing.Color.Transparent
         Me.lblGenerateBy.Val = "Generate by"
         '
         'btnViewTypeDef
         '
-        Me.btnViewTypeDef.BtnKind = Util.TComBtnM.EBtnKind.BTN_VIEW
-        Me.btnViewTypeDef.BtnSize = Util.TComBtnDef.EBtnSize.SIZE_M
+        Me.btnViewTypeDef.BtnKind = TComBtnM.EBtnKind.BTN_VIEW
+        Me.btnViewTypeDef.BtnSize = TComBtnDef.EBtnSize.SIZE_M
         Me.btnViewTypeDef.Location = New System.Drawing.Point(208, 114)
         Me.btnViewTypeDef.Name = "btnViewTypeDef"
         Me.btnViewTypeDef.Size = New System.Drawing.Size(65, 24)
@@ -829,8 +829,8 @@ Partial Class FPrjInfo
         '
         'btnInsertToStartCode
         '
-        Me.btnInsertToStartCode.BtnKind = Util.TComBtnS.EBtnKind.BTN_INSERT
-        Me.btnInsertToStartCode.BtnSize = Util.TComBtnDef.EBtnSize.SIZE_S
+        Me.btnInsertToStartCode.BtnKind = TComBtnS.EBtnKind.BTN_INSERT
+        Me.btnInsertToStartCode.BtnSize = TComBtnDef.EBtnSize.SIZE_S
         Me.btnInsertToStartCode.Location = New System.Drawing.Point(522, 2)
         Me.btnInsertToStartCode.Name = "btnInsertToStartCode"
         Me.btnInsertToStartCode.Size = New System.Drawing.Size(42, 24)
@@ -854,7 +854,7 @@ Partial Class FPrjInfo
         Me.txtStartCode.TabAccept = True
         Me.txtStartCode.TabIndex = 9
         Me.txtStartCode.TextBackColor = System.Drawing.Color.Transparent
-        Me.txtStartCode.TextKind = Util.TComTxtMlt.ETextKind.CODE_L
+        Me.txtStartCode.TextKind = TComTxtMlt.ETextKind.CODE_L
         Me.txtStartCode.Val = ""
         '
         'tpgBldCmd
@@ -882,7 +882,7 @@ Partial Class FPrjInfo
         '
         Me.txtBuildDelay.Location = New System.Drawing.Point(97, 235)
         Me.txtBuildDelay.Name = "txtBuildDelay"
-        Me.txtBuildDelay.NumKind = Util.TComTxtNum.ENumKind.POSITIVE_INT
+        Me.txtBuildDelay.NumKind = TComTxtNum.ENumKind.POSITIVE_INT
         Me.txtBuildDelay.Size = New System.Drawing.Size(78, 19)
         Me.txtBuildDelay.TabIndex = 11
         Me.txtBuildDelay.TextBackColor = System.Drawing.SystemColors.Window
@@ -897,15 +897,15 @@ Partial Class FPrjInfo
         Me.lblBuildDelay.TabIndex = 10
         Me.lblBuildDelay.TabStop = False
         Me.lblBuildDelay.Text = "Delay (msec)"
-        Me.lblBuildDelay.TextAlign = Util.TComLblDef.ETextAlign.LEFT
-        Me.lblBuildDelay.TextAlignV = Util.TComLblDef.ETextAlignV.TOP
+        Me.lblBuildDelay.TextAlign = TComLblDef.ETextAlign.LEFT
+        Me.lblBuildDelay.TextAlignV = TComLblDef.ETextAlignV.TOP
         Me.lblBuildDelay.TextBackColor = System.Drawing.Color.Transparent
         Me.lblBuildDelay.Val = "Delay (msec)"
         '
         'btnBldCmdHelp
         '
-        Me.btnBldCmdHelp.BtnKind = Util.TComBtnS.EBtnKind.BTN_HELP
-        Me.btnBldCmdHelp.BtnSize = Util.TComBtnDef.EBtnSize.SIZE_S
+        Me.btnBldCmdHelp.BtnKind = TComBtnS.EBtnKind.BTN_HELP
+        Me.btnBldCmdHelp.BtnSize = TComBtnDef.EBtnSize.SIZE_S
         Me.btnBldCmdHelp.Location = New System.Drawing.Point(520, 2)
         Me.btnBldCmdHelp.Name = "btnBldCmdHelp"
         Me.btnBldCmdHelp.Size = New System.Drawing.Size(41, 26)
@@ -916,8 +916,8 @@ Partial Class FPrjInfo
         '
         'btnBldCmdWkDir
         '
-        Me.btnBldCmdWkDir.BtnKind = Util.TComBtnS.EBtnKind.BTN_FILE
-        Me.btnBldCmdWkDir.BtnSize = Util.TComBtnDef.EBtnSize.SIZE_S
+        Me.btnBldCmdWkDir.BtnKind = TComBtnS.EBtnKind.BTN_FILE
+        Me.btnBldCmdWkDir.BtnSize = TComBtnDef.EBtnSize.SIZE_S
         Me.btnBldCmdWkDir.Location = New System.Drawing.Point(478, 2)
         Me.btnBldCmdWkDir.Name = "btnBldCmdWkDir"
         Me.btnBldCmdWkDir.Size = New System.Drawing.Size(41, 25)
@@ -934,7 +934,7 @@ Partial Class FPrjInfo
         Me.txtBldCmdWkDir.Size = New System.Drawing.Size(110, 23)
         Me.txtBldCmdWkDir.TabIndex = 6
         Me.txtBldCmdWkDir.TextBackColor = System.Drawing.SystemColors.Window
-        Me.txtBldCmdWkDir.TextKind = Util.TComTxtSngl.ETextKind.ANY_E
+        Me.txtBldCmdWkDir.TextKind = TComTxtSngl.ETextKind.ANY_E
         Me.txtBldCmdWkDir.Val = ""
         '
         'lblBldCmdWkDir
@@ -946,15 +946,15 @@ Partial Class FPrjInfo
         Me.lblBldCmdWkDir.TabIndex = 5
         Me.lblBldCmdWkDir.TabStop = False
         Me.lblBldCmdWkDir.Text = "Working Directory"
-        Me.lblBldCmdWkDir.TextAlign = Util.TComLblDef.ETextAlign.LEFT
-        Me.lblBldCmdWkDir.TextAlignV = Util.TComLblDef.ETextAlignV.TOP
+        Me.lblBldCmdWkDir.TextAlign = TComLblDef.ETextAlign.LEFT
+        Me.lblBldCmdWkDir.TextAlignV = TComLblDef.ETextAlignV.TOP
         Me.lblBldCmdWkDir.TextBackColor = System.Drawing.Color.Transparent
         Me.lblBldCmdWkDir.Val = "Working Directory"
         '
         'btnBldCmdToFile
         '
-        Me.btnBldCmdToFile.BtnKind = Util.TComBtnS.EBtnKind.BTN_FILE
-        Me.btnBldCmdToFile.BtnSize = Util.TComBtnDef.EBtnSize.SIZE_S
+        Me.btnBldCmdToFile.BtnKind = TComBtnS.EBtnKind.BTN_FILE
+        Me.btnBldCmdToFile.BtnSize = TComBtnDef.EBtnSize.SIZE_S
         Me.btnBldCmdToFile.Location = New System.Drawing.Point(218, 2)
         Me.btnBldCmdToFile.Name = "btnBldCmdToFile"
         Me.btnBldCmdToFile.Size = New System.Drawing.Size(41, 24)
@@ -972,15 +972,15 @@ Partial Class FPrjInfo
         Me.lblBldCmdToFile.TabIndex = 3
         Me.lblBldCmdToFile.TabStop = False
         Me.lblBldCmdToFile.Text = "Output to file"
-        Me.lblBldCmdToFile.TextAlign = Util.TComLblDef.ETextAlign.LEFT
-        Me.lblBldCmdToFile.TextAlignV = Util.TComLblDef.ETextAlignV.TOP
+        Me.lblBldCmdToFile.TextAlign = TComLblDef.ETextAlign.LEFT
+        Me.lblBldCmdToFile.TextAlignV = TComLblDef.ETextAlignV.TOP
         Me.lblBldCmdToFile.TextBackColor = System.Drawing.Color.Transparent
         Me.lblBldCmdToFile.Val = "Output to file"
         '
         'btnBldCmdFromFile
         '
-        Me.btnBldCmdFromFile.BtnKind = Util.TComBtnS.EBtnKind.BTN_FILE
-        Me.btnBldCmdFromFile.BtnSize = Util.TComBtnDef.EBtnSize.SIZE_S
+        Me.btnBldCmdFromFile.BtnKind = TComBtnS.EBtnKind.BTN_FILE
+        Me.btnBldCmdFromFile.BtnSize = TComBtnDef.EBtnSize.SIZE_S
         Me.btnBldCmdFromFile.Location = New System.Drawing.Point(88, 2)
         Me.btnBldCmdFromFile.Name = "btnBldCmdFromFile"
         Me.btnBldCmdFromFile.Size = New System.Drawing.Size(41, 24)
@@ -998,8 +998,8 @@ Partial Class FPrjInfo
         Me.lblBldCmdFromFile.TabIndex = 1
         Me.lblBldCmdFromFile.TabStop = False
         Me.lblBldCmdFromFile.Text = "Input from file"
-        Me.lblBldCmdFromFile.TextAlign = Util.TComLblDef.ETextAlign.LEFT
-        Me.lblBldCmdFromFile.TextAlignV = Util.TComLblDef.ETextAlignV.TOP
+        Me.lblBldCmdFromFile.TextAlign = TComLblDef.ETextAlign.LEFT
+        Me.lblBldCmdFromFile.TextAlignV = TComLblDef.ETextAlignV.TOP
         Me.lblBldCmdFromFile.TextBackColor = System.Drawing.Color.Transparent
         Me.lblBldCmdFromFile.Val = "Input from file"
         '
@@ -1009,7 +1009,7 @@ Partial Class FPrjInfo
         Me.grdBldCmd.ClmHeaderSelect = False
         Me.grdBldCmd.ClmHeaderVisible = True
         Me.grdBldCmd.Font = New System.Drawing.Font("ＭＳ ゴシック", 9.0!)
-        Me.grdBldCmd.GridEditMode = Util.TComGrdDef.EGridEditMode.FULL_EDITABLE
+        Me.grdBldCmd.GridEditMode = TComGrdDef.EGridEditMode.FULL_EDITABLE
         Me.grdBldCmd.Location = New System.Drawing.Point(6, 28)
         Me.grdBldCmd.MultiSelect = False
         Me.grdBldCmd.Name = "grdBldCmd"
@@ -1044,56 +1044,56 @@ Partial Class FPrjInfo
     End Sub
     Private WithEvents tabCtrl As System.Windows.Forms.TabControl
     Private WithEvents tpgEnv As System.Windows.Forms.TabPage
-    Private WithEvents lblPrjNm As Util.TComLblDef
-    Private WithEvents lblCodeGenNm As Util.TComLblDef
-    Private WithEvents lblCodeGenPath As Util.TComLblDef
-    Private WithEvents txtPrjNm As Util.TComTxtSngl
-    Private WithEvents txtGenFileNm As Util.TComTxtSngl
-    Private WithEvents txtGenDirPath As Util.TComTxtSngl
-    Private WithEvents btnGenPathDialg As Util.TComBtnS
-    Private WithEvents btnGenFileNmDialg As Util.TComBtnS
+    Private WithEvents lblPrjNm As TComLblDef
+    Private WithEvents lblCodeGenNm As TComLblDef
+    Private WithEvents lblCodeGenPath As TComLblDef
+    Private WithEvents txtPrjNm As TComTxtSngl
+    Private WithEvents txtGenFileNm As TComTxtSngl
+    Private WithEvents txtGenDirPath As TComTxtSngl
+    Private WithEvents btnGenPathDialg As TComBtnS
+    Private WithEvents btnGenFileNmDialg As TComBtnS
     Private WithEvents tpgGen As System.Windows.Forms.TabPage
-    Private WithEvents btnViewTypeDef As Util.TComBtnM
-    Private WithEvents chkUseS8U8 As Util.TComChkDef
-    Private WithEvents chkGenTypeDef As Util.TComChkDef
-    Private WithEvents chkAddIdleTask As Util.TComChkDef
-    Private WithEvents txtPrjPath As Util.TComTxtSngl
-    Private WithEvents lblPrjPath As Util.TComLblDef
-    Private WithEvents lblPriortyRange As Util.TComLblDef
-    Private WithEvents pnlIntLvl As Util.TComPnlIntLvlRng
-    Private WithEvents lblGenerateBy As Util.TComLblDef
-    Private WithEvents cmbGenerateBy As Util.TComCmbDef
-    Private WithEvents chkUseDbl As Util.TComChkDef
-    Private WithEvents chkGenTaskPrcMacro As Util.TComChkDef
-    Private WithEvents chkMainFuncIsVoid As Util.TComChkDef
+    Private WithEvents btnViewTypeDef As TComBtnM
+    Private WithEvents chkUseS8U8 As TComChkDef
+    Private WithEvents chkGenTypeDef As TComChkDef
+    Private WithEvents chkAddIdleTask As TComChkDef
+    Private WithEvents txtPrjPath As TComTxtSngl
+    Private WithEvents lblPrjPath As TComLblDef
+    Private WithEvents lblPriortyRange As TComLblDef
+    Private WithEvents pnlIntLvl As TComPnlIntLvlRng
+    Private WithEvents lblGenerateBy As TComLblDef
+    Private WithEvents cmbGenerateBy As TComCmbDef
+    Private WithEvents chkUseDbl As TComChkDef
+    Private WithEvents chkGenTaskPrcMacro As TComChkDef
+    Private WithEvents chkMainFuncIsVoid As TComChkDef
     Private WithEvents tpgBldCmd As System.Windows.Forms.TabPage
-    Private WithEvents btnBldCmdToFile As Util.TComBtnS
-    Private WithEvents lblBldCmdToFile As Util.TComLblDef
-    Private WithEvents btnBldCmdFromFile As Util.TComBtnS
-    Private WithEvents lblBldCmdFromFile As Util.TComLblDef
-    Private WithEvents grdBldCmd As Util.TComGrdDef
-    Private WithEvents btnLoadCmdToFile As Util.TComBtnS
-    Private WithEvents lblLoadCmdToFile As Util.TComLblDef
-    Private WithEvents btnLoadCmdFromFile As Util.TComBtnS
-    Private WithEvents lblLoadCmdFromFile As Util.TComLblDef
-    Private WithEvents grdLoadCmd As Util.TComGrdDef
-    Private WithEvents btnBldCmdWkDir As Util.TComBtnS
-    Private WithEvents txtBldCmdWkDir As Util.TComTxtSngl
-    Private WithEvents lblBldCmdWkDir As Util.TComLblDef
-    Private WithEvents btnLoadCmdWkDir As Util.TComBtnS
-    Private WithEvents txtLoadCmdWkDir As Util.TComTxtSngl
-    Private WithEvents lblLoadCmdWkDir As Util.TComLblDef
-    Private WithEvents btnBldCmdHelp As Util.TComBtnS
-    Private WithEvents btnLoadCmdHelp As Util.TComBtnS
-    Private WithEvents lblPfSelect As Util.TComLblDef
-    Private WithEvents cmbPlatform As Util.TComCmbEnum
+    Private WithEvents btnBldCmdToFile As TComBtnS
+    Private WithEvents lblBldCmdToFile As TComLblDef
+    Private WithEvents btnBldCmdFromFile As TComBtnS
+    Private WithEvents lblBldCmdFromFile As TComLblDef
+    Private WithEvents grdBldCmd As TComGrdDef
+    Private WithEvents btnLoadCmdToFile As TComBtnS
+    Private WithEvents lblLoadCmdToFile As TComLblDef
+    Private WithEvents btnLoadCmdFromFile As TComBtnS
+    Private WithEvents lblLoadCmdFromFile As TComLblDef
+    Private WithEvents grdLoadCmd As TComGrdDef
+    Private WithEvents btnBldCmdWkDir As TComBtnS
+    Private WithEvents txtBldCmdWkDir As TComTxtSngl
+    Private WithEvents lblBldCmdWkDir As TComLblDef
+    Private WithEvents btnLoadCmdWkDir As TComBtnS
+    Private WithEvents txtLoadCmdWkDir As TComTxtSngl
+    Private WithEvents lblLoadCmdWkDir As TComLblDef
+    Private WithEvents btnBldCmdHelp As TComBtnS
+    Private WithEvents btnLoadCmdHelp As TComBtnS
+    Private WithEvents lblPfSelect As TComLblDef
+    Private WithEvents cmbPlatform As TComCmbEnum
     Private WithEvents tpgStartCode As System.Windows.Forms.TabPage
     Private WithEvents txtStartCode As TComMdlCodeEdit
-    Private WithEvents btnInsertToStartCode As Util.TComBtnS
+    Private WithEvents btnInsertToStartCode As TComBtnS
     Private WithEvents btnCodeGenTree As TComBtnM
-    Private WithEvents lblInclude As Util.TComLblDef
-    Private WithEvents grdInclude As Util.TComGrdDef
-    Private WithEvents btnDocPath As Util.TComBtnS
+    Private WithEvents lblInclude As TComLblDef
+    Private WithEvents grdInclude As TComGrdDef
+    Private WithEvents btnDocPath As TComBtnS
     Private WithEvents txtDocPath As TComTxtSngl
     Private WithEvents lblDocPath As TComLblDef
     Private WithEvents cmbDocPath As TComCmbEnum

@@ -1,10 +1,10 @@
 Imports Util
 Imports Util.CList
-Imports Util.TComGrdDef
-Imports Util.TComBtnDef
+Imports Models.TComGrdDef
+Imports Models.TComBtnDef
 Imports Models.Mdl
 Imports Models.CodeGen.CCom
-Imports Util.TComCmbEnum
+Imports Models.TComCmbEnum
 
 
 ''' <summary>
@@ -118,7 +118,7 @@ Public Class FPrjInfo
 
         End With
 
-        Me.cmbPlatform.SetSelectData(Util.TComCmbEnum.EEnumKind.PLATFORM)
+        Me.cmbPlatform.SetSelectData(TComCmbEnum.EEnumKind.PLATFORM)
 
 
         '----------------------------------------------------------
@@ -689,7 +689,7 @@ Public Class FPrjInfo
         v_oPrjInfo = CType(Me.DataInfo, CPrjInfo)
         ' Rebuilt whenever the name box loses focus. For PrjDirPath "C:\p" and name "demo" the
         ' result is "C:\p\demo." followed by PRJ_FILE_EXT.
-        Me.txtPrjPath.Text = v_oPrjInfo.PrjDirPath + "\" + Me.txtPrjNm.Text + "." + CPrjInfo.PRJ_FILE_EXT()
+        Me.txtPrjPath.Text = v_oPrjInfo.PrjDirPath + "\" + Me.txtPrjNm.Text + "." + CPrjInfo.PRJ_FILE_EXT
     End Sub
 
     Private Sub grdInclude_RightClick(ByVal v_oSender As TComGrdDef, ByVal v_iRowIdx As Integer,
@@ -700,7 +700,7 @@ Public Class FPrjInfo
         Me.m_mnuGrdMenu.ShowMenu(v_oSender, e.X, e.Y)
     End Sub
 
-    Private Sub m_mnuGrdMenu_MenuClick(ByVal v_eMenuKey As Util.CComMnu.EMenu) Handles m_mnuGrdMenu.MenuClick
+    Private Sub m_mnuGrdMenu_MenuClick(ByVal v_eMenuKey As CComMnu.EMenu) Handles m_mnuGrdMenu.MenuClick
         With CType(Me.m_mnuGrdMenu.LinkData, TComGrdDef)
 
             Select Case v_eMenuKey
@@ -723,7 +723,7 @@ Public Class FPrjInfo
     ''' Despite its name, this handler is wired only to the build and load grids. Delete does not
     ''' remove include rows.
     ''' </summary>
-    Private Sub grdInclude_DelKeyDn(ByVal v_grdList As Util.TComGrdDef, ByVal v_iRowIdx As Integer, ByVal v_iClmIdx As Integer) Handles grdBldCmd.DelKeyDn, grdLoadCmd.DelKeyDn
+    Private Sub grdInclude_DelKeyDn(ByVal v_grdList As TComGrdDef, ByVal v_iRowIdx As Integer, ByVal v_iClmIdx As Integer) Handles grdBldCmd.DelKeyDn, grdLoadCmd.DelKeyDn
         v_grdList.RemoveSelectedRow()
     End Sub
 
@@ -731,7 +731,7 @@ Public Class FPrjInfo
     ''' chkUseDbl can only be set while a type-definition file is generated. Unchecking that option
     ''' clears and locks chkUseDbl.
     ''' </summary>
-    Private Sub chkGenTypeDef_CheckedChanged(ByVal v_oChkDef As Util.TComChkDef, ByVal e As System.EventArgs) Handles chkGenTypeDef.CheckedChanged
+    Private Sub chkGenTypeDef_CheckedChanged(ByVal v_oChkDef As TComChkDef, ByVal e As System.EventArgs) Handles chkGenTypeDef.CheckedChanged
         If Me.chkGenTypeDef.Checked() Then
             Me.chkUseDbl.Enabled = True
 
@@ -756,7 +756,7 @@ Public Class FPrjInfo
         v_sFileNm = CComAp.GetPathByDlg(True, v_sWord, "", v_oInfo.GetDefDir, "")
 
         If v_sFileNm.Length <> 0 Then
-            Dim v_grdCmd As Util.TComGrdDef
+            Dim v_grdCmd As TComGrdDef
             v_grdCmd = v_oInfo.OwnerGrid
             ' Loading from a file replaces the whole grid, one row per line. An empty file leaves
             ' the grid empty.
@@ -786,7 +786,7 @@ Public Class FPrjInfo
         v_sFileNm = CComAp.GetPathByDlg(False, v_sWord, "", v_oInfo.GetDefDir, "")
 
         If v_sFileNm.Length <> 0 Then
-            Dim v_grdCmd As Util.TComGrdDef
+            Dim v_grdCmd As TComGrdDef
             v_grdCmd = v_oInfo.OwnerGrid
 
 

@@ -81,7 +81,7 @@ Partial Public Class TComPnlModifierList
 	''' The index is a grid row, and column 0 holds the record.
 	''' </summary>
 	Public Function GetParam(v_iIdx As Integer) As CSubParamInf
-		GetParam = CType(grdParamList.Cell(v_iIdx, 0), CSubParamInf)
+		GetParam = CType(grdParamList.CellVal(v_iIdx, 0), CSubParamInf)
 	End Function
 	
 	''' <summary>
@@ -91,7 +91,7 @@ Partial Public Class TComPnlModifierList
 	Public Overrides Sub Term()
 		With grdParamList
 			For i As Integer = 0 To .RowCnt - 1
-				Dim rec As CBaseElm = CType(CType(.Cell(i, 0), CBaseElm), CBaseElm)
+				Dim rec As CBaseElm = CType(CType(.CellVal(i, 0), CBaseElm), CBaseElm)
 				If rec.IsEditing Then
 					With rec.EditingForm
 						RemoveHandler .UpdateDone, AddressOf m_frmEdit_UpdateDone
@@ -321,10 +321,10 @@ RemoveHandler frmEdit.FormClosed, AddressOf pViewFormClose
 
             ' Any fixed record in the selection turns off delete and moving.
             If (bExistFixParam)  Then
-                .Item(CComMnu.EMenu.DELETE) = False
+                .MenuVisible(CComMnu.EMenu.DELETE) = False
                 .HasUpDown = False
             Else
-                .Item(CComMnu.EMenu.DELETE) = True
+                .MenuVisible(CComMnu.EMenu.DELETE) = True
                 .HasUpDown = True
             End If
 

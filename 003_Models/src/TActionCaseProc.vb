@@ -19,7 +19,7 @@ Public Class TActionCaseProc
     If Not MyBase.ChkValid() Then Return False
 
     'A semicolon is not input to Label.
-    With DataInfo
+    With DirectCast(DataInfo, Models.Logics.Exp.CActionMultiCondProcBase)
       Dim v_iTotalTargetCnt As Integer = _
           .CondTblBase.TargetCnt + .SettingTbl.TargetCnt + 1
 

@@ -197,7 +197,7 @@ Public Class TActionCode
         Me.pSaveCode()
 
         ' A negative index from the search means the name was not found.
-        Return (Util.CSrchRep.SearchWordOnCCode(CStr(txtCode.Tag), v_sNm) >= 0)
+        Return (Util.CSrchRep.SearchWordOnCCode(CStr(txtCode.Tag), v_sNm, 0, False) >= 0)
     End Function
 
     '''=========================================================================

@@ -166,7 +166,7 @@ Partial Public Class TActionMultiCondProcBase
             .AddNoEventMenu(oWordRes.VAL_SELECT(), ESelectionMenu.SELECTION)
             ' "定義を見る"
             .AddMenu(CComFrmWordRes.Inst.VIEW_DEF(), ESelectionMenu.VIEW_DEF)
-            .MenuVisible(ESelectionMenu.VIEW_DEF) = False
+            .MenuVisible(CStr(CInt(ESelectionMenu.VIEW_DEF))) = False
         End With
 
         '範囲選択参照文字列入力パネル
@@ -1232,7 +1232,7 @@ Partial Public Class TActionMultiCondProcBase
                 If oValLabel.TargetKind <> ETargetKind.STR Then
                     ' Entries from the previous opening are removed before the current
                     ' column's choices are added, so they do not pile up.
-                    .MenuVisible(ESelectionMenu.SELECTION) = True
+                    .MenuVisible(CStr(CInt(ESelectionMenu.SELECTION))) = True
 
                     '既存の定義を消去する
                     .RemoveUnderParent(ESelectionMenu.SELECTION)
@@ -1252,7 +1252,7 @@ Partial Public Class TActionMultiCondProcBase
                     .LinkData = oCellPos
                     .ShowMenu(v_oSender, e.X, e.Y)
                 Else
-                    .MenuVisible(ESelectionMenu.SELECTION) = False
+                    .MenuVisible(CStr(CInt(ESelectionMenu.SELECTION))) = False
                 End If
 
             End With

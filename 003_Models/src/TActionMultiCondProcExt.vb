@@ -41,8 +41,8 @@ Public Class TActionMultiCondProcExt
                 For j As Integer = 0 To .CondTblBase.TargetCnt - 1
                     ' ラベル
                     If pCondCellIsLabel(j) Then
-                        If Me.Item(i, j).Val.IndexOf(";") >= 0 Then
-                            pViewAndHighlightLabel(DirectCast(Me.Item(i, j), TActionMultiCondProcBase.TLblMdlInfo))
+                        If Me.pValLabel(i, j).Val.IndexOf(";") >= 0 Then
+                            pViewAndHighlightLabel(DirectCast(Me.pValLabel(i, j), TActionMultiCondProcBase.TLblMdlInfo))
                             Util.CMsgMgr.ViewWarn(CMsgResLogics.NO_SEMICOLON)
                             Return False
                         End If

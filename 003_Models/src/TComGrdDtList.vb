@@ -62,7 +62,7 @@ Partial Public Class TComGrdDtList
                     .HasCopyPaste = True
                     .HasUpDown = True
 
-                    .Enable(CComMnu.EMenu.PASTE) = False
+                    .MenuEnable(CComMnu.EMenu.PASTE) = False
                 Else
                     ' 削除不可・コピペ不可
                     .HasDelete = False

@@ -572,7 +572,7 @@ Partial Public Class TComGrdRec
 
 
     Public MustInherit Class RecList
-        Inherits TComGrdDef.DtList
+        Implements TComGrdDef.DtList
 
         Private m_oDataAcs As CBaseList = Nothing
         Private WithEvents m_grdBaseGrid As TComGrdDef
@@ -609,7 +609,7 @@ Partial Public Class TComGrdRec
         ''' <summary>
         ''' DtAcs must be set before this is read.
         ''' </summary>
-        Public ReadOnly Property Count() As Integer
+        Public ReadOnly Property Count() As Integer Implements TComGrdDef.DtList.Count
             Get
                 Return (Me.m_oDataAcs.Count())
             End Get
@@ -619,7 +619,7 @@ Partial Public Class TComGrdRec
         ''' <summary>
         ''' v_iIdx indexes DtAcs, not the grid rows.
         ''' </summary>
-        Public Overridable Sub GetData(ByVal v_iIdx As Integer, ByVal v_colDataInfo As CList)
+        Public Overridable Sub GetData(ByVal v_iIdx As Integer, ByVal v_colDataInfo As CList) Implements TComGrdDef.DtList.GetData
             Me.GetRecord(Me.DtAcs.GetElm(v_iIdx), v_colDataInfo)
         End Sub
 

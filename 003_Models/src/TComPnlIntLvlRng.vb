@@ -2,7 +2,6 @@ Option Explicit On
 Imports Models.Mdl
 Imports Util
 Imports Util.CLogMgr
-Imports Util.IComSelector
 
 ''' <summary>
 ''' Panel for priority direction and level range. Unit key 1 means high, and any other key means

@@ -29,7 +29,7 @@ Partial Public Class TComPnlParamSetCmb
             ' replaces the items rather than adding to them.
             cmbVal.Clear()
             For i As Int32 = 0 To .RegPttrnCnt - 1 Step 1
-                With .Pttrn(i)
+                With .RegPttrn(i)
                     cmbVal.AddData(.Key, .Nm)
                 End With
             Next i

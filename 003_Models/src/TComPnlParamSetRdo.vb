@@ -28,7 +28,7 @@ Partial Public Class TComPnlParamSetRdo
 
         With v_mdlRegItem
             For i As Int32 = 0 To .RegPttrnCnt - 1 Step 1
-                With .Pttrn(i)
+                With .RegPttrn(i)
                     rdoVal.AddData(.Key, .Nm)
                 End With
             Next i

@@ -2,7 +2,6 @@ Option Explicit On
 Imports Models.Mdl
 Imports Util
 Imports Util.CLogMgr
-Imports Util.IComSelector
 
 Public Class TComTimeUnit : Inherits TComCtrlDef
 

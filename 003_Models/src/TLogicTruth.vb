@@ -19,7 +19,7 @@ Public Class TLogicTruth
     If Not MyBase.ChkValid() Then Return False
 
     'A semicolon is not input to Label.
-    With DataInfo
+    With DirectCast(DataInfo, Models.Logics.Exp.CActionMultiCondProcBase)
       Dim v_iTotalTargetCnt As Integer = _
           .CondTblBase.TargetCnt + .SettingTbl.TargetCnt + 1
 
@@ -118,7 +118,7 @@ Public Class TLogicTruth
   Protected Overrides Sub pCreateCondHeaderLabel(ByVal v_iClm As Integer)
     ' The header panel for this column is built from that column's condition action in the
     ' condition table.
-    With DataInfo
+    With DirectCast(DataInfo, Models.Logics.Exp.CActionMultiCondProcBase)
       '----------------------
       'CONDITION actionname
       '----------------------

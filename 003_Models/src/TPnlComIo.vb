@@ -201,7 +201,7 @@ Public Class TPnlComIo : Inherits TComCtrlDef
             ' Column 0 of every row must hold a non-null CNode; unlike pRemoveHandler this
             ' loop does not check for Nothing.
             For intRow = 0 To .RowCnt - 1
-                AddHandler CType(.Item(intRow, 0), CNode).DtUpdate, AddressOf pDataUpdate
+                AddHandler CType(.CellVal(intRow, 0), CNode).DtUpdate, AddressOf pDataUpdate
             Next
         End With
     End Sub
@@ -214,7 +214,7 @@ Public Class TPnlComIo : Inherits TComCtrlDef
             Dim intRow As Integer
             Dim recData As CNode
             For intRow = 0 To .RowCnt - 1
-                recData = .Item(intRow, 0)
+                recData = .CellVal(intRow, 0)
                 If Not IsNothing(recData) Then
                     RemoveHandler recData.DtUpdate, AddressOf pDataUpdate
                 End If

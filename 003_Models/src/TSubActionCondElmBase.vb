@@ -61,7 +61,7 @@ Partial Public Class TSubActionCondElmBase
     Public Overrides Sub SetInsertAndSelectionMenu(ByVal v_mnuInsertMenu As CComMnuInsert, _
                                                     ByVal v_bHasDlyOprt As Boolean, _
                                                     ByVal v_mnuSelectionMenu As  _
-                                                    CodeStruct.CComMnuGrpSelection)
+                                                    CComMnuGrpSelection)
         MyBase.SetInsertAndSelectionMenu(v_mnuInsertMenu, v_bHasDlyOprt, v_mnuSelectionMenu)
         ' Forwards the menus to the current inner panel, so this needs SetInfo to have run first.
         Me.m_pnlCond.SetInsertAndSelectionMenu(v_mnuInsertMenu, v_bHasDlyOprt, v_mnuSelectionMenu)
@@ -195,21 +195,21 @@ Partial Public Class TSubActionCondElmBase
             End If
             ' The menu object is reused between clicks, so Add and Delete are reset before being
             ' enabled again.
-            .Item(CComMnu.EMenu.ADD) = False
-            .Item(CComMnu.EMenu.DELETE) = False
+            .MenuVisible(CComMnu.EMenu.ADD) = False
+            .MenuVisible(CComMnu.EMenu.DELETE) = False
             If Me.m_oParentLogicalPanel IsNot Nothing Then
-                .Item(CComMnu.EMenu.ADD) = True
+                .MenuVisible(CComMnu.EMenu.ADD) = True
                 ' Delete needs at least two conditions, so a group cannot drop to zero through
                 ' this menu. With CondCnt 1, only Add is enabled.
                 If Me.m_oParentLogicalPanel.CondCnt() > 1 Then
-                    .Item(CComMnu.EMenu.DELETE) = True
+                    .MenuVisible(CComMnu.EMenu.DELETE) = True
                 End If
             End If
             .ShowMenu(v_oSender, e.X, e.Y)
         End With
     End Sub
 
-    Private Sub m_oCondMenu_AddedMenuClick2(ByVal v_mnuSender As CodeStruct.CComMnu, _
+    Private Sub m_oCondMenu_AddedMenuClick2(ByVal v_mnuSender As CComMnu, _
                                              ByVal v_sMenuKey As String, _
                                              ByVal v_oTag As Object) _
             Handles m_oCondMenu.AddedMenuClick2
@@ -222,8 +222,8 @@ Partial Public Class TSubActionCondElmBase
         End Select
     End Sub
 
-    Private Sub m_oCondMenu_MenuClick2(ByVal v_mnuSender As CodeStruct.CComMnu, _
-                                        ByVal v_eMenuKey As CodeStruct.CComMnu.EMenu) _
+    Private Sub m_oCondMenu_MenuClick2(ByVal v_mnuSender As CComMnu, _
+                                        ByVal v_eMenuKey As CComMnu.EMenu) _
                             Handles m_oCondMenu.MenuClick2
         Select Case v_eMenuKey
             Case CComMnu.EMenu.DELETE

@@ -41,7 +41,7 @@ Partial Public Class TSubActionCondElmLogical
             ' A group label offers only conversion to code; Delete stays disabled here.
             .MenuVisible(CStr(CInt(ECondMenu.TO_CODE))) = True
             .MenuVisible(CStr(CInt(ECondMenu.TO_LOGICAL))) = False
-            .Item(CComMnu.EMenu.DELETE) = False
+            .MenuVisible(CComMnu.EMenu.DELETE) = False
             ' The handlers cast LinkData to TSubActionCondElmBase, so this panel must sit directly
             ' inside one; any other parent makes that cast fail.
             .LinkData = Me.Parent
@@ -66,7 +66,7 @@ Partial Public Class TSubActionCondElmLogical
     Public Overrides Sub SetInsertAndSelectionMenu(ByVal v_mnuInsertMenu As CComMnuInsert, _
                                                     ByVal v_bHasDlyOprt As Boolean, _
                                                     ByVal v_mnuSelectionMenu As  _
-                                                    CodeStruct.CComMnuGrpSelection)
+                                                    CComMnuGrpSelection)
         MyBase.SetInsertAndSelectionMenu(v_mnuInsertMenu, v_bHasDlyOprt, v_mnuSelectionMenu)
         With Me.pnlCtlList
             For i As Integer = 0 To .ItemCnt - 1
@@ -211,7 +211,7 @@ Partial Public Class TSubActionCondElmLogical
         Return l_pnlNewCond
     End Function
 
-    Private Sub m_oCondMenu_AddedMenuClick2(ByVal v_mnuSender As CodeStruct.CComMnu, _
+    Private Sub m_oCondMenu_AddedMenuClick2(ByVal v_mnuSender As CComMnu, _
                                             ByVal v_sMenuKey As String, _
                                             ByVal v_oTag As Object) _
             Handles m_oCondMenu.AddedMenuClick2
@@ -226,8 +226,8 @@ Partial Public Class TSubActionCondElmLogical
         End Select
     End Sub
 
-    Private Sub m_oCondMenu_MenuClick2(ByVal v_mnuSender As CodeStruct.CComMnu, _
-                                                ByVal v_eMenuKey As CodeStruct.CComMnu.EMenu) _
+    Private Sub m_oCondMenu_MenuClick2(ByVal v_mnuSender As CComMnu, _
+                                                ByVal v_eMenuKey As CComMnu.EMenu) _
                                     Handles m_oCondMenu.MenuClick2
         Dim l_pnlChild As TSubActionCondElmBase = CType(v_mnuSender.LinkData, TSubActionCondElmBase)
         Select Case v_eMenuKey

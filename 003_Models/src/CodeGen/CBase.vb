@@ -1,6 +1,6 @@
 Imports Util
 Imports Models.Mdl.Tmg.Tsk
-Imports CCom.MakeBlock
+Imports Models.CodeGen.CCom.MakeBlock
 
 Namespace CodeGen
 

@@ -88,14 +88,14 @@ Public Class CMdlEffector
 
             With Me.ParamList
                 If .ElmExistsByNm(v_sParamNm) = True Then
-                    Return .GetElmByNm(v_sParamNm).DefVal
+                    Return CType(.GetElmByNm(v_sParamNm), CSubParamInf).DefVal
                 End If
             End With
 
             If HasRefLink() = True Then
                 With CType(Me.pRefLink, CMdlEffector).ParamList
                     If .ElmExistsByNm(v_sParamNm) = True Then
-                        Return .GetElmByNm(v_sParamNm).DefVal
+                        Return CType(.GetElmByNm(v_sParamNm), CSubParamInf).DefVal
                     End If
                 End With
             End If
@@ -625,7 +625,7 @@ Public Class CMdlEffector
             Return Me.m_lstRepInfo.Contains(v_sNm)
         End Function
 
-        Function HasTarget() As Boolean
+        Function HasTarget() As Boolean Implements CodeStruct.SimpleCode.IReplace.HasTarget
             If m_lstRepInfo.Count > 0 Then
                 Return True
             End If

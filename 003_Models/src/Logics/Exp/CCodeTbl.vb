@@ -110,12 +110,12 @@ Namespace Logics.Exp
             Dim iNewTargetCnt As Integer = TblClmCnt
             Dim saTmpAry(iNewTargetCnt - 1) As String
 
-            Util.CopyStrAry(m_saTargetAry, saTmpAry)
+            Util.CCommon.CopyStrAry(m_saTargetAry, saTmpAry)
 
             saTmpAry(iNewTargetCnt - 1) = "" '新しい列
 
             ReDim m_saTargetAry(iNewTargetCnt - 1)
-            Util.CopyStrAry(saTmpAry, m_saTargetAry)
+            Util.CCommon.CopyStrAry(saTmpAry, m_saTargetAry)
         End Sub
         Public Overrides Sub RemoveClm(ByVal v_iClm As Integer)
             MyBase.RemoveClm(v_iClm)
@@ -123,9 +123,9 @@ Namespace Logics.Exp
             ' This runs after the base call, so TblClmCnt is already the reduced count.
             Dim iNewTargetCnt As Integer = TblClmCnt
             Dim saTmpAry(iNewTargetCnt - 1) As String
-            Util.CopyStrAry(m_saTargetAry, saTmpAry)
+            Util.CCommon.CopyStrAry(m_saTargetAry, saTmpAry)
             ReDim m_saTargetAry(iNewTargetCnt - 1)
-            Util.CopyStrAry(saTmpAry, m_saTargetAry)
+            Util.CCommon.CopyStrAry(saTmpAry, m_saTargetAry)
         End Sub
         Public Overrides Sub SwapClm(ByVal v_iClm1 As Integer, ByVal v_iClm2 As Integer)
             MyBase.SwapClm(v_iClm1, v_iClm2)
@@ -239,7 +239,7 @@ Namespace Logics.Exp
             ' array is first resized to this record's target count.
             With DirectCast(v_mdlData, CCodeTblSetting)
                 ReDim .m_saTargetAry(m_saTargetAry.Length - 1)
-                Util.CopyStrAry(m_saTargetAry, .m_saTargetAry)
+                Util.CCommon.CopyStrAry(m_saTargetAry, .m_saTargetAry)
             End With
         End Sub
         Public Overrides Function HasDiff(ByVal v_mdlData As Mdl.CBaseElm) As Boolean

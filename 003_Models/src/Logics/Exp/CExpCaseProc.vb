@@ -34,9 +34,9 @@ Public Class CExpCaseProc
         End Set
     End Property
 
-    Public ReadOnly Property CondTbl2() As Logics.CCodeTblCond
+    Public ReadOnly Property CondTbl2() As Logics.Exp.CCodeTblCond
         Get
-            Return CType(CondTblBase, Logics.CCodeTblCond)
+            Return CType(CondTblBase, Logics.Exp.CCodeTblCond)
         End Get
     End Property
 #End Region
@@ -92,7 +92,7 @@ Public Class CExpCaseProc
             End If
 
             '条件のコードを作る
-            Dim oCond As Logics.CActionCond = Me.CondTbl2.Cond(i, 0)
+            Dim oCond As Logics.Exp.CActionCond = Me.CondTbl2.Cond(i, 0)
             ' A logical condition expands into several case labels that share one body: only the
             ' last label gets the process code. For example, 3 labels give 2 empty cases and then
             ' 1 case with the code.
@@ -134,7 +134,7 @@ Public Class CExpCaseProc
 
     '========================================
     'ユーザ情報の交換を行う
-    Public Overrides Sub ExchangeExpInf(ByVal v_eTypeFr As CActionBase.EElmType, ByVal v_recExpFr As Logics.CActionBase)
+    Public Overrides Sub ExchangeExpInf(ByVal v_eTypeFr As CActionBase.EElmType, ByVal v_recExpFr As Logics.Exp.CActionBase)
         MyBase.ExchangeExpInf(v_eTypeFr, v_recExpFr)
 
         Select Case v_eTypeFr
@@ -152,7 +152,7 @@ Public Class CExpCaseProc
                     Next
                 End With
             Case CActionBase.EElmType.TRUTH
-                With CType(v_recExpFr, Logics.CLogicTruth)
+                With CType(v_recExpFr, Logics.Exp.CLogicTruth)
                     ' Removes the truth table's extra columns from this element's own table size,
                     ' keeping one column.
                     For icl As Integer = 0 To .CondTblBase.TargetCnt - 2

@@ -853,7 +853,7 @@ Namespace Logics.Exp
             Return bIsReplaced
         End Function
 
-        Protected Overrides Function pReplaceValGrpOnDt(ByVal v_recDt As CDt, ByVal v_recValGrpBef As CEnum, ByVal v_recValGrpAf As CEnum) As Boolean
+        Protected Overrides Function pReplaceValGrpOnDt(ByVal v_recDt As CDt, ByVal v_recValGrpBef As Mdl.Worker.Dt.CEnum, ByVal v_recValGrpAf As Mdl.Worker.Dt.CEnum) As Boolean
             Dim bIsReplaced As Boolean = False
             With Me.StatePosList
                 For i As Integer = 0 To .Count - 1
@@ -1839,7 +1839,7 @@ Namespace Logics.Exp
             Public Function ReplaceStrOnCode(ByVal v_sBefNm As String, ByVal v_sAftNm As String, ByVal v_bWordRep As Boolean) As Boolean
                 Return Me.m_recProcExp.ReplaceStrOnCode(v_sBefNm, v_sAftNm, v_bWordRep)
             End Function
-            Public Function ReplaceValGrpOnDt(ByVal v_recDt As CDt, ByVal v_recValGrpBef As CEnum, ByVal v_recValGrpAf As CEnum) As Boolean
+            Public Function ReplaceValGrpOnDt(ByVal v_recDt As CDt, ByVal v_recValGrpBef As Mdl.Worker.Dt.CEnum, ByVal v_recValGrpAf As Mdl.Worker.Dt.CEnum) As Boolean
                 Return Me.m_recProcExp.ReplaceValGrpOnDt(v_recDt, v_recValGrpBef, v_recValGrpAf)
             End Function
 
@@ -2097,7 +2097,7 @@ Namespace Logics.Exp
             Public Function ReplaceStrOnCode(ByVal v_sBefNm As String, ByVal v_sAftNm As String, ByVal v_bWordRep As Boolean) As Boolean
                 Return Me.m_recCondProc.ReplaceStrOnCode(v_sBefNm, v_sAftNm, v_bWordRep)
             End Function
-            Public Function ReplaceValGrpOnDt(ByVal v_recDt As CDt, ByVal v_recValGrpBef As CEnum, ByVal v_recValGrpAf As CEnum) As Boolean
+            Public Function ReplaceValGrpOnDt(ByVal v_recDt As CDt, ByVal v_recValGrpBef As Mdl.Worker.Dt.CEnum, ByVal v_recValGrpAf As Mdl.Worker.Dt.CEnum) As Boolean
                 Return Me.m_recCondProc.ReplaceValGrpOnDt(v_recDt, v_recValGrpBef, v_recValGrpAf)
             End Function
 
@@ -2353,8 +2353,8 @@ Namespace Logics.Exp
                 Public Overrides Function MakeTblItem(ByVal v_oModTblSize As Mdl.Sb.CTblSize) As BoxView.CElmTableImg
                     Dim oTblItem As CElmTableImg = MyBase.MakeTblItem(v_oModTblSize)
                     oTblItem.Font = CMainCtrl.AppConfInfo.Font(CApConf.EFontTarget.CHRT_STATE_TRANS)
-                    Dim avBgColor(,) As Object = {{CCommon.GetColorWithTP(oTblItem.GetCellColor(0, 0))}, _
-                                                  {CCommon.GetColorWithTP(oTblItem.GetCellColor(1, 0))}}
+                    Dim avBgColor(,) As Object = {{CCommon.GetColorWithTP(oTblItem.GetCellColor(0, 0), 128)}, _
+                                                  {CCommon.GetColorWithTP(oTblItem.GetCellColor(1, 0), 128)}}
                     oTblItem.SetColorTbl(avBgColor)
                     Return oTblItem
                 End Function

@@ -227,7 +227,7 @@ Namespace Mdl.Behavior
             v_oRepStack.Pop()
         End Sub
 
-        Public Function MakeFuncModule(ByVal v_oGenMgr As CBase) As CodeGen.CCom.MakeBlock.FuncModule
+        Public Function MakeFuncModule(ByVal v_oGenMgr As CodeGen.CBase) As CodeGen.CCom.MakeBlock.FuncModule
             ' Uses only this behavior's own replacement info, not the parent's as MakeCode does.
             ' It also leaves the shared IsJava flag untouched.
             Dim recRep As CMdlEffector.RepInfo = Me.Effector.MakeRepInfo()

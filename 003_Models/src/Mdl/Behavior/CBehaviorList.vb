@@ -43,7 +43,7 @@ Namespace Mdl.Behavior
 
         Public Sub MakeStdElm(ByVal v_bIsJavaLike As Boolean)
             For i = 0 To Me.Count - 1
-                Me.GetElm(i).MakeStdElm(v_bIsJavaLike)
+                CType(Me.GetElm(i), CBehavior).MakeStdElm(v_bIsJavaLike)
             Next
         End Sub
 
@@ -52,7 +52,7 @@ Namespace Mdl.Behavior
             ' Each behavior rewrites the result of the one before it, so list order matters when
             ' rewrites overlap. An empty list returns the input unchanged.
             For i = 0 To Me.Count - 1
-                sCode = Me.GetElm(i).ExchangeStdVarNmToCodeNm(sCode)
+                sCode = CType(Me.GetElm(i), CBehavior).ExchangeStdVarNmToCodeNm(sCode)
             Next
             Return sCode
         End Function
@@ -84,7 +84,7 @@ Namespace Mdl.Behavior
         Public Sub ReplaceNmOnCode(ByVal v_sBefNm As String, _
             ByVal v_sAftNm As String)
             For i = 0 To Me.Count - 1
-                Me.GetElm(i).ReplaceNmOnCode(v_sBefNm, v_sAftNm)
+                CType(Me.GetElm(i), CBehavior).ReplaceNmOnCode(v_sBefNm, v_sAftNm)
             Next
         End Sub
 
@@ -105,7 +105,7 @@ Namespace Mdl.Behavior
         Public Sub ReplacNmOnCode(ByVal v_sBefNm As String, _
             ByVal v_sAftNm As String)
             For i = 0 To Me.Count - 1
-                Me.GetElm(i).ReplaceNmOnCode(v_sBefNm, v_sAftNm)
+                CType(Me.GetElm(i), CBehavior).ReplaceNmOnCode(v_sBefNm, v_sAftNm)
             Next
         End Sub
 
@@ -113,7 +113,7 @@ Namespace Mdl.Behavior
             ByVal v_recValGrpBef As Worker.Dt.CEnum, _
             ByVal v_recValGrpAf As Worker.Dt.CEnum)
             For i = 0 To Me.Count - 1
-                Me.GetElm(i).ReplaceValGrpOnDt(v_recDt, _
+                CType(Me.GetElm(i), CBehavior).ReplaceValGrpOnDt(v_recDt, _
                     v_recValGrpBef, v_recValGrpAf)
             Next
         End Sub

@@ -182,7 +182,7 @@ Namespace Mdl.Worker.Dt
         ''' A joining child gets this item as its group, its AryCnt reset to 0, and loses its flow.
         ''' A data item is therefore never both placed on a flow and inside a group.
         ''' </summary>
-        Public Overrides Sub AddChild(ByVal v_recBase As Models.CNode)
+        Public Overrides Sub AddChild(ByVal v_recBase As Mdl.CNode)
             Dim recDt As CDtBase = CType(v_recBase, CDtBase)
             recDt.Grp = Me
             recDt.AryCnt = 0
@@ -270,7 +270,7 @@ Namespace Mdl.Worker.Dt
         ''' Non-VAR copies get their symbol rebuilt. The child list is cleared first so only the
         ''' fresh child copies added below remain.
         ''' </summary>
-        Public Overrides Function MakeCopyDataAndAdd() As Models.CNode
+        Public Overrides Function MakeCopyDataAndAdd() As Mdl.CNode
             Dim recNew As CDt = CType(MyBase.MakeCopyDataAndAdd(), CDt)
             If recNew.ObjType <> CDtBase.EObjType.VAR Then
                 recNew.UpdateSymbolNm()
@@ -660,7 +660,7 @@ Namespace Mdl.Worker.Dt
             Return sWork
         End Function
 
-        Public Overrides Function UpdateOprt(ByVal v_mdlUpdateInfo As Models.CBaseElm) As Boolean
+        Public Overrides Function UpdateOprt(ByVal v_mdlUpdateInfo As Mdl.CBaseElm) As Boolean
             Throw New Exception("未対応")
         End Function
         Public Overrides Function CreateEditForm() As FBaseEdit

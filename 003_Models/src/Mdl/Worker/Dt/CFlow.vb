@@ -124,14 +124,14 @@ Namespace Mdl.Worker.Dt
         End Sub
         Public Overrides Sub SetMdlLink()
         End Sub
-        Public Overrides Function HasDiff(ByVal v_mdlData As Models.CBaseElm) As Boolean
+        Public Overrides Function HasDiff(ByVal v_mdlData As Mdl.CBaseElm) As Boolean
             If MyBase.HasDiff(v_mdlData) Then Return True
 
             Dim recTarget As CFlow = CType(v_mdlData, CFlow)
             Return False
         End Function
 
-        Public Overrides Sub Copy(ByVal v_mdlData As Models.CBaseElm)
+        Public Overrides Sub Copy(ByVal v_mdlData As Mdl.CBaseElm)
             MyBase.Copy(v_mdlData)
             Dim decData As CFlow = CType(v_mdlData, CFlow)
         End Sub
@@ -167,7 +167,7 @@ Namespace Mdl.Worker.Dt
                 m_recDtEntity.DeleteOprtSub()
             End If
         End Sub
-        Public Overrides Sub Refactoring(ByVal v_mdlBefData As Models.CBaseElm)
+        Public Overrides Sub Refactoring(ByVal v_mdlBefData As Mdl.CBaseElm)
             Throw New Exception("System Error")
         End Sub
         Public Overrides Function CreateEditForm() As FBaseEdit

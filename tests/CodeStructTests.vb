@@ -1,0 +1,42 @@
+Imports CodeStruct
+Imports CodeStruct.CodeElm
+
+''' <summary>
+''' CodeStruct's parser as the chart's Modeling item uses it (CMakeFragment.MakeElm).
+''' </summary>
+Public Class CodeStructTests
+
+    Private Function pKinds(ByVal v_oBlk As CBlock) As String
+        Dim sKinds As String = ""
+        For i As Integer = 0 To v_oBlk.CodeElmList.Count - 1
+            sKinds &= v_oBlk.CodeElmList.Item(i).GetType().Name & ";"
+        Next
+        Return sKinds
+    End Function
+
+    <Fact>
+    Public Sub MakeElm_BuildsIfElseLoopAndCall()
+        Dim sCode As String = "if (a > 0) {" & vbCrLf & "b = 1;" & vbCrLf & "} else {" & vbCrLf & "b = 2;" & vbCrLf & "}" & vbCrLf & _
+            "while (i < 10) {" & vbCrLf & "i++;" & vbCrLf & "}" & vbCrLf & "func(b);" & vbCrLf
+        Dim oBlk As CBlock = DirectCast(CMakeFragment.MakeElm(sCode), CBlock)
+
+        Assert.Equal("CLogicBranch;CLogicLoop;CSentence;", pKinds(oBlk))
+        Dim oIf As CLogicBranch = DirectCast(oBlk.CodeElmList.Item(0), CLogicBranch)
+        Assert.Equal(CLogicBranch.EKind.IF_BRANCH, oIf.Kind)
+        Assert.Equal(2, oIf.CondPrcList.Count)
+        Assert.Equal("a > 0", DirectCast(oIf.CondPrcList.Item(0), CUnitCondProc).GetCondCode().Trim())
+        Assert.False(DirectCast(oIf.CondPrcList.Item(1), CUnitCondProc).HasCond())
+        Assert.Contains("func(b);", oBlk.GetCode())
+    End Sub
+
+    <Fact>
+    Public Sub MakeElm_KeepsMultiLineCommentWhole()
+        Dim sCode As String = "/* first" & vbCrLf & "second */" & vbCrLf & "x = 1;" & vbCrLf
+        Dim oBlk As CBlock = DirectCast(CMakeFragment.MakeElm(sCode), CBlock)
+
+        Dim sOut As String = oBlk.GetCodeWithComment()
+        Assert.Contains("x = 1;", sOut)
+        Assert.Contains("second */", sOut)
+    End Sub
+
+End Class
