@@ -451,7 +451,7 @@ Public Class CApConf
             Dim ndProp As CXml.NodeGroup = .AddGroup("PROP")
             m_oProperty.SetInfoToXmlNode(ndProp)
 
-            Dim xnaFSA As CXml.NodeArray = .AddArray("FORM_SIZE_LIST", "KEY", CXml.NodeArray.AryDtKind.GROUP)
+            Dim xnaFSA As CXml.NodeArray = .AddArray("FORM_SIZE_LIST", "KEY", CXml.NodeArray.AryDtKind.GroupAry)
             For Each oFS As CFormSize In m_lstFormSize
                 Dim xndFS As CXml.NodeGroup = xnaFSA.AddGroup
                 oFS.SetInfoToXmlNode(xndFS)

@@ -435,25 +435,25 @@ Public Class CComAp
 
         If v_iMin < 0 Then
             If v_iMin >= SC_MIN And v_iMax <= SC_MAX Then
-                sType = CDataTypeEB.S1
+                sType = CStr(CInt(CComEnumValue.DataType.SC))
             ElseIf v_iMin >= S2_MIN And v_iMax <= S2_MAX Then
-                sType = CDataTypeEB.S2
+                sType = CStr(CInt(CComEnumValue.DataType.S2))
             ElseIf v_iMin >= S4_MIN And v_iMax <= S4_MAX Then
-                sType = CDataTypeEB.S4
+                sType = CStr(CInt(CComEnumValue.DataType.S4))
             Else
-                sType = CDataTypeEB.S8
+                sType = CStr(CInt(CComEnumValue.DataType.S8))
             End If
 
         Else
             Select Case CULng(v_iMax)
                 Case Is <= UC_MAX
-                    sType = CDataTypeEB.U1
+                    sType = CStr(CInt(CComEnumValue.DataType.UC))
                 Case Is <= U2_MAX
-                    sType = CDataTypeEB.U2
+                    sType = CStr(CInt(CComEnumValue.DataType.U2))
                 Case Is <= U4_MAX
-                    sType = CDataTypeEB.U4
+                    sType = CStr(CInt(CComEnumValue.DataType.U4))
                 Case Else
-                    sType = CDataTypeEB.U8
+                    sType = CStr(CInt(CComEnumValue.DataType.U8))
             End Select
         End If
         ' sType holds the enum key, and the returned text is that entry's Title.

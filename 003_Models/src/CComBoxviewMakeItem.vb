@@ -68,7 +68,7 @@ End Class
 ''' </summary>
 Public Class CComBoxviewItemMemo : Inherits CComBoxviewItemBox
     Public Sub New()
-        Shape = CElmBox.ShapeMode.Normal
+        Shape = CElmBox.ShapeMode.RECTANGLE
         NoBg = False
         NoFrame = False
         BgColor = Color.White
@@ -82,7 +82,7 @@ End Class
 ''' </summary>
 Public Class CComBoxviewItemRelMemo : Inherits CElmBox
     Public Sub New()
-        Shape = ShapeMode.Normal
+        Shape = ShapeMode.RECTANGLE
         NoBg = True
         NoFrame = True
     End Sub

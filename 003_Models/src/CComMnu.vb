@@ -61,6 +61,15 @@ Public Class CComMnu
         End Get
     End Property
 
+    Public Overloads Property MenuChecked(ByVal v_eMenu As EMenu) As Boolean
+        Get
+            Return MyBase.MenuChecked(CStr(v_eMenu))
+        End Get
+        Set(value As Boolean)
+            MyBase.MenuChecked(CStr(v_eMenu)) = value
+        End Set
+    End Property
+
     Public Overloads Property MenuTitle(ByVal v_eMenu As EMenu) As String
         Get
             Return MyBase.MenuTitle(CStr(v_eMenu))

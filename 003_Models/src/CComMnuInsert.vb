@@ -75,7 +75,7 @@ Public Class CComMnuInsert
             Me.m_eMenuMode = value
 
             If IsNothing(m_oMdlCtrl) = True Then
-                Dim oMain As CMainCtrl = CMainCtrl.CurMdlCtrl
+                Dim oMain As Models.Mdl.CCtlr = CMainCtrl.CurMdlCtrl
             End If
         End Set
     End Property

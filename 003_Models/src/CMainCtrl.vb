@@ -357,7 +357,7 @@ Public Class CMainCtrl
     Public Shared Function GetEnumCtrl() As CComEnumValue
         ' Each language has its own cached instance, built and initialized on first request.
         ' Neither is rebuilt afterwards.
-        If AppLang = CComResBase.ELang.JP Then
+        If AppLang = CComResBase.ELang.JPN Then
             If IsNothing(ms_infEnumJp) Then
                 ms_infEnumJp = New CComEnumValue()
                 ms_infEnumJp.InitEnumDt()
@@ -526,7 +526,7 @@ Public Class CMainCtrl
         Select Case v_eKind
 
             Case CMainFileRes.ETmplKind.FUNC_DEF
-                If AppLang = CComResBase.ELang.JP Then
+                If AppLang = CComResBase.ELang.JPN Then
                     sContent = My.Resources.ResSrcTmpl.FuncDef
                 Else
                     sContent = My.Resources.ResSrcTmpl.FuncDef_en

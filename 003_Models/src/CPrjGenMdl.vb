@@ -684,11 +684,11 @@ Public Class CPrjGenMdl
                 With CType(.GetElm(ix), CField)
                     'すべてのプロセスについて
                     For ix2 As Integer = 0 To .PrcPosList.Count - 1
-                        ' Only areas of kind MDL_MAE are used. For them LinkData must be a
+                        ' Only areas of kind PROC are used. For them LinkData must be a
                         ' CWorker, otherwise the cast throws InvalidCastException.
                         With CType(.PrcPosList.GetElm(ix2), CField.CArea)
                             'プロセスブロックが作成ブロックの場合
-                            If .BlockKind = CField.ELineKind.MDL_MAE Then
+                            If .BlockKind = CField.CArea.EBlockKind.PROC Then
                                 '作成ブロックからプロセスを取得し
                                 Dim w_objPrc As CWorker = CType(.LinkData, CWorker)
                                 'モデル制御に追加

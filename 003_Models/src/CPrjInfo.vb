@@ -861,7 +861,7 @@ Public Class CPrjInfo
   Public Function LoadDefMdl() As Boolean
     Dim sMdl As String = ""
 
-    If CMainCtrl.AppLang = CComResBase.ELang.JP Then
+    If CMainCtrl.AppLang = CComResBase.ELang.JPN Then
       sMdl = My.Resources.ResDefMdl.IoCnstDef
     Else
       sMdl = My.Resources.ResDefMdl.IoCnstDef_en

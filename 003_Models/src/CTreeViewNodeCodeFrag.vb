@@ -31,7 +31,7 @@ Public Class CTreeViewNodeCodeFrag
                 .Add(oNode)
 
                 '判断
-                If oElm.Mode = CCodeFragment.EMode.MODE_SWITCH Then
+                If oElm.Mode = CCodeFragment.EMode.SWITCH Then
                     Dim mdl As CCodeFragmentSwitch = CType(oElm, CCodeFragmentSwitch)
                     Dim oNodeInner As CTreeViewNodeCodeFrag
                     ' Each switch branch gets a node labelled with its condition, with that

@@ -58,9 +58,9 @@ Public Class FApOption
 
 		With cmbArwDefShapeMode()
 			.AddBegin()
-			.AddData(CElmLine.ECurveMode.Straight, oComRes.LINE_STRAIGHT)
-			.AddData(CElmLine.ECurveMode.TwoLine, oComRes.LINE_TWO_LINES)
-			.AddData(CElmLine.ECurveMode.ThreeLine, oComRes.LINE_THREE_LINES)
+			.AddData(CElmLine.ECurveMode.StraightLine, oComRes.LINE_STRAIGHT)
+			.AddData(CElmLine.ECurveMode.TwoLines, oComRes.LINE_TWO_LINES)
+			.AddData(CElmLine.ECurveMode.ThreeLines, oComRes.LINE_THREE_LINES)
 			.AddEnd()
 		End With
 

@@ -83,26 +83,26 @@ Partial Public Class FBase
   '<Init メソッド 終了>
   '<SetData メソッド>
   Public Overridable Sub SetData(ByVal v_oData As Object)
-    m_oLogger.DmpTrace(CLogMgr.ETraceIO.IN, Me)
+    m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
 
     '<DataInfo に渡すデータを代入>
     m_oDataInfo = v_oData
     ' The data is stored first so ReSetData draws the new value and not the previous one.
     ReSetData()
 
-    m_oLogger.DmpTrace(CLogMgr.ETraceIO.OUT, Me)
+    m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
   End Sub
   '<SetData メソッド 終了>
   '<ReSetData メソッド>
   Public Overridable Sub ReSetData()
-    m_oLogger.DmpTrace(CLogMgr.ETraceIO.IN, Me)
+    m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
 
     Me.SuspendLayout()
     '<DataInfo を画面にセット>
     pSetDataInfoToForm(DataInfo)
     Me.ResumeLayout()
 
-    m_oLogger.DmpTrace(CLogMgr.ETraceIO.OUT, Me)
+    m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
   End Sub
   '<ReSetData メソッド 終了>
   '<View メソッド>
@@ -112,7 +112,7 @@ Partial Public Class FBase
   '<View メソッド 終了>
   '<ViewData メソッド  Init → pSetDataInfoToForm>
   Public Function ViewData(ByVal v_oData As Object) As Boolean
-    m_oLogger.DmpTrace(CLogMgr.ETraceIO.IN, Me)
+    m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
 
     '<DataInfo に渡すデータを代入>
     m_oDataInfo = v_oData
@@ -126,7 +126,7 @@ Partial Public Class FBase
 
     Me.Show()
 
-    m_oLogger.DmpTrace(CLogMgr.ETraceIO.OUT, Me)
+    m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
     Return True
   End Function
   '<ViewData メソッド  終了>

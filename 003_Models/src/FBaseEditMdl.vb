@@ -62,7 +62,7 @@ Public Class FBaseEditMdl
     Public Overrides Sub ReSetData()
         Dim oTmpData As CBaseElm
 
-        m_oLogger.DmpTrace( Util.CLogMgr.ETraceIO.TR_IN, Me )
+        m_oLogger.DmpTrace( Util.CLogMgr.ETraceIO.TRACE_IN, Me )
 
         '-- 変更前データセット,--
         m_oBefData = CType(Me.MdlData, CBaseElm)
@@ -85,7 +85,7 @@ Public Class FBaseEditMdl
         '-- ベースのSetDataを実行 --
         Call MyBase.ReSetData()
 
-        m_oLogger.DmpTrace( Util.CLogMgr.ETraceIO.TR_OUT, Me )
+        m_oLogger.DmpTrace( Util.CLogMgr.ETraceIO.TRACE_OUT, Me )
 
     End Sub
     '*********  End of ReSetData  *********

@@ -40,7 +40,7 @@ Public Class FBaseListEdit
     ' 機能      : ボタンが押された時
     ' 返り値    : なし
     Protected Overridable Sub pBtnEvent(ByVal v_bkndBtn As TComBtnpnl01.BtnKind)
-        m_oLogger.DmpTrace(Util.CLogMgr.ETraceIO.START, Me)
+        m_oLogger.DmpTrace(Util.CLogMgr.ETraceIO.TRACE_IN, Me)
         Dim week As Mdl.CNode = Nothing
         If v_bkndBtn <> TComBtnpnl01.BtnKind.BtnNew Then                '-- 新規でなければ、選択要素を取得
             week = CType(pGetSelectedRecord, Mdl.CNode)
@@ -60,7 +60,7 @@ Public Class FBaseListEdit
             Case TComBtnpnl01.BtnKind.BtnDelete                     '-- 削除
                 pDeleteOprt()
         End Select
-        m_oLogger.DmpTrace(Util.CLogMgr.ETraceIO.ENDSUB, Me)
+        m_oLogger.DmpTrace(Util.CLogMgr.ETraceIO.TRACE_OUT, Me)
     End Sub
     Protected Overridable Sub pViewEditForm(ByVal v_recData As Mdl.CBaseElm)
         v_recData.ViewEditForm(Nothing)
@@ -70,7 +70,7 @@ Public Class FBaseListEdit
     ''' least one was deleted.
     ''' </summary>
     Protected Overridable Sub pDeleteOprt()
-        m_oLogger.DmpTrace(Util.CLogMgr.ETraceIO.START, Me)
+        m_oLogger.DmpTrace(Util.CLogMgr.ETraceIO.TRACE_IN, Me)
         '-- 削除可能なら削除
         If pConfirmDelete() Then
             Dim bIsDelete As Boolean = False
@@ -84,7 +84,7 @@ Public Class FBaseListEdit
             If bIsDelete Then
                 pRecordAcs.Commit()
                 ReSetData()
-                m_oLogger.DmpTrace(Util.CLogMgr.ETraceIO.ENDSUB, Me)
+                m_oLogger.DmpTrace(Util.CLogMgr.ETraceIO.TRACE_OUT, Me)
             End If
         End If
     End Sub
@@ -157,7 +157,7 @@ Public Class FBaseListEdit
         pnlSearch.Top = 6
     End Sub
 	Private Sub m_mnuCom_MenuClick(ByVal v_eMenuItem As CComMnu.EMenu) Handles m_mnuCom.MenuClick
-		m_oLogger.DmpTrace(Util.CLogMgr.ETraceIO.START, Me)
+		m_oLogger.DmpTrace(Util.CLogMgr.ETraceIO.TRACE_IN, Me)
 		' LinkData is the right-clicked record, set in pMakeGrdMnu.
 		Dim recNode As Mdl.CBaseElm = CType(m_mnuCom.LinkData, Mdl.CBaseElm)
 		Dim acsNode As Mdl.CNodeList = CType(DataInfo, Mdl.CNodeList)
@@ -193,7 +193,7 @@ Public Class FBaseListEdit
                 grd.SelectedRowDn(True)
                 acsNode.Commit()
         End Select
-        m_oLogger.DmpTrace(Util.CLogMgr.ETraceIO.ENDSUB, Me)
+        m_oLogger.DmpTrace(Util.CLogMgr.ETraceIO.TRACE_OUT, Me)
     End Sub
 #End Region
 

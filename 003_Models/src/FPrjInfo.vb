@@ -847,7 +847,7 @@ Public Class FPrjInfo
             ' Answering No keeps the new combo selection but skips everything below, including the
             ' platform branch further down.
             v_iYesNo = CMsgMgr.ViewConfirmYesNo(v_sMsg, False, "", "", "")
-            If v_iYesNo = CMsgMgr.EKindYesNoCan.kNO Then
+            If v_iYesNo = CMsgMgr.EKindYesNoCan.NO Then
                 Exit Sub
             End If
 

@@ -266,7 +266,7 @@ Public Class TActionEditPanel
                 ' into the header row. Otherwise the editor sits 1 pixel below the hidden mark
                 ' label, which still serves as the layout anchor.
                 If Me.Dock = Windows.Forms.DockStyle.Fill AndAlso _
-                   Me.m_recLogicExp.IsStmt(True) Then
+                   Me.m_recLogicExp.IsText(True) Then
 
                     v_bIsStmt = True
                 End If

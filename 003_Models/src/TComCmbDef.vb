@@ -30,7 +30,7 @@ Partial Public Class TComCmbDef
         End Set
     End Property
 
-    Public Sub SetReadonly(ByVal v_bReadonly As Boolean) Implements IComSelector.SetReadonly
+    Public Sub SetReadonly(ByVal v_bReadonly As Boolean)
         cmbList.IsReadonly = v_bReadonly
     End Sub
 #End Region
@@ -58,7 +58,7 @@ Partial Public Class TComCmbDef
     End Property
 
     'オーバーライド
-    Public Overrides Function IsSet() As Boolean Implements IComSelector.IsSet
+    Public Overrides Function IsSet() As Boolean
         ' An index of -1, the designer default, means nothing is selected.
         If SelectedIndex < 0 Then
             Return False
@@ -95,7 +95,7 @@ Partial Public Class TComCmbDef
     ''' AddBegin comes before Clear so the target's Clear falls inside its own batch. Existing
     ''' target items are replaced, and only Data and Title are copied.
     ''' </summary>
-    Public Sub Copy(ByVal v_cmbCopyTo As IComSelector) Implements IComSelector.Copy
+    Public Sub Copy(ByVal v_cmbCopyTo As IComSelector)
         v_cmbCopyTo.AddBegin()
         v_cmbCopyTo.Clear()
         For ii As Integer = 0 To cmbList.Count - 1
@@ -108,7 +108,7 @@ Partial Public Class TComCmbDef
     ''' <summary>
     ''' An index for which cmbList.Item gives Nothing reads as Nothing, and the setter ignores it.
     ''' </summary>
-    Default Public Property Item(ByVal v_iIdx As Integer) As Object Implements IComSelector.Item
+    Default Public Property Item(ByVal v_iIdx As Integer) As Object
         Get
             Dim oLi As TCmbBase.ListItem = cmbList.Item(v_iIdx)
             If IsNothing(oLi) Then Return Nothing
@@ -149,7 +149,7 @@ Partial Public Class TComCmbDef
         End Set
     End Property
 
-    Public Sub DropDown() Implements IComSelector.DropDown
+    Public Sub DropDown()
         cmbList.DropDown()
     End Sub
 #End Region

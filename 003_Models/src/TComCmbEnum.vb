@@ -51,7 +51,7 @@ Partial Public Class TComCmbEnum
             If v_eEnumKind = EEnumKind.IO_KIND_NO_IO Then
               ' ReDim to upper bound 0 gives exactly one slot.
               ReDim Preserve asExcludeKey(0)
-              asExcludeKey(0) = CComEnumValue.EIoKind.IO
+              asExcludeKey(0) = CComEnumValue.IoKind.IO
             End If
 
           Case EEnumKind.ACCESS_MODE
@@ -62,10 +62,10 @@ Partial Public Class TComCmbEnum
             Select Case v_eEnumKind
               Case EEnumKind.DATA_TYPE_NO_ENUM
                 ReDim Preserve asExcludeKey(0)
-                asExcludeKey(0) = CComEnumValue.EDataType.ENUM
+                asExcludeKey(0) = CComEnumValue.DataType.Enm
               Case EEnumKind.DATA_TYPE_NO_BOOL
                 ReDim Preserve asExcludeKey(0)
-                asExcludeKey(0) = CComEnumValue.EDataType.BOOL
+                asExcludeKey(0) = CComEnumValue.DataType.Bool
             End Select
             ' Project settings are read at call time, so a settings change needs another call
             ' here.
@@ -74,18 +74,18 @@ Partial Public Class TComCmbEnum
                     ' The upper bound is Length + 1, so this grows by two. For example, length 1
                     ' becomes length 3, and slots 1 and 2 are filled.
                     ReDim Preserve asExcludeKey(asExcludeKey.Length + 1)
-                    asExcludeKey(asExcludeKey.Length - 2) = CComEnumValue.EDataType.S32
-                    asExcludeKey(asExcludeKey.Length - 1) = CComEnumValue.EDataType.U32
+                    asExcludeKey(asExcludeKey.Length - 2) = CComEnumValue.DataType.S8
+                    asExcludeKey(asExcludeKey.Length - 1) = CComEnumValue.DataType.U8
                 End If
                 If Not .UseDBL Then
                     ' The upper bound is Length, so this grows by one, and the last slot is
                     ' filled.
                     ReDim Preserve asExcludeKey(asExcludeKey.Length)
-                    asExcludeKey(asExcludeKey.Length - 1) = CComEnumValue.EDataType.TDBL
+                    asExcludeKey(asExcludeKey.Length - 1) = CComEnumValue.DataType.DBL
                 End If
                 If Not .UseChar Then
                     ReDim Preserve asExcludeKey(asExcludeKey.Length)
-                    asExcludeKey(asExcludeKey.Length - 1) = CComEnumValue.EDataType.CHAR
+                    asExcludeKey(asExcludeKey.Length - 1) = CComEnumValue.DataType.CH
                 End If
             End With
 

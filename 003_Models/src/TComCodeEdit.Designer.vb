@@ -29,7 +29,7 @@ Partial Class TComCodeEdit
         Me.txtData.MaxLength = 2147483647
         Me.txtData.ScrlBarKind = Util.TRchTxtBase.EScrlBar.Both
         Me.txtData.SelectKeep = True
-        Me.txtData.StrKind = Util.TRchTxtBase.EStrKind.TAB
+        Me.txtData.StrKind = Util.TRchTxtBase.EStrKind.KIND_CODE
         Me.txtData.TabAccept = True
         '
         'TComCodeEdit

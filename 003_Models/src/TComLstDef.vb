@@ -76,7 +76,7 @@ Public Class TComLstDef
    '****
    ' カウント取得
    '****
-   Public ReadOnly Property Count() As Integer
+   Public ReadOnly Property Count() As Integer Implements Util.IComSelector.Count
       Get
          Return m_lstItemList.Count
       End Get
@@ -98,14 +98,14 @@ Public Class TComLstDef
    '****
    '要素追加開始
    '****
-   Public Sub AddBegin()
+   Public Sub AddBegin() Implements Util.IComSelector.AddBegin
       m_bIsAdding = True
       lstData.SuspendLayout()
    End Sub
    '****
    '要素追加
    '****
-   Public Sub AddData(ByVal v_oData As Object, ByVal v_sTitle As String)
+   Public Sub AddData(ByVal v_oData As Object, ByVal v_sTitle As String) Implements Util.IComSelector.AddData
       ' Idx is the item's position when added: the first item gets 0, the third gets 2.
       Dim oItm As New ListItem
 
@@ -125,7 +125,7 @@ Public Class TComLstDef
    '****
    '要素追加終了
    '****
-   Public Sub AddEnd()
+   Public Sub AddEnd() Implements Util.IComSelector.AddEnd
       lstData.ResumeLayout()
       m_bIsAdding = False
    End Sub
@@ -169,7 +169,7 @@ Public Class TComLstDef
    '***
    ' クリア
    '***
-   Public Sub Clear()
+   Public Sub Clear() Implements Util.IComSelector.Clear
       ' Both lists are cleared together so their indexes stay aligned.
       lstData.Items.Clear()
       m_lstItemList.Clear()
@@ -179,7 +179,7 @@ Public Class TComLstDef
    '     （※データ設定の時にデータに一致するものが存在しない時
    '       先頭を選択するのは呼び出し側で実施してください）
    '****
-   Public Property SelectedData() As Object
+   Public Property SelectedData() As Object Implements Util.IComSelector.SelectedData
       Set(ByVal value As Object)
 
          ' Setting Nothing clears the selection.
@@ -226,7 +226,7 @@ Public Class TComLstDef
    '****
    ' 選択キーセット(インデックスを指定する)
    '****
-   Public Property SelectedIndex() As Integer
+   Public Property SelectedIndex() As Integer Implements Util.IComSelector.SelectedIndex
       Set(ByVal value As Integer)
          Me.lstData.SelectedIndex = value
       End Set
@@ -238,7 +238,7 @@ Public Class TComLstDef
    '****
    ' 選択データキーセット
    '****
-   Public Property SelectedKey() As String
+   Public Property SelectedKey() As String Implements Util.IComSelector.SelectedKey
       Set(ByVal value As String)
          Dim oItem As ListItem = Nothing
          With Me.m_lstItemList

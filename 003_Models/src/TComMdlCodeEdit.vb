@@ -380,7 +380,7 @@ Public Class TComMdlCodeEdit
         sTarget = ""
         iSearchFromIdx = 0
         With v_txtTextBox
-            sTarget = CSrchRep.SearchAnyWord(.Text, .SelectionStart - 1, CSrchRep.ESearchFrom.NOTIFY_CHAR_CURSOR, True, iSearchFromIdx)
+            sTarget = CSrchRep.SearchAnyWord(.Text, .SelectionStart - 1, CSrchRep.ESearchFrom.SEARCH_ON_WORD, True, iSearchFromIdx)
 
             r_sFromSearchNm = CSrchRep.SubStr(.Text, iSearchFromIdx, .SelectionStart - 1)
         End With
@@ -627,7 +627,7 @@ Public Class TComMdlCodeEdit
             If m_sHighlightText.Length = 0 Then
                 '未選択なら、カーソルのある場所より対象の単語を取得
                 idx = txtData.GetIndexFromPos(e.Location)
-                m_sHighlightText = CSrchRep.SearchAnyWord(sText, idx, CSrchRep.ESearchFrom.CURSOR_POS, False)
+                m_sHighlightText = CSrchRep.SearchAnyWord(sText, idx, CSrchRep.ESearchFrom.SEARCH_ON_WORD, False)
             End If
 
             '使われている変数名かどうかチェック

@@ -168,7 +168,7 @@ Public Class TComRdoSelect
             End If
         End Set
     End Property
-    Public ReadOnly Property SelectedTitle() As String Implements IComSelector.SelectedTitle
+    Public ReadOnly Property SelectedTitle() As String
         Get
             If (m_iSelectedIndex < 0) Then
                 Return ""
@@ -216,7 +216,7 @@ Public Class TComRdoSelect
     Public Sub AddData(ByVal v_oData As Object, ByVal v_sTitle As String) Implements IComSelector.AddData
         AddDataWithToolTip(v_oData, v_sTitle, Nothing, v_sTitle)
     End Sub
-    Public Sub AddDataWithToolTip(ByVal v_oData As Object, ByVal v_sTitle As String, ByVal v_sMsg As String) Implements IComSelector.AddDataWithToolTip
+    Public Sub AddDataWithToolTip(ByVal v_oData As Object, ByVal v_sTitle As String, ByVal v_sMsg As String)
         Me.AddDataWithToolTip(v_oData, v_sTitle, Nothing, v_sMsg)
     End Sub
     Public Sub AddDataWithToolTip( _
@@ -224,7 +224,7 @@ Public Class TComRdoSelect
             ,   ByVal v_sTitle As String _
             ,   ByVal v_oImage As Image _
             ,   ByVal v_sMsg As String _
-            ) Implements IComSelector.AddDataWithToolTip
+            )
         Dim rdo As New TComRdoDef
         ' Added buttons share the click handler of the hidden designer template rdoDef.
         AddHandler rdo.Click, AddressOf rdoDef_Click

@@ -32,10 +32,10 @@ Partial Class TComTxtDef
         Me.txtData.SelectAtFocus = False
         Me.txtData.SelectKeep = False
         Me.txtData.Size = New System.Drawing.Size(205, 20)
-        Me.txtData.StrKind = Util.TTxtBase.EStrKind.None
+        Me.txtData.StrKind = Util.TTxtBase.EStrKind.KIND_ANY_J
         Me.txtData.TabAccept = False
         Me.txtData.TabIndex = 0
-        Me.txtData.TextAlign = Util.TTxtBase.ETextAlign.BASE
+        Me.txtData.TextAlign = Util.TTxtBase.ETextAlign.A_LEFT
         '
         'TComTxtDef
         '

@@ -68,7 +68,7 @@ Public Class TComTxtMlt
 
          ' These reset on every call, so switching kind does not keep the scroll bar or tab
          ' settings of the previous kind.
-         .ScrlBarKind = Util.TRchTxtBase.EScrlBar.BL_NONE
+         .ScrlBarKind = Util.TRchTxtBase.EScrlBar.NONE
          .TabAccept = True
          .SelectKeep = True
 
@@ -78,19 +78,19 @@ Public Class TComTxtMlt
                .MaxLength = 256
                ' サイズ変更
                .Size = New Size(Me.Width, Me.Height)
-               .ScrlBarKind = Util.TRchTxtBase.EScrlBar.BL_NONE
+               .ScrlBarKind = Util.TRchTxtBase.EScrlBar.NONE
             Case ETextKind.CODE_M
                ' 最大長無し
                .MaxLength = Integer.MaxValue
                ' サイズ変更
                .Size = New Size(486, 200)
-               .ScrlBarKind = Util.TRchTxtBase.EScrlBar.VERTICAL
+               .ScrlBarKind = Util.TRchTxtBase.EScrlBar.VARTICAL
             Case ETextKind.CODE_L, ETextKind.DETAIL
                ' 最大長無し
                .MaxLength = Integer.MaxValue
                ' サイズ変更
                .Size = New Size(Me.Width, Me.Height)
-               .ScrlBarKind = Util.TRchTxtBase.EScrlBar.VERTICAL
+               .ScrlBarKind = Util.TRchTxtBase.EScrlBar.VARTICAL
             Case ETextKind.DSCN1
                ' 最大長128
                .MaxLength = 128
@@ -110,9 +110,9 @@ Public Class TComTxtMlt
          Select Case v_eTextKind
             ' Code kinds restrict input to NUM_FORMULA. Descriptive kinds accept any text.
             Case ETextKind.CODE_S, ETextKind.CODE_M, ETextKind.CODE_L
-               .StrKind = Util.TRchTxtBase.EStrKind.NUM_FORMULA
+               .StrKind = Util.TRchTxtBase.EStrKind.KIND_CODE
             Case ETextKind.DSCN1, ETextKind.DSCN2, ETextKind.DETAIL
-               .StrKind = Util.TRchTxtBase.EStrKind.STR_ALL
+               .StrKind = Util.TRchTxtBase.EStrKind.KIND_ANY_J
          End Select
       End With
    End Sub
@@ -125,7 +125,7 @@ Public Class TComTxtMlt
       Me.txtData.SetTextBaseFont _
           (CMainCtrl.AppConfInfo.Font(CApConf.EFontTarget.TXT_FREE))
 
-      Me.txtData.StrKind = Util.TRchTxtBase.EStrKind.STR_ALL
+      Me.txtData.StrKind = Util.TRchTxtBase.EStrKind.KIND_ANY_J
 
       Me.txtData.MultiLine = True
       Me.WidthResizable = True

@@ -15,9 +15,9 @@ Public Class TComTxtNum
       Set(ByVal value As ENumKind)
          m_eNumKind = value
          If value = ENumKind.POSITIVE_INT Then
-            Me.txtData.StrKind = Util.TTxtBase.EStrKind.NUM_INT
+            Me.txtData.StrKind = Util.TTxtBase.EStrKind.KIND_NUM_INT
          Else
-            Me.txtData.StrKind = Util.TTxtBase.EStrKind.NUM_FORMULA
+            Me.txtData.StrKind = Util.TTxtBase.EStrKind.KIND_NUM
          End If
       End Set
       Get
@@ -54,7 +54,7 @@ Public Class TComTxtNum
 
       ' InitializeComponent() 呼び出しの後で初期化を追加します。
       With Me.txtData
-         .StrKind = Util.TTxtBase.EStrKind.NUM_FORMULA
+         .StrKind = Util.TTxtBase.EStrKind.KIND_NUM
          ' Nine digits keep the value within Integer: 999999999 is below 2147483647.
          .MaxLength = 9
          .Width = 70

@@ -82,7 +82,7 @@ Public Class TComTxtSngl
             ' Without the reset, switching away from ID would stay read-only and switching away
             ' from CODE_VAL would stay right-aligned.
             .IsReadonly = False
-            .TextAlign = TTxtBase.ETextAlign.LEFT
+            .TextAlign = TTxtBase.ETextAlign.A_LEFT
 
             Select Case v_eTextKind
                 Case ETextKind.ID
@@ -109,7 +109,7 @@ Public Class TComTxtSngl
                 Case ETextKind.CODE_VAL
                     .MaxLength = 256
                     .Width = 120
-                    .TextAlign = TTxtBase.ETextAlign.RIGHT
+                    .TextAlign = TTxtBase.ETextAlign.A_RIGHT
                 Case ETextKind.FILE_NM
                     .MaxLength = 256
                     .Width = 270
@@ -129,18 +129,18 @@ Public Class TComTxtSngl
 
             Select Case v_eTextKind
                 Case ETextKind.NM_L
-                    .StrKind = TTxtBase.EStrKind.NM_L
+                    .StrKind = TTxtBase.EStrKind.KIND_CODE_NM_L
                 Case ETextKind.NM
-                    .StrKind = TTxtBase.EStrKind.NM
+                    .StrKind = TTxtBase.EStrKind.KIND_CODE_NM
                 Case ETextKind.CODE_NM, ETextKind.FUNC
-                    .StrKind = TTxtBase.EStrKind.CODE_NM
+                    .StrKind = TTxtBase.EStrKind.KIND_CODE_NM
                 Case ETextKind.NUM_STR
-                    .StrKind = TTxtBase.EStrKind.NUM_STR
+                    .StrKind = TTxtBase.EStrKind.KIND_CODE
                 Case ETextKind.CODE_VAL, ETextKind.FILE_NM, ETextKind.ANY_E
-                    .StrKind = TTxtBase.EStrKind.ANY_E
+                    .StrKind = TTxtBase.EStrKind.KIND_ANY_E
                 ' ID, NM_J, NOTE and ANY_J all fall through to the ANY_J character set.
                 Case Else
-                    .StrKind = TTxtBase.EStrKind.ANY_J
+                    .StrKind = TTxtBase.EStrKind.KIND_ANY_J
             End Select
 
             ' Only the kinds that take the full control width may be widened. This undoes the

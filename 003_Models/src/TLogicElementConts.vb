@@ -96,14 +96,14 @@ Public Class TLogicElementConts
             Dim v_pnlBoxView As BoxView.TField = Me.pnlBoxView
             Select Case Me.m_eEditMode
                 Case EChartEditMode.Fix
-                    v_pnlBoxView.EditMode = TField.EEditMode.EDIT_MODE_FIX
+                    v_pnlBoxView.EditMode = TField.EEditMode.Fix
                 Case EChartEditMode.Move
-                    v_pnlBoxView.EditMode = TField.EEditMode.EDIT_MODE_MOVE
+                    v_pnlBoxView.EditMode = TField.EEditMode.Move
                 Case EChartEditMode.Elm
                     ' Elm maps to the panel's EXP mode and Flow to its ARW mode.
-                    v_pnlBoxView.EditMode = TField.EEditMode.EDIT_MODE_EXP
+                    v_pnlBoxView.EditMode = TField.EEditMode.Block
                 Case EChartEditMode.Flow
-                    v_pnlBoxView.EditMode = TField.EEditMode.EDIT_MODE_ARW
+                    v_pnlBoxView.EditMode = TField.EEditMode.ArwLine
             End Select
         End Set
     End Property
@@ -132,7 +132,7 @@ Public Class TLogicElementConts
         Dim v_wrdStd As CComWordRes = CComWordRes.Inst
 
         ' Overlap checking is off for this chart; SetInfo sets it again after new data is loaded.
-        Me.pnlBoxView.OverlapChkMode = TField.EOverlapChkMode.EOVERLAP_CHK_NOT
+        Me.pnlBoxView.OverlapChkMode = TField.EOverlapChkMode.NO_CHK
 
         With Me.m_mnuAction
             .HasCut = True
@@ -194,7 +194,7 @@ Public Class TLogicElementConts
 
             Me.ItemMgr = v_recLogicCls.MakeViewItemForEdit()
 
-            Me.pnlBoxView.OverlapChkMode = TField.EOverlapChkMode.EOVERLAP_CHK_NOT
+            Me.pnlBoxView.OverlapChkMode = TField.EOverlapChkMode.NO_CHK
 
             Me.pLinkDisplayItem(.ActionPosList, .ConnectorPosList)
         End With
@@ -362,7 +362,7 @@ Public Class TLogicElementConts
     End Sub
 
     Private Sub m_mnuElm_MenuClick(ByVal v_mnuSender As CComMnu, ByVal v_sMenuItem As Models.CComMnu.EMenu) Handles m_mnuAction.MenuClick2
-        Me.m_oLogger.DmpTrace(ETraceIO.IN_DATA, Me)
+        Me.m_oLogger.DmpTrace(ETraceIO.TRACE_IN, Me)
         Dim v_recPosArea As CLogicElement.CPosAction = CType(v_mnuSender.LinkData, CLogicElement.CPosAction)
 
         Select Case v_sMenuItem
@@ -382,7 +382,7 @@ Public Class TLogicElementConts
             Case CComMnu.EMenu.TO_BACK
                 Me.pMoveZOrder(v_recPosArea, False)
         End Select
-        Me.m_oLogger.DmpTrace(ETraceIO.OUT_DATA, Me)
+        Me.m_oLogger.DmpTrace(ETraceIO.TRACE_OUT, Me)
     End Sub
   
 
@@ -415,7 +415,7 @@ Public Class TLogicElementConts
     End Sub
     ''' <summary>メニューを押された場合</summary>
     Private Sub m_mnuFlow_MenuClick(ByVal v_eMenuItem As CComMnu.EMenu) Handles m_mnuConnector.MenuClick
-        Me.m_oLogger.DmpTrace(ETraceIO.IN_DATA, Me)
+        Me.m_oLogger.DmpTrace(ETraceIO.TRACE_IN, Me)
         ' The connector is the one stored in LinkData by FStdMake_ArrowRightClick.
         Dim v_recConnector As CLogicElement.CPosConnector = CType(Me.m_mnuConnector.LinkData, CLogicElement.CPosConnector)
 
@@ -436,7 +436,7 @@ Public Class TLogicElementConts
             Case CComMnu.EMenu.EDIT
             Case CComMnu.EMenu.INSERT
         End Select
-        Me.m_oLogger.DmpTrace(ETraceIO.OUT_DATA, Me)
+        Me.m_oLogger.DmpTrace(ETraceIO.TRACE_OUT, Me)
     End Sub
     ''' <summary>メニューを押された場合</summary>
     Private Sub m_mnuGrp_MenuClick(ByVal v_eMenuKey As CComMnu.EMenu) Handles m_mnuGrp.MenuClick
@@ -480,7 +480,7 @@ Public Class TLogicElementConts
         v_recElmCopy.CopyForm = Me.ParentForm
         ' Blocks (AREA) and connectors are stored under different kinds. Pasting then adds each
         ' one through its matching list in pPasteOprtSub.
-        If v_recItem.PosKind = Pos.CFigure.EKind.AREA Then
+        If v_recItem.PosKind = Pos.CFigure.EPosKind.AREA Then
             v_recElmCopy.SetElmKind(CComElmCopy.EElmKind.ELEMENT_ELM)
         Else
             v_recElmCopy.SetElmKind(CComElmCopy.EElmKind.ELEMENT_CONNECTOR)
@@ -562,13 +562,13 @@ Public Class TLogicElementConts
     End Sub
 
     Private Sub pChrtArrowAdd(ByVal v_recPosDir As Pos.CLine) Handles MyBase.ArrowAdd
-        Me.m_oLogger.DmpTrace(ETraceIO.IN_DATA, Me)
+        Me.m_oLogger.DmpTrace(ETraceIO.TRACE_IN, Me)
         v_recPosDir.ParentRec = Me.pDataInfo
         v_recPosDir.ParentList = Me.pDataInfo.ConnectorPosList
 
         '追加
         Me.pAddWithUndoInfo(v_recPosDir)
-        Me.m_oLogger.DmpTrace(ETraceIO.OUT_DATA, Me)
+        Me.m_oLogger.DmpTrace(ETraceIO.TRACE_OUT, Me)
     End Sub
     ''' <summary>ダブルクリック時のイベント</summary>
     Private Sub pChrtBlockDblClick(ByVal v_recPosArea As Pos.CRect) Handles MyBase.BlockDblClick
@@ -736,7 +736,7 @@ Public Class TLogicElementConts
     End Function
     Private Sub pPasteOprtSub(ByVal v_recNewPos As CFigure)
         v_recNewPos.ParentRec = Me.pDataInfo
-        If v_recNewPos.PosKind = CFigure.EKind.AREA Then
+        If v_recNewPos.PosKind = CFigure.EPosKind.AREA Then
             Me.pAddElm(CType(v_recNewPos, CLogicElement.CPosAction))
         Else
             Me.pAddFlow(CType(v_recNewPos, CLogicElement.CPosConnector), False)
@@ -920,7 +920,7 @@ Public Class TLogicElementConts
     ''' took it off when the figure was deleted.
     ''' </summary>
     Private Sub pRestoreItem(ByVal v_recPos As CFigure)
-        If v_recPos.PosKind = CFigure.EKind.AREA Then
+        If v_recPos.PosKind = CFigure.EPosKind.AREA Then
             Me.pAddElm(CType(v_recPos, CLogicElement.CPosAction))
         Else
             Me.pAddFlow(CType(v_recPos, CLogicElement.CPosConnector))
@@ -928,7 +928,7 @@ Public Class TLogicElementConts
         Me.pnlBoxView.AddItem(v_recPos.DispItem)
     End Sub
     Private Sub pDelItem(ByVal v_recPos As CFigure)
-        If v_recPos.PosKind = CFigure.EKind.AREA Then
+        If v_recPos.PosKind = CFigure.EPosKind.AREA Then
             Me.pDelElm(CType(v_recPos, CLogicElement.CPosAction))
         Else
             Me.pDelFlow(CType(v_recPos, CLogicElement.CPosConnector))
@@ -946,7 +946,7 @@ Public Class TLogicElementConts
     Private Sub pAddWithUndoInfo(ByVal v_recPos As CFigure)
         ' The undo entry is recorded before the figure enters the lists.
         Me.pSetUndoMoveInfo(EUndoId.ADD, v_recPos)
-        If v_recPos.PosKind = CFigure.EKind.AREA Then
+        If v_recPos.PosKind = CFigure.EPosKind.AREA Then
             Me.pAddElm(CType(v_recPos, CLogicElement.CPosAction))
         Else
             Me.pAddFlow(CType(v_recPos, CLogicElement.CPosConnector))

@@ -102,22 +102,22 @@ Partial Public Class TLogicStateConts
             With pnlBoxView
                 Select Case m_eEditMode
                     Case EChartEditMode.Fix
-                        .EditMode = TField.EEditMode.ShowOnly
+                        .EditMode = TField.EEditMode.Fix
 
                     Case EChartEditMode.Move
                         .EditMode = TField.EEditMode.Move
 
                     Case EChartEditMode.State
-                        .EditMode = TField.EEditMode.MakeBlk
+                        .EditMode = TField.EEditMode.Block
 
                     Case EChartEditMode.Start
-                        .EditMode = TField.EEditMode.MakeBlk
+                        .EditMode = TField.EEditMode.Block
 
                     Case EChartEditMode.Trans
-                        .EditMode = TField.EEditMode.MakeArw
+                        .EditMode = TField.EEditMode.ArwLine
 
                     Case EChartEditMode.Memo
-                        .EditMode = TField.EEditMode.MakeMemo
+                        .EditMode = TField.EEditMode.Memo
 
                 End Select
             End With
@@ -174,7 +174,7 @@ Partial Public Class TLogicStateConts
 
         Dim lResStMsg_ As CStdMsgRes = CStdMsgRes.Inst
 
-        pnlBoxView.OverlapChkMode = TField.EOverlapChkMode.OnlySameType
+        pnlBoxView.OverlapChkMode = TField.EOverlapChkMode.NO_CONTAIN
 
         Dim lResMemMsg_ As CComWordRes = CComWordRes.Inst
         Dim lResWrd_ As Mdl.CWordRes = Mdl.CWordRes.Inst
@@ -403,7 +403,7 @@ Partial Public Class TLogicStateConts
 
         End With
 
-        If lPosInfo_.PosKind = Mdl.Pos.CFigure.EPosKind.BLK Then
+        If lPosInfo_.PosKind = Mdl.Pos.CFigure.EPosKind.AREA Then
             pUpdateStateNmInCode(lPosInfo_)
 
         Else
@@ -590,7 +590,7 @@ Partial Public Class TLogicStateConts
     End Sub
 
     Private Sub m_mnuState_MenuClick(ByVal v_mnuSender As CComMnu, ByVal v_sMenuItem As CComMnu.EMenu) Handles m_mnuState.MenuClick2
-        m_oLogger.DmpTrace(CLogMgr.ETraceIO.BEGIN, Me)
+        m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
 
         Dim lState_ As CElmState = v_mnuSender.LinkData
         Select Case v_sMenuItem
@@ -617,11 +617,11 @@ Partial Public Class TLogicStateConts
 
         End Select
 
-        m_oLogger.DmpTrace(CLogMgr.ETraceIO.FINISH, Me)
+        m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
     End Sub
 
     Private Sub m_mnuTrans_MenuClick(ByVal v_eMenuItem As CComMnu.EMenu) Handles m_mnuTrans.MenuClick
-        m_oLogger.DmpTrace(CLogMgr.ETraceIO.BEGIN, Me)
+        m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
 
         Dim lTrans_ As CElmTrans = m_mnuTrans.LinkData
 
@@ -649,7 +649,7 @@ Partial Public Class TLogicStateConts
 
         End Select
 
-        m_oLogger.DmpTrace(CLogMgr.ETraceIO.FINISH, Me)
+        m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
     End Sub
 
     Private Sub m_mnuGrp_MenuClick(ByVal v_eMenuKey As CComMnu.EMenu) Handles m_mnuGrp.MenuClick
@@ -690,7 +690,7 @@ Partial Public Class TLogicStateConts
     Private Sub pCopyItemSub(ByVal v_recItem As Mdl.Pos.CFigure, ByVal v_bIsCut As Boolean)
         With CMainCtrl.MdlCopyInfo
             .CopyForm = MyBase.ParentForm
-            If v_recItem.PosKind = Mdl.Pos.CFigure.EPosKind.BLK Then
+            If v_recItem.PosKind = Mdl.Pos.CFigure.EPosKind.AREA Then
                 .SetElmKind(CComElmCopy.EElmKind.STATE_STATE)
             Else
                 .SetElmKind(CComElmCopy.EElmKind.STATE_TRANS)
@@ -829,7 +829,7 @@ Partial Public Class TLogicStateConts
     End Sub
 
     Private Sub FStdMake_BlockAdd(ByVal v_recPosArea As Mdl.Pos.CRect) Handles MyBase.BlockAdd
-        m_oLogger.DmpTrace(CLogMgr.ETraceIO.BEGIN, Me)
+        m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
 
         Select Case EditMode
             Case EChartEditMode.Start
@@ -845,14 +845,14 @@ Partial Public Class TLogicStateConts
 
         pUpdateItemView(v_recPosArea)
 
-        m_oLogger.DmpTrace(CLogMgr.ETraceIO.FINISH, Me)
+        m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
     End Sub
 
     ''' <summary>
     ''' The owner is set before the memo position and undo info.
     ''' </summary>
     Private Sub FStdMake_ArrowAdd(ByVal v_recPosDir As Mdl.Pos.CLine) Handles MyBase.ArrowAdd
-        m_oLogger.DmpTrace(CLogMgr.ETraceIO.BEGIN, Me)
+        m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
 
         With CType(v_recPosDir, CElmTrans)
             .ParentRec = pDataInfo
@@ -874,11 +874,11 @@ Partial Public Class TLogicStateConts
             End If
         End With
 
-        m_oLogger.DmpTrace(CLogMgr.ETraceIO.FINISH, Me)
+        m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
     End Sub
 
     Private Sub FStdMake_BlockDblClick(ByVal v_recPosArea As Mdl.Pos.CRect) Handles MyBase.BlockDblClick
-        m_oLogger.DmpTrace(CLogMgr.ETraceIO.BEGIN, Me)
+        m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
 
         ' States that are not NORMAL have no edit form.
         If v_recPosArea.DispItemAsBox.IsMemo Then
@@ -892,7 +892,7 @@ Partial Public Class TLogicStateConts
 
         End If
 
-        m_oLogger.DmpTrace(CLogMgr.ETraceIO.FINISH, Me)
+        m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
     End Sub
 
     Private Sub FStdMake_ArrowDblClick(ByVal v_recPosDir As Mdl.Pos.CLine) Handles MyBase.ArrowDblClick
@@ -975,7 +975,7 @@ Partial Public Class TLogicStateConts
     Private Sub FStdEdit_BlockContainChange(ByVal v_recParentPos As Mdl.Pos.CRect, ByVal v_recChildPos As Mdl.Pos.CRect, ByVal v_bContain As Boolean) Handles MyBase.BlockContainChange
         If pChkLinkPosValid(v_recChildPos) Then
             With CType(v_recChildPos.DispItem, CElm)
-                If .ItemKind = CElm.EItemKind.BLK Then
+                If .ItemKind = CElm.EItemKind.BLOCK Then
                     If Not .IsMemoItem Then
                         With CType(v_recChildPos, CElmState)
                             If .StateKind = CElmState.EStateKind.NORMAL Then
@@ -1048,7 +1048,7 @@ Partial Public Class TLogicStateConts
     ''' the stored orders are kept.
     ''' </summary>
     Private Sub pChkAndAddCombo(ByVal v_recTrans As CElmTrans)
-        m_oLogger.DmpTrace(CLogMgr.ETraceIO.BEGIN, Me)
+        m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
 
         Dim lPos_ As Mdl.Pos.CRect = v_recTrans.PosAreaFrom
         If Not IsNothing(lPos_) AndAlso lPos_.PosDirOutList.Count >= 2 Then
@@ -1060,7 +1060,7 @@ Partial Public Class TLogicStateConts
                 pMakeComboToPosArea(lPos_, False)
             End If
 
-            m_oLogger.DmpTrace(CLogMgr.ETraceIO.FINISH, Me)
+            m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
         End If
     End Sub
 
@@ -1069,7 +1069,7 @@ Partial Public Class TLogicStateConts
     ''' transition, its combo is removed and its order reset to -1. With none, nothing happens.
     ''' </summary>
     Private Sub pMakeComboToPosArea(ByVal v_recState As CElmState, ByVal v_bReset As Boolean)
-        m_oLogger.DmpTrace(CLogMgr.ETraceIO.BEGIN, Me)
+        m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
 
         With v_recState.PosDirOutList
             If .Count < 2 Then
@@ -1117,7 +1117,7 @@ Partial Public Class TLogicStateConts
             Next
         End With
 
-        m_oLogger.DmpTrace(CLogMgr.ETraceIO.FINISH, Me)
+        m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
     End Sub
 
     ''' <summary>
@@ -1206,7 +1206,7 @@ Partial Public Class TLogicStateConts
     End Function
 
     Private Sub pRemoveComboBox(ByVal v_recPosDir As Mdl.Pos.CLine)
-        m_oLogger.DmpTrace(CLogMgr.ETraceIO.BEGIN, Me)
+        m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
 
         If Not IsNothing(v_recPosDir.TmpCmb) Then
             pnlBoxView.RemoveControl(v_recPosDir.TmpCmb)
@@ -1214,7 +1214,7 @@ Partial Public Class TLogicStateConts
 
         v_recPosDir.TmpCmb = Nothing
 
-        m_oLogger.DmpTrace(CLogMgr.ETraceIO.FINISH, Me)
+        m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
     End Sub
 
     ''' <summary>
@@ -1223,7 +1223,7 @@ Partial Public Class TLogicStateConts
     ''' into 3 and 2.
     ''' </summary>
     Private Sub pUpdateComboIndex(ByVal v_recTrans As CElmTrans, ByVal v_iNewIndex As Integer)
-        m_oLogger.DmpTrace(CLogMgr.ETraceIO.BEGIN, Me)
+        m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
 
         ' Picking the order the transition already has does nothing.
         If v_iNewIndex <> v_recTrans.CondOrder Then
@@ -1269,7 +1269,7 @@ Partial Public Class TLogicStateConts
             ' user's pick or pUndoPulldown already shows the new index.
             v_recTrans.CondOrder = v_iNewIndex
 
-            m_oLogger.DmpTrace(CLogMgr.ETraceIO.FINISH, Me)
+            m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
         End If
     End Sub
 #End Region
@@ -1402,7 +1402,7 @@ Partial Public Class TLogicStateConts
     End Function
 
     Private Sub pPasteOprtSub(ByVal v_recNewPos As Mdl.Pos.CFigure)
-        If v_recNewPos.PosKind = Mdl.Pos.CFigure.EPosKind.BLK Then
+        If v_recNewPos.PosKind = Mdl.Pos.CFigure.EPosKind.AREA Then
             ' States with an empty name skip the ChkNmDup/SetCopyNm step.
             If v_recNewPos.Nm.Length > 0 Then
                 With pDataInfo.StatePosList
@@ -1428,7 +1428,7 @@ Partial Public Class TLogicStateConts
     ''' States that are not NORMAL get origin attributes again after a paste.
     ''' </summary>
     Private Sub pUpdateAttrIfOriginState(ByVal v_recPos As Mdl.Pos.CFigure)
-        If v_recPos.PosKind = Mdl.Pos.CFigure.EPosKind.BLK Then
+        If v_recPos.PosKind = Mdl.Pos.CFigure.EPosKind.AREA Then
             With CType(v_recPos, CElmState)
                 If .StateKind <> CElmState.EStateKind.NORMAL Then
                     pDataInfo.SetOriginAttr(CType(v_recPos, CElmState))
@@ -1589,7 +1589,7 @@ Partial Public Class TLogicStateConts
     End Function
 
     Private Sub pRestoreItem(ByVal v_recPos As Mdl.Pos.CFigure)
-        If v_recPos.PosKind = Mdl.Pos.CFigure.EPosKind.BLK Then
+        If v_recPos.PosKind = Mdl.Pos.CFigure.EPosKind.AREA Then
             pAddState(v_recPos)
 
         Else
@@ -1601,7 +1601,7 @@ Partial Public Class TLogicStateConts
     End Sub
 
     Private Sub pDelItem(ByVal v_recPos As Mdl.Pos.CFigure)
-        If v_recPos.PosKind = Mdl.Pos.CFigure.EPosKind.BLK Then
+        If v_recPos.PosKind = Mdl.Pos.CFigure.EPosKind.AREA Then
             pDelState(v_recPos)
 
         Else
@@ -1626,7 +1626,7 @@ Partial Public Class TLogicStateConts
             End If
             lBefData_.Copy(lParent_)
 
-            If lParent_.PosKind = Models.Mdl.Pos.CFigure.EPosKind.BLK Then
+            If lParent_.PosKind = Models.Mdl.Pos.CFigure.EPosKind.AREA Then
                 pUpdateStateNmInCode(CType(lParent_, CElmState))
             End If
 

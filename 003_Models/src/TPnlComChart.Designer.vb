@@ -35,13 +35,13 @@ Partial Class TPnlComChart
         Me.pnlBoxView.BaseFont = New System.Drawing.Font("MS UI Gothic", 12.0!)
         Me.pnlBoxView.BorderStyle = System.Windows.Forms.BorderStyle.None
         Me.pnlBoxView.CanGrouping = True
-        Me.pnlBoxView.EditMode = BoxView.TField.EEditMode.modeDialog
+        Me.pnlBoxView.EditMode = BoxView.TField.EEditMode.Fix
         Me.pnlBoxView.FontColor = System.Drawing.Color.Gray
         Me.pnlBoxView.HighlightText = ""
-        Me.pnlBoxView.ItemResizeMode = BoxView.TField.EItemResizeMode.modeFree
+        Me.pnlBoxView.ItemResizeMode = BoxView.TField.EItemResizeMode.ANY
         Me.pnlBoxView.Location = New System.Drawing.Point(0, 0)
         Me.pnlBoxView.Name = "pnlBoxView"
-        Me.pnlBoxView.OverlapChkMode = BoxView.TField.EOverlapChkMode.modeX
+        Me.pnlBoxView.OverlapChkMode = BoxView.TField.EOverlapChkMode.LINK_AND_CONTAIN
         Me.pnlBoxView.Resizable = True
         Me.pnlBoxView.Size = New System.Drawing.Size(144, 120)
         Me.pnlBoxView.TabIndex = 61

@@ -77,7 +77,7 @@ Public Class TPnlComChart
                     infMoved = Nothing
                     ' Area records get block info, which includes links and children. All other
                     ' kinds get arrow info.
-                    If recPos.PosKind = Models.Mdl.Pos.CFigure.EPosKind.modeArea Then
+                    If recPos.PosKind = Models.Mdl.Pos.CFigure.EPosKind.AREA Then
                         infMoved = New CBlkMovedInfo
                     Else
                         infMoved = New CArwMovedInfo
@@ -157,7 +157,7 @@ Public Class TPnlComChart
                 For i As Integer = 0 To .ChildItemCnt - 1 Step 1
                     Dim itmChild As BoxView.CElm = .ChildItemGet(i)
                     infMoved = Nothing
-                    If itmChild.ItemKind = BoxView.CElm.EItemKind.modeBlock Then
+                    If itmChild.ItemKind = BoxView.CElm.EItemKind.BLOCK Then
                         infMoved = New CBlkMovedInfo
                     Else
                         infMoved = New CArwMovedInfo
@@ -429,7 +429,7 @@ Public Class TPnlComChart
     ''' at the end.
     ''' </summary>
     Protected Sub pLinkDisplayItem(ByVal v_acsPosAreaList As Mdl.Pos.CRectList, ByVal v_acsPosDirList As Mdl.Pos.CLineList)
-        Me.m_oLogger.DmpTrace(Util.CLogMgr.ETraceIO.modeIn, Me)
+        Me.m_oLogger.DmpTrace(Util.CLogMgr.ETraceIO.TRACE_IN, Me)
 
         v_acsPosAreaList.ReflectItemLink()
         v_acsPosAreaList.ReflectItemContainLink()
@@ -438,7 +438,7 @@ Public Class TPnlComChart
         v_acsPosDirList.ReflectItemView()
 
         Me.pnlBoxView.Refresh()
-        Me.m_oLogger.DmpTrace(Util.CLogMgr.ETraceIO.modeOut, Me)
+        Me.m_oLogger.DmpTrace(Util.CLogMgr.ETraceIO.TRACE_OUT, Me)
     End Sub
 
     Protected Sub pReflectZOrder(ByVal v_acsPosAreaList As Mdl.Pos.CRectList, ByVal v_acsPosDirList As Mdl.Pos.CLineList)
@@ -459,7 +459,7 @@ Public Class TPnlComChart
     End Sub
 
     Protected Sub pAddItem(ByVal v_recPos As Mdl.Pos.CFigure)
-        If v_recPos.PosKind = Mdl.Pos.CFigure.EPosKind.modeArea Then
+        If v_recPos.PosKind = Mdl.Pos.CFigure.EPosKind.AREA Then
             Me.pAddBlock(v_recPos)
         Else
             Me.pAddArrow(v_recPos)
@@ -740,7 +740,7 @@ Public Class TPnlComChart
 
     Protected Function pMakeUndoMoveInfo(ByVal v_recPos As Mdl.Pos.CFigure) As CMovedInfo
         Dim oUndoInfo As CMovedInfo
-        If v_recPos.PosKind = Mdl.Pos.CFigure.EPosKind.modeArea Then
+        If v_recPos.PosKind = Mdl.Pos.CFigure.EPosKind.AREA Then
             oUndoInfo = New CBlkMovedInfo
         Else
             oUndoInfo = New CArwMovedInfo
@@ -772,7 +772,7 @@ Public Class TPnlComChart
             If Not .IsGrp Then
                 Me.pOverlapChk(v_recPos)
                 'Undoにより復帰した場合にはブロックに接続する情報を更新する
-                If v_bRestored AndAlso v_recPos.PosKind = Mdl.Pos.CFigure.EPosKind.modeArea Then Me.pOverlapChkLinkDir(v_recPos)
+                If v_bRestored AndAlso v_recPos.PosKind = Mdl.Pos.CFigure.EPosKind.AREA Then Me.pOverlapChkLinkDir(v_recPos)
             Else
                 Dim oUndoInfo As CGrpMovedInfo = CType(v_oInfo, CGrpMovedInfo)
                 Me.pOverlapChk(oUndoInfo.PosAcs)
@@ -780,7 +780,7 @@ Public Class TPnlComChart
                     For i As Integer = 0 To .Count - 1 Step 1
                         Dim recPos As Mdl.Pos.CFigure = .GetElm(i)
                         'Undoにより復帰した場合にはブロックに接続する情報を更新する
-                        If v_bRestored AndAlso recPos.PosKind = Mdl.Pos.CFigure.EPosKind.modeArea Then Me.pOverlapChkLinkDir(recPos)
+                        If v_bRestored AndAlso recPos.PosKind = Mdl.Pos.CFigure.EPosKind.AREA Then Me.pOverlapChkLinkDir(recPos)
                     Next
                 End With
                 Me.pSelectItemGrp(oUndoInfo.PosAcs)
@@ -845,9 +845,9 @@ Public Class TPnlComChart
         oMovedInfo.Pos = v_recPos
         oMovedInfo.BefZOrder = itmDisp.ZOrderIdx
         If v_bToTop Then
-            Me.pnlBoxView.MoveZOder(itmDisp, BoxView.TField.EZorderMode.modeTop)
+            Me.pnlBoxView.MoveZOder(itmDisp, BoxView.TField.EZorderMode.TO_FRONT)
         Else
-            Me.pnlBoxView.MoveZOder(itmDisp, BoxView.TField.EZorderMode.modeBottom)
+            Me.pnlBoxView.MoveZOder(itmDisp, BoxView.TField.EZorderMode.TO_BACK)
         End If
         oMovedInfo.NewZOrder = itmDisp.ZOrderIdx
         Me.pSetUndoInfo(v_sKey, oMovedInfo)
@@ -861,17 +861,17 @@ Public Class TPnlComChart
         ' Arrows starting on the block then become start links, and arrows ending on it become end
         ' links. The parent is set when the view item has one, and children without a record are
         ' skipped.
-        Me.m_oLogger.DmpTrace(Util.CLogMgr.ETraceIO.modeIn, Me)
+        Me.m_oLogger.DmpTrace(Util.CLogMgr.ETraceIO.TRACE_IN, Me)
 
         Dim recPosArea As Mdl.Pos.CRect = v_unitBlock.LinkObj
         recPosArea.ClearPosLink()
 
         With v_unitBlock
             For Each unitArrow As CComBoxviewItemArrow In .StartLinkArrows
-                Me.pSetPosLink(recPosArea, unitArrow.LinkObj, BoxView.TField.EArrowLinkEdge.modeStart)
+                Me.pSetPosLink(recPosArea, unitArrow.LinkObj, BoxView.TField.EArrowLinkEdge.StartOfArrow)
             Next
             For Each unitArrow As CComBoxviewItemArrow In .EndLinkArrows
-                Me.pSetPosLink(recPosArea, unitArrow.LinkObj, BoxView.TField.EArrowLinkEdge.modeEnd)
+                Me.pSetPosLink(recPosArea, unitArrow.LinkObj, BoxView.TField.EArrowLinkEdge.EndOfArrow)
             Next
             If Not IsNothing(v_unitBlock.ParentItem) Then
                 recPosArea.ParentPosArea = CType(v_unitBlock.ParentItem.LinkObj, Mdl.Pos.CFigure)
@@ -883,14 +883,14 @@ Public Class TPnlComChart
             Next
         End With
 
-        Me.m_oLogger.DmpTrace(Util.CLogMgr.ETraceIO.modeOut, Me)
+        Me.m_oLogger.DmpTrace(Util.CLogMgr.ETraceIO.TRACE_OUT, Me)
     End Sub
 
     Protected Sub pSetPosLink(ByVal v_recPosArea As Mdl.Pos.CRect, ByVal v_recPosDir As Mdl.Pos.CLine, _
                                     ByVal v_eLinkPos As BoxView.TField.EArrowLinkEdge)
         If IsNothing(v_recPosArea) Or IsNothing(v_recPosDir) Then Return
 
-        If v_eLinkPos = BoxView.TField.EArrowLinkEdge.modeStart Then
+        If v_eLinkPos = BoxView.TField.EArrowLinkEdge.StartOfArrow Then
             v_recPosArea.LinkWithStartOfDir(v_recPosDir)
         Else
             v_recPosArea.LinkWithEndOfDir(v_recPosDir)
@@ -934,9 +934,9 @@ Public Class TPnlComChart
     Private Sub bcpnlChartPanel_ItemSelected(ByVal v_oItem As BoxView.CElm) Handles pnlBoxView.ItemSelected
         If v_oItem.IsMemoItem Then Return
         Select Case v_oItem.ItemKind
-            Case BoxView.CElm.EItemKind.modeBlock
+            Case BoxView.CElm.EItemKind.BLOCK
                 RaiseEvent BlockSelected(v_oItem.LinkObj)
-            Case BoxView.CElm.EItemKind.modeArrow
+            Case BoxView.CElm.EItemKind.ARROW
                 RaiseEvent ArrowSelected(v_oItem.LinkObj)
         End Select
     End Sub
@@ -947,17 +947,17 @@ Public Class TPnlComChart
     Private Sub bcpnlChartPanel_ItemMoved(ByVal v_oItem As BoxView.CElm) Handles pnlBoxView.ItemMoved
         If IsNothing(v_oItem.LinkObj) Then Return
         Select Case v_oItem.ItemKind
-            Case BoxView.CElm.EItemKind.modeBlock
+            Case BoxView.CElm.EItemKind.BLOCK
                 Me.pBlkPosUpdate(v_oItem)
-            Case BoxView.CElm.EItemKind.modeArrow
+            Case BoxView.CElm.EItemKind.ARROW
                 Me.pArwPosUpdate(v_oItem)
-            Case BoxView.CElm.EItemKind.modeGrp
+            Case BoxView.CElm.EItemKind.GROUP
                 Dim oItemGrp As BoxView.CElmGrp = v_oItem
                 For Each itm As BoxView.CElm In oItemGrp.Items
                     Select Case itm.ItemKind
-                        Case BoxView.CElm.EItemKind.modeBlock
+                        Case BoxView.CElm.EItemKind.BLOCK
                             Me.pBlkPosUpdate(itm)
-                        Case BoxView.CElm.EItemKind.modeArrow
+                        Case BoxView.CElm.EItemKind.ARROW
                             Me.pArwPosUpdate(itm)
                     End Select
                 Next
@@ -974,7 +974,7 @@ Public Class TPnlComChart
     Private Sub bcpnlChartPanel_ItemResized(ByVal v_oItem As BoxView.CElm) Handles pnlBoxView.ItemResized
         Dim recPos As Mdl.Pos.CFigure = Nothing
         Select Case v_oItem.ItemKind
-            Case BoxView.CElm.EItemKind.modeBlock
+            Case BoxView.CElm.EItemKind.BLOCK
                 ' A memo box that belongs to an arrow updates the arrow's record. A memo box
                 ' without a parent uses its own record.
                 If v_oItem.IsMemoItem Then
@@ -987,7 +987,7 @@ Public Class TPnlComChart
                     recPos = v_oItem.LinkObj
                 End If
                 recPos.ReflectToDispObj()
-            Case BoxView.CElm.EItemKind.modeGrp
+            Case BoxView.CElm.EItemKind.GROUP
                 Dim oItemGrp As BoxView.CElmGrp = v_oItem
                 For Each itm As BoxView.CElm In oItemGrp.Items
                     recPos = itm.LinkObj
@@ -1009,7 +1009,7 @@ Public Class TPnlComChart
         With v_itmBlk
             For i As Integer = 0 To .ChildItemCnt - 1 Step 1
                 Dim itmChild As BoxView.CElm = .ChildItemGet(i)
-                If itmChild.ItemKind = BoxView.CElm.EItemKind.modeBlock Then
+                If itmChild.ItemKind = BoxView.CElm.EItemKind.BLOCK Then
                     Me.pBlkPosUpdate(itmChild)
                 Else
                     Dim itmArw As BoxView.CElmLine = itmChild
@@ -1061,7 +1061,7 @@ Public Class TPnlComChart
 
         ' An arrow's start edge belongs to the block's out list and to PosAreaFrom. Its end edge
         ' belongs to the in list and to PosAreaTo. Both sides are cleared before the host is told.
-        If v_eLinkPos = BoxView.TField.EArrowLinkEdge.modeStart Then
+        If v_eLinkPos = BoxView.TField.EArrowLinkEdge.StartOfArrow Then
             recPosArea.PosDirOutList.RemoveRecByObj(recPosDir)
             recPosDir.PosAreaFrom = Nothing
             RaiseEvent LinkChange(recPosArea, recPosDir, v_eLinkPos, False)
@@ -1080,19 +1080,19 @@ Public Class TPnlComChart
         Dim pntRClick As New Point(v_iX, v_iY)
 
         Select Case v_oItem.ItemKind
-            Case BoxView.CElm.EItemKind.modeBlock
+            Case BoxView.CElm.EItemKind.BLOCK
                 If v_oItem.IsMemoItem Then
                     RaiseEvent ArrowRightClick(v_oItem.RelParent.LinkObj, pntRClick)
                 Else
                     RaiseEvent BlockRightClick(v_oItem.LinkObj, pntRClick)
                 End If
-            Case BoxView.CElm.EItemKind.modeArrow
+            Case BoxView.CElm.EItemKind.ARROW
                 RaiseEvent ArrowRightClick(v_oItem.LinkObj, pntRClick)
-            Case BoxView.CElm.EItemKind.modeGrp
+            Case BoxView.CElm.EItemKind.GROUP
                 Dim acsPosList As Mdl.Pos.CFigureList = Me.pMakePosListByItemGrp(v_oItem)
                 Dim itmGrp As BoxView.CElmGrp = v_oItem
                 RaiseEvent GrpRightClick(acsPosList, pntRClick, itmGrp.Location)
-            Case BoxView.CElm.EItemKind.modePoint
+            Case BoxView.CElm.EItemKind.TABLE
                 Return
         End Select
     End Sub
@@ -1103,7 +1103,7 @@ Public Class TPnlComChart
     ''' </summary>
     Private Sub bcpnlChartPanel_ItemDblClick(ByVal v_oItem As BoxView.CElm) Handles pnlBoxView.ItemDblClick, pnlBoxView.ItemEnter
         Select Case v_oItem.ItemKind
-            Case BoxView.CElm.EItemKind.modeBlock
+            Case BoxView.CElm.EItemKind.BLOCK
                 If v_oItem.IsMemoItem Then
                     If Not IsNothing(v_oItem.RelParent) Then
                         RaiseEvent ArrowDblClick(v_oItem.RelParent.LinkObj)
@@ -1116,7 +1116,7 @@ Public Class TPnlComChart
                 Else
                     RaiseEvent BlockDblClick(v_oItem.LinkObj)
                 End If
-            Case BoxView.CElm.EItemKind.modeArrow
+            Case BoxView.CElm.EItemKind.ARROW
                 RaiseEvent ArrowDblClick(v_oItem.LinkObj)
         End Select
     End Sub
@@ -1126,7 +1126,7 @@ Public Class TPnlComChart
     ''' </summary>
     Private Sub bcpnlChartPanel_ItemAdded(ByVal v_oItem As BoxView.CElm) Handles pnlBoxView.ItemAdded
         Select Case v_oItem.ItemKind
-            Case BoxView.CElm.EItemKind.modeBlock
+            Case BoxView.CElm.EItemKind.BLOCK
                 'Viewにはblkが
                 Dim itmBlk As CComBoxviewItemBox = v_oItem
                 Dim recPosArea As Mdl.Pos.CRect = Me.pMakeNewPosArea
@@ -1136,7 +1136,7 @@ Public Class TPnlComChart
 
                 Me.pSetPosLinkOnBlock(itmBlk)
                 RaiseEvent BlockAdd(itmBlk.LinkObj)
-            Case BoxView.CElm.EItemKind.modeArrow
+            Case BoxView.CElm.EItemKind.ARROW
                 Dim itmArw As CComBoxviewItemArrow = v_oItem
                 Dim recPosDir As Mdl.Pos.CLine = Me.pMakeNewPosDir
                 itmArw.LinkObj = recPosDir
@@ -1145,17 +1145,17 @@ Public Class TPnlComChart
                 With itmArw
                     ' Each arrow end that is attached to a block links the arrow with that block's
                     ' record.
-                    If Not IsNothing(.LinkBlockEnd) Then Me.pSetPosLink(CType(.LinkBlockEnd.LinkObj, Mdl.Pos.CRect), recPosDir, BoxView.TField.EArrowLinkEdge.modeEnd)
-                    If Not IsNothing(.LinkBlockStart) Then Me.pSetPosLink(CType(.LinkBlockStart.LinkObj, Mdl.Pos.CRect), recPosDir, BoxView.TField.EArrowLinkEdge.modeStart)
+                    If Not IsNothing(.LinkBlockEnd) Then Me.pSetPosLink(CType(.LinkBlockEnd.LinkObj, Mdl.Pos.CRect), recPosDir, BoxView.TField.EArrowLinkEdge.EndOfArrow)
+                    If Not IsNothing(.LinkBlockStart) Then Me.pSetPosLink(CType(.LinkBlockStart.LinkObj, Mdl.Pos.CRect), recPosDir, BoxView.TField.EArrowLinkEdge.StartOfArrow)
                 End With
                 If Not IsNothing(v_oItem.ParentItem) Then
                     Dim recPosParent As Mdl.Pos.CFigure = v_oItem.ParentItem.LinkObj
                     recPosDir.ParentPosArea = recPosParent
                 End If
                 RaiseEvent ArrowAdd(recPosDir)
-            Case BoxView.CElm.EItemKind.modePoint
+            Case BoxView.CElm.EItemKind.TABLE
                 Return
-            Case BoxView.CElm.EItemKind.modeGrp
+            Case BoxView.CElm.EItemKind.GROUP
                 Return
         End Select
 
@@ -1211,7 +1211,7 @@ Public Class TPnlComChart
     End Sub
 
     Private Sub bcpnlChartPanel_DelKeyDn(ByVal v_oItem As BoxView.CElm) Handles pnlBoxView.DelKeyDn
-        If v_oItem.ItemKind = BoxView.CElm.EItemKind.modeGrp Then
+        If v_oItem.ItemKind = BoxView.CElm.EItemKind.GROUP Then
             Dim acsPosList As Mdl.Pos.CFigureList = Me.pMakePosListByItemGrp(v_oItem)
             RaiseEvent ItemGrpDelKeyDn(acsPosList, v_oItem.Location)
         Else
@@ -1220,7 +1220,7 @@ Public Class TPnlComChart
     End Sub
 
     Private Sub bcpnlChartPanel_KeyCtrlC(ByVal v_oItem As BoxView.CElm) Handles pnlBoxView.KeyCtrlC
-        If v_oItem.ItemKind = BoxView.CElm.EItemKind.modeGrp Then
+        If v_oItem.ItemKind = BoxView.CElm.EItemKind.GROUP Then
             Dim acsPosList As Mdl.Pos.CFigureList = Me.pMakePosListByItemGrp(v_oItem)
             RaiseEvent KeyCtrlCForGrp(acsPosList, v_oItem.Location)
         Else
@@ -1229,7 +1229,7 @@ Public Class TPnlComChart
     End Sub
 
     Private Sub bcpnlChartPanel_KeyCtrlX(ByVal v_oItem As BoxView.CElm) Handles pnlBoxView.KeyCtrlX
-        If v_oItem.ItemKind = BoxView.CElm.EItemKind.modeGrp Then
+        If v_oItem.ItemKind = BoxView.CElm.EItemKind.GROUP Then
             Dim acsPosList As Mdl.Pos.CFigureList = Me.pMakePosListByItemGrp(v_oItem)
             RaiseEvent KeyCtrlXForGrp(acsPosList, v_oItem.Location)
         Else
@@ -1253,7 +1253,7 @@ Public Class TPnlComChart
     End Sub
 
     Private Sub bcpnlChartPanel_MoveStart(ByVal v_oItem As BoxView.CElm) Handles pnlBoxView.MoveStart
-        If v_oItem.ItemKind = BoxView.CElm.EItemKind.modeGrp Then
+        If v_oItem.ItemKind = BoxView.CElm.EItemKind.GROUP Then
             Dim acsPosList As Mdl.Pos.CFigureList = Me.pMakePosListByItemGrp(v_oItem)
             RaiseEvent MoveStartForGrp(acsPosList, v_oItem.Location)
         Else
@@ -1266,7 +1266,7 @@ Public Class TPnlComChart
     End Sub
 
     Private Sub bcpnlChartPanel_MoveEnd(ByVal v_oItem As BoxView.CElm) Handles pnlBoxView.MoveEnd
-        If v_oItem.ItemKind = BoxView.CElm.EItemKind.modeGrp Then
+        If v_oItem.ItemKind = BoxView.CElm.EItemKind.GROUP Then
             Dim acsPosList As Mdl.Pos.CFigureList = Me.pMakePosListByItemGrp(v_oItem)
             RaiseEvent MoveEndForGrp(acsPosList, v_oItem.Location)
         Else

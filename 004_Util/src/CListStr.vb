@@ -27,6 +27,15 @@ Public Class CListStr
         Public Val As String = ""
     End Class
 
+    ''' <summary>
+    ''' The Info pairs in order, for For Each.
+    ''' </summary>
+    Public ReadOnly Property Items() As IEnumerable
+        Get
+            Return m_lstInfoList
+        End Get
+    End Property
+
     Default Public ReadOnly Property Item(ByVal v_iIdx As Integer) As CListStr.Info
         Get
             Return CType(m_lstInfoList(v_iIdx), CListStr.Info)

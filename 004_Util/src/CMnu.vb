@@ -268,6 +268,23 @@ Public Class CMnu
         End Set
     End Property
 
+    Public Property MenuChecked(v_sKey As String) As Boolean
+        Get
+            Dim mnuItem As MenuItem = CType(m_lstMenu(v_sKey), MenuItem)
+            If IsNothing(mnuItem) = False Then
+                Return mnuItem.Checked
+            Else
+                Return False
+            End If
+        End Get
+        Set(value As Boolean)
+            Dim mnuItem As MenuItem = CType(m_lstMenu(v_sKey), MenuItem)
+            If IsNothing(mnuItem) = False Then
+                mnuItem.Checked = value
+            End If
+        End Set
+    End Property
+
     Public Sub MenuVisibleAll()
         ' Covers every registered item, nested ones included.
         For i As Integer = 0 To m_lstMenu.Count - 1

@@ -59,14 +59,14 @@ Public Class CChk
     Public Function GenChk(ByVal v_oGenInfo As CPrjGenMdl, ByVal v_lstErrMdlDt As CComMdlViewInfoList) As Boolean
         ' GenChk must run before any AddErrMsg, because it sets the error list that AddErrMsg
         ' writes to. It always returns True.
-        m_oLogger.DmpTrace(Util.CLogMgr.ETraceIO.IN_PRM, Me)
+        m_oLogger.DmpTrace(Util.CLogMgr.ETraceIO.TRACE_IN, Me)
 
         Dim blnRtn As Boolean = True
 
         m_lstErrMdlDt = v_lstErrMdlDt
         m_oGenInfo = v_oGenInfo
 
-        m_oLogger.DmpTrace(Util.CLogMgr.ETraceIO.OUT_PRM, Me)
+        m_oLogger.DmpTrace(Util.CLogMgr.ETraceIO.TRACE_OUT, Me)
         Return (blnRtn)
     End Function
 

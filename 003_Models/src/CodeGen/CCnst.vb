@@ -14,7 +14,7 @@ Public Class CCnst
     ''' An empty value list registers nothing, not even the group comment.
     ''' </summary>
     Public Overrides Function Generate(ByVal v_recData As Mdl.CNode) As Boolean
-        m_oLogger.DmpTrace(CLogMgr.ETraceIO.IO_IN_START, Me)
+        m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
 
         Dim recEnum As Models.Mdl.Worker.Dt.CEnum = v_recData
         With recEnum.ValList
@@ -39,7 +39,7 @@ Public Class CCnst
 
             End If
         End With
-        m_oLogger.DmpTrace(CLogMgr.ETraceIO.IO_IN_END, Me)
+        m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
 
 
     End Function

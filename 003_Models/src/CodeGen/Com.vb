@@ -233,14 +233,14 @@ Public Class CCom
       ''' <param name="v_sCode">コード</param>
       ''' <remarks></remarks>
       Public Sub AddIfElse(ByVal v_sCond As String, ByVal v_sCode As String)
-        m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_I, Me)
+        m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
 
         ' Conditions and code are stored at the same index in two parallel lists, which ClearCode
         ' empties together.
         m_lstCond.Add(v_sCond, Nothing)
         m_lstCode.Add(v_sCode, Nothing)
 
-        m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_O, Me)
+        m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
       End Sub
       Public Sub AddElse(ByVal v_sCode As String)
         ' An else is stored as an entry with an empty condition.
@@ -254,7 +254,7 @@ Public Class CCom
       ''' <returns>コード</returns>
       ''' <remarks></remarks>
       Public Function GetCode() As String
-        m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_I, Me)
+        m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
         Dim sCode As String = ""
         With m_lstCond
           ' Entries are read in the order added. The first entry with an empty condition ends the
@@ -289,7 +289,7 @@ Public Class CCom
             End If
           Next
         End With
-        m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_O, Me)
+        m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
         Return sCode
       End Function
 
@@ -709,7 +709,7 @@ Public Class CCom
                      ByVal v_sPostAttr As String, _
                      ByVal v_sRetMemo As String, _
                      ByVal v_sNote As String)
-        m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_I, Me)
+        m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
         m_sFncNm = v_sNm
         m_sFncDscn = v_sMemo
         m_sPreAttr = v_sPreAttr
@@ -717,7 +717,7 @@ Public Class CCom
 
         m_sRetDscn = v_sRetMemo
         m_sNote = v_sNote
-        m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_O, Me)
+        m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
       End Sub
       Private Function pMakeFuncDscn() As String
         Dim sArgDscn As String = ""
@@ -832,14 +832,14 @@ Public Class CCom
     ''' <returns>コード</returns>
     Public Shared Function AddIntCtrlCode(ByVal v_sCode As String, ByVal v_recTask As Mdl.Tmg.Tsk.CWorkerGroup, ByVal v_recFromToTask As Mdl.Tmg.Tsk.CWorkerGroup) As String
       ' Each check returns the code as given. Getting past all of them takes a non-resident target
-      ' task, a mode other than NORMAL, and a LOW priority comparison.
+      ' task, a mode other than Flag, and a LOW priority comparison.
       If IsNothing(v_recFromToTask) Then
         Return v_sCode
       End If
       If v_recFromToTask.IsResidentTask Then
         Return v_sCode
       End If
-      If v_recFromToTask.TaskExecMode = Mdl.Tmg.Tsk.CWorkerGroup.EMode.NORMAL Then
+      If v_recFromToTask.TaskExecMode = CComEnumValue.TaskExecMode.Flag Then
         Return v_sCode
       End If
       If v_recTask.CompPriority(v_recFromToTask) <> Mdl.Tmg.Tsk.CWorkerGroup.EPriorityComp.LOW Then

@@ -99,11 +99,11 @@ Public Class CActionMaker
                     Return
                 Next
 
-            Case CBase.EElmKind.UNIT
+            Case CBase.EElmKind.LOGIC
                 pMakeLogicElmSub(v_oCodeElm, v_oSeq)
                 Return
 
-            Case CBase.EElmKind.GRP
+            Case CBase.EElmKind.BLOCK
                 pMakeBlock(v_oCodeElm, v_oSeq)
                 Return
 
@@ -127,9 +127,9 @@ Public Class CActionMaker
             oLgc = pMakeSentenceGrp(oElm, v_oSeq)
         Else
             Select Case oElm.LogicKind
-                Case CLogic.ELogicKind.BRANCH
+                Case CLogic.ELogicKind.IF_LOGIC
                     oLgc = pMakeBranchLogic(oElm, v_oSeq)
-                Case CLogic.ELogicKind.LOOP
+                Case CLogic.ELogicKind.LOOP_LOGIC
                     oLgc = pMakeLoopLogic(oElm, v_oSeq)
                 Case Else
                     oLgc = pMakeCodeLogic(oElm, v_oSeq)
@@ -162,14 +162,14 @@ Public Class CActionMaker
                               ByVal v_oSeq As Logics.Exp.CLogicElement) As Logics.Exp.CActionBase
 
         ' Switch branches become a case box instead of a condition box.
-        If v_oCodeElm.Kind = CLogicBranch.EKind.SWITCH Then
+        If v_oCodeElm.Kind = CLogicBranch.EKind.SWITCH_BRANCH Then
             Return pMakeCaseLogic(v_oCodeElm, v_oSeq)
         End If
 
 
         ' Box kind by branch count: 1 gives G_IF; 2 with an empty second condition gives
         ' G_IF_ELSE; anything else, including two conditioned branches, gives G_MULTI_COND.
-        Dim oCList As Util.CList(Of CUnitCondProc) = v_oCodeElm.CondPrcList
+        Dim oCList As Util.CList = v_oCodeElm.CondPrcList
 
         Dim oKind As Logics.Exp.CActionBase.EElmType = _
            Logics.Exp.CActionBase.EElmType.G_MULTI_COND

@@ -12,7 +12,7 @@ Namespace Logics
             Dim oExp As CFuncGrpExp = Nothing
             ' Only GLOBAL and FILE elements are handled. Any other kind returns Nothing.
             Select Case v_oCodeElm.ElmKind
-                Case CBase.EElmKind.GLOBAL
+                Case CBase.EElmKind.GLOBAL_AREA
                     oExp = oMaker.MakeExpByGlobal(v_oCodeElm)
                 Case CBase.EElmKind.FILE
                     oExp = oMaker.MakeExpByFile(v_oCodeElm)
@@ -101,7 +101,7 @@ Namespace Logics
             'クラス機能マップを取得
             For Each oClass As CBase In v_oFileElm.ClassList
                 Select Case oClass.ElmKind
-                    Case CBase.EElmKind.CLASS
+                    Case CBase.EElmKind.CLAS
                         Dim oClassExp As CBoxExp = Me.MakeExpByClass(oClass)
                         oGrpExp.AddNewBox(oClassExp)
                 End Select

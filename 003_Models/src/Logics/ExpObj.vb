@@ -32,17 +32,17 @@ Namespace Logics
         '----------------------------------------------
         Public Sub MakeFuncLinkArrowAll()
             Select Case CodeElm.ElmKind
-                Case CBase.EElmKind.eFile, CBase.EElmKind.eNameSpace
+                Case CBase.EElmKind.FILE, CBase.EElmKind.DIR
                     ' Every direct child of a file or namespace is cast to CFuncGrpExp, so these
                     ' children must be groups. Getter-setters and other kinds get no arrows.
                     For Each oBoxPos As CBoxExpGrp.CBoxPosInf In m_acsBoxPosList
                         DirectCast(oBoxPos.Box, CFuncGrpExp).MakeFuncLinkArrow()
                     Next
-                Case CBase.EElmKind.eClass
+                Case CBase.EElmKind.CLAS
                     MakeFuncLinkArrow()
-                Case CBase.EElmKind.eFunc
+                Case CBase.EElmKind.FUNC
                     MakeFuncLinkArrow()
-                Case CBase.EElmKind.eGetterSetter
+                Case CBase.EElmKind.BLOCK
                 Case Else
             End Select
         End Sub
@@ -85,10 +85,10 @@ Namespace Logics
             ' The arrow belongs to the manager of the source box's item.
             oItFr.Mgr.AddItem(oArw)
 
-            oItFr.SetArrowLinkByFixPos(oArw, oItTo, CElmBox.EArwLinkSide.eRightLeft)
+            oItFr.SetArrowLinkByFixPos(oArw, oItTo, CElmBox.EArwLinkSide.RIGHT)
 
             ' Visibility is read from the setting once, when the arrow is created.
-            oArw.Visible = GetStg.IsViewFuncLink
+            oArw.Visible = CBool(CMainCtrl.AppConfInfo.GetVal("IS_VIEW_FUNC_LINK", CStr(True)))
         End Sub
 
         '-------------------------------------------------
@@ -133,8 +133,8 @@ Namespace Logics
                 ' Functions get the call-tree layout. A class or getter-setter with 5 boxes or
                 ' fewer keeps the plain stack from the loop above. All other kinds use the
                 ' column-flow layout.
-                Case CBase.EElmKind.eFunc : szRtn = Me.ModifyLayoutForFuncTree()
-                Case CBase.EElmKind.eClass, CBase.EElmKind.eGetterSetter : If m_acsBoxPosList.Count > 5 Then szRtn = Me.ModifyLayoutForFile()
+                Case CBase.EElmKind.FUNC : szRtn = Me.ModifyLayoutForFuncTree()
+                Case CBase.EElmKind.CLAS, CBase.EElmKind.BLOCK : If m_acsBoxPosList.Count > 5 Then szRtn = Me.ModifyLayoutForFile()
                 Case Else : szRtn = Me.ModifyLayoutStd()
             End Select
             Return szRtn
@@ -233,7 +233,7 @@ Namespace Logics
             Dim lstCallInsideFuncList As CList = New CList
             Dim lstOtherList As CList = New CList
             For Each oBoxPos As CFuncGrpExp.CBoxPosInf In Me.m_acsBoxPosList
-                If oBoxPos.Box.CodeElm.ElmKind <> CBase.EElmKind.eFunc Then Continue For
+                If oBoxPos.Box.CodeElm.ElmKind <> CBase.EElmKind.FUNC Then Continue For
                 Dim oFuncElm As CBlockFunc = DirectCast(oBoxPos.Box.CodeElm, CBlockFunc)
                 Dim lstStore As CList
                 ' The tests run in priority order, so a function called from outside stays in the
@@ -341,7 +341,7 @@ Namespace Logics
         Private Function pGetPosMaxWidth() As Integer
             Dim iMaxWidth As Integer = 0
             For Each oPos As CFuncGrpExp.CBoxPosInf In Me.m_acsBoxPosList
-                If oPos.Box.CodeElm.ElmKind <> CBase.EElmKind.eFunc Then Continue For
+                If oPos.Box.CodeElm.ElmKind <> CBase.EElmKind.FUNC Then Continue For
                 iMaxWidth = Math.Max(iMaxWidth, oPos.Area.Width)
             Next
             iMaxWidth = iMaxWidth + 10
@@ -614,7 +614,7 @@ Namespace Logics
             Protected Overrides Sub pSetDscnTree(ByVal v_oRootNode As Util.CTreeNode)
                 Dim strDscn As String = ""
                 Select Case Me.Box.CodeElm.ElmKind
-                    Case CBase.EElmKind.eNameSpace, CBase.EElmKind.eClass, CBase.EElmKind.eGetterSetter, CBase.EElmKind.eFunc
+                    Case CBase.EElmKind.DIR, CBase.EElmKind.CLAS, CBase.EElmKind.BLOCK, CBase.EElmKind.FUNC
                         strDscn = DirectCast(Me.Box.CodeElm, CBlock).GetOverviewCode
                         ' Empty overviews are not added to the tree.
                         If strDscn <> "" Then v_oRootNode.AddChild(strDscn, "")
@@ -713,7 +713,7 @@ Namespace Logics
             Public Sub New()
                 Me.BorderColor = Color.SlateBlue
                 Me.NoBg = True
-                Me.LineStyle = CElmLine.ELineStyle.eStepW
+                Me.LineStyle = CElmLine.ELineStyle.DashDotted
             End Sub
         End Class
     End Class

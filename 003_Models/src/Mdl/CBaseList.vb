@@ -41,14 +41,14 @@ Public Class CBaseList
     ''' </summary>
     Public Function GetElm(ByVal v_iIdx As Integer) As CBaseElm
 
-        m_oLogger.DmpTrace(ETraceIO.EnterFunc, Me)
+        m_oLogger.DmpTrace(ETraceIO.TRACE_IN, Me)
 
         If v_iIdx >= 0 _
          And v_iIdx < m_lstMdlList.Count Then
-            m_oLogger.DmpTrace(ETraceIO.LeaveFunc, Me)
+            m_oLogger.DmpTrace(ETraceIO.TRACE_OUT, Me)
             GetElm = m_lstMdlList.Item(v_iIdx)
         Else
-            m_oLogger.DmpTrace(ETraceIO.LeaveFunc, Me)
+            m_oLogger.DmpTrace(ETraceIO.TRACE_OUT, Me)
             GetElm = Nothing
         End If
 
@@ -152,7 +152,7 @@ Public Class CBaseList
 
     Public Function GetIdx(ByVal v_mdlData As CBaseElm) As Integer
 
-        m_oLogger.DmpTrace(ETraceIO.EnterFunc, Me)
+        m_oLogger.DmpTrace(ETraceIO.TRACE_IN, Me)
 
 
         With m_lstMdlList
@@ -162,14 +162,14 @@ Public Class CBaseList
                 mdlData = .Item(iCnt)
 
                 If mdlData.Equals(v_mdlData) Then
-                    m_oLogger.DmpTrace(ETraceIO.LeaveFunc, Me)
+                    m_oLogger.DmpTrace(ETraceIO.TRACE_OUT, Me)
                     GetIdx = iCnt
                     Exit Function
                 End If
             Next
         End With
 
-        m_oLogger.DmpTrace(ETraceIO.LeaveFunc, Me)
+        m_oLogger.DmpTrace(ETraceIO.TRACE_OUT, Me)
         GetIdx = -1
 
     End Function
@@ -525,7 +525,7 @@ Public Class CBaseList
     ''' order count as different.
     ''' </summary>
     Public Overridable Function ChkDiff(ByVal v_mdlAcs As CBaseList) As Boolean
-        m_oLogger.DmpTrace(ETraceIO.EnterFunc, Me)
+        m_oLogger.DmpTrace(ETraceIO.TRACE_IN, Me)
 
         With m_lstMdlList
             If .Count <> v_mdlAcs.Count Then
@@ -555,7 +555,7 @@ Public Class CBaseList
     'ƒŒƒR[ƒh‚ð•¡»
     '----------------------------
     Public Sub Clone(ByVal v_mdlAcs As CBaseList)
-        m_oLogger.DmpTrace(ETraceIO.EnterFunc, Me)
+        m_oLogger.DmpTrace(ETraceIO.TRACE_IN, Me)
 
         With m_lstMdlList
             Dim iCnt As Integer
@@ -566,7 +566,7 @@ Public Class CBaseList
                 v_mdlAcs.AddRec(mdlData, mdlData.Key)
             Next
         End With
-        m_oLogger.DmpTrace(ETraceIO.LeaveFunc, Me)
+        m_oLogger.DmpTrace(ETraceIO.TRACE_OUT, Me)
 
     End Sub
 
@@ -589,7 +589,7 @@ Public Class CBaseList
     ''' ReverseCopy when v_bReverse is set.
     ''' </summary>
     Public Overridable Sub Copy(ByVal v_mdlAcs As CBaseList, ByVal v_bReverse As Boolean)
-        m_oLogger.DmpTrace(ETraceIO.EnterFunc, Me)
+        m_oLogger.DmpTrace(ETraceIO.TRACE_IN, Me)
 
         If v_bReverse Then
             ReverseCopy(v_mdlAcs)
@@ -607,7 +607,7 @@ Public Class CBaseList
                 Next
             End With
         End If
-        m_oLogger.DmpTrace(ETraceIO.LeaveFunc, Me)
+        m_oLogger.DmpTrace(ETraceIO.TRACE_OUT, Me)
 
     End Sub
     ''' <summary>
@@ -706,7 +706,7 @@ Public Class CBaseList
     'ƒŒƒR[ƒh’Ç‰Á
     '----------------------------
     Public Overridable Sub AddList(ByVal v_acsMdlList As CBaseList)
-        m_oLogger.DmpTrace(ETraceIO.EnterFunc, Me)
+        m_oLogger.DmpTrace(ETraceIO.TRACE_IN, Me)
 
         With v_acsMdlList
             Dim mdlData As CBaseElm
@@ -716,7 +716,7 @@ Public Class CBaseList
             Next
         End With
 
-        m_oLogger.DmpTrace(ETraceIO.LeaveFunc, Me)
+        m_oLogger.DmpTrace(ETraceIO.TRACE_OUT, Me)
     End Sub
     ''' <summary>
     ''' Elements with IsInvalid set are skipped.
@@ -736,7 +736,7 @@ Public Class CBaseList
     ''' Copies are added with an empty key.
     ''' </summary>
     Public Sub AddListWithCopy(ByVal v_acsMdlList As CBaseList)
-        m_oLogger.DmpTrace(ETraceIO.EnterFunc, Me)
+        m_oLogger.DmpTrace(ETraceIO.TRACE_IN, Me)
 
         With v_acsMdlList
             Dim mdlData As CBaseElm
@@ -747,7 +747,7 @@ Public Class CBaseList
             Next
         End With
 
-        m_oLogger.DmpTrace(ETraceIO.LeaveFunc, Me)
+        m_oLogger.DmpTrace(ETraceIO.TRACE_OUT, Me)
     End Sub
 
     Public Sub AddListWithoutKey(ByVal v_acsMdlList As CBaseList)
@@ -785,7 +785,7 @@ Public Class CBaseList
         Me.AddInfoByNode(v_ndRoot)
     End Sub
     Public Sub AddInfoByNode(ByVal v_ndRoot As NodeTree)
-        m_oLogger.DmpTrace(ETraceIO.EnterFunc, Me)
+        m_oLogger.DmpTrace(ETraceIO.TRACE_IN, Me)
 
         If IsNothing(v_ndRoot) Then
             Exit Sub
@@ -796,7 +796,7 @@ Public Class CBaseList
                 Dim ndChild As Node = .Item(i)
 
                 ' Only tag nodes become elements; other child nodes are ignored.
-                If ndChild.NodeKind <> Node.Kind.TAG_TYPE Then
+                If ndChild.NodeKind <> Node.Kind.Group Then
                     Continue For
                 End If
 
@@ -811,7 +811,7 @@ Public Class CBaseList
             Next
         End With
 
-        m_oLogger.DmpTrace(ETraceIO.LeaveFunc, Me)
+        m_oLogger.DmpTrace(ETraceIO.TRACE_OUT, Me)
     End Sub
 
     '----------------------------
@@ -826,7 +826,7 @@ Public Class CBaseList
     End Sub
     'ƒŒƒR[ƒhƒŠƒXƒgƒZƒbƒgw`ax
     Public Sub GetLinkMdl(ByVal v_acsData As CBaseList)
-        m_oLogger.DmpTrace(ETraceIO.EnterFunc, Me)
+        m_oLogger.DmpTrace(ETraceIO.TRACE_IN, Me)
 
         Dim sKey As String
         For iCnt As Integer = 0 To m_saKeyList.Length - 1
@@ -838,12 +838,12 @@ Public Class CBaseList
             End If
         Next
 
-        m_oLogger.DmpTrace(ETraceIO.LeaveFunc, Me)
+        m_oLogger.DmpTrace(ETraceIO.TRACE_OUT, Me)
     End Sub
     'ŽéŒ¾‚É•R‚­ƒŒƒR[ƒh‚Ì•K—vî•ñew
 
     Public Sub GetLinkMdlMulti(ByVal v_mdlParent As CBaseElm)
-        m_oLogger.DmpTrace(ETraceIO.EnterFunc, Me)
+        m_oLogger.DmpTrace(ETraceIO.TRACE_IN, Me)
 
         Dim sKey As String
         For iCnt As Integer = 0 To m_saKeyList.Length - 1
@@ -855,7 +855,7 @@ Public Class CBaseList
             End If
         Next
 
-        m_oLogger.DmpTrace(ETraceIO.LeaveFunc, Me)
+        m_oLogger.DmpTrace(ETraceIO.TRACE_OUT, Me)
     End Sub
 
 
@@ -1006,7 +1006,7 @@ Public Class CBaseList
     ''' A failure on one element is swallowed, and the remaining elements are still processed.
     ''' </summary>
     Public Sub SetMdlLink()
-        m_oLogger.DmpTrace(ETraceIO.EnterFunc, Me)
+        m_oLogger.DmpTrace(ETraceIO.TRACE_IN, Me)
 
         With Me
             For iCnt As Integer = 0 To .Count - 1
@@ -1019,14 +1019,14 @@ Public Class CBaseList
             Next
         End With
 
-        m_oLogger.DmpTrace(ETraceIO.LeaveFunc, Me)
+        m_oLogger.DmpTrace(ETraceIO.TRACE_OUT, Me)
     End Sub
 
     ''' <summary>
     ''' Not guarded, so an exception stops the loop at that element.
     ''' </summary>
     Public Sub SetMdlLinkByNm()
-        m_oLogger.DmpTrace(ETraceIO.EnterFunc, Me)
+        m_oLogger.DmpTrace(ETraceIO.TRACE_IN, Me)
 
         With Me
             For iCnt As Integer = 0 To .Count - 1
@@ -1035,7 +1035,7 @@ Public Class CBaseList
             Next
         End With
 
-        m_oLogger.DmpTrace(ETraceIO.LeaveFunc, Me)
+        m_oLogger.DmpTrace(ETraceIO.TRACE_OUT, Me)
     End Sub
 
     '----------------------------
@@ -1069,12 +1069,12 @@ Public Class CBaseList
     '----------------------------
 
     Public Function SetMdlKeyToXmlNode(ByVal v_TblNm As String) As NodeTree
-        m_oLogger.DmpTrace(ETraceIO.EnterFunc, Me)
+        m_oLogger.DmpTrace(ETraceIO.TRACE_IN, Me)
 
         Dim ndData As NodeArray = New NodeArray( _
                                   v_TblNm, _
                                   "KEY", _
-                                  NodeArray.AryDtKind.STR_TYPE)
+                                  NodeArray.AryDtKind.DataAry)
 
         For Each mdlData As CBaseElm In m_lstMdlList
             ndData.AddData(mdlData.Key)
@@ -1484,7 +1484,7 @@ Public Class CBaseList
     Protected Overridable ReadOnly Property RootNodeKind() As Node.Kind
 
         Get
-            RootNodeKind = Node.Kind.TAG_GROUP
+            RootNodeKind = Node.Kind.Group
         End Get
 
     End Property
@@ -1492,7 +1492,7 @@ Public Class CBaseList
     Protected Overridable ReadOnly Property AryDtKind() As NodeArray.AryDtKind
 
         Get
-            AryDtKind = NodeArray.AryDtKind.TAGGROUP_TYPE
+            AryDtKind = NodeArray.AryDtKind.GroupAry
         End Get
 
     End Property

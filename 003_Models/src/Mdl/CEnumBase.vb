@@ -121,21 +121,21 @@ Namespace Mdl
 			Public Overrides Sub SetInfoToNode( _
 					ByVal v_ndGroup As NodeGroup)
 
-				m_oLogger.DmpTrace(ETraceIO.START, Me)
+				m_oLogger.DmpTrace(ETraceIO.TRACE_IN, Me)
 
 				MyBase.SetInfoToNode(v_ndGroup)
 
 				v_ndGroup.AddData("IS_GEN", CStr(m_bIsGen))
 				v_ndGroup.AddData("VALUE", m_sValue)
 
-				m_oLogger.DmpTrace(ETraceIO.FINISH, Me)
+				m_oLogger.DmpTrace(ETraceIO.TRACE_OUT, Me)
 
 			End Sub
 
 			Public Overrides Sub GetInfoByNode( _
 					ByVal v_ndGroup As NodeTree)
 
-				m_oLogger.DmpTrace(ETraceIO.START, Me)
+				m_oLogger.DmpTrace(ETraceIO.TRACE_IN, Me)
 
 				MyBase.GetInfoByNode(v_ndGroup)
 
@@ -144,7 +144,7 @@ Namespace Mdl
 				m_bIsGen = CBool(v_ndGroup.GetChildVal("IS_GEN"))
 				m_sValue = v_ndGroup.GetChildVal("VALUE")
 
-				m_oLogger.DmpTrace(ETraceIO.FINISH, Me)
+				m_oLogger.DmpTrace(ETraceIO.TRACE_OUT, Me)
 
 			End Sub
 
@@ -176,7 +176,7 @@ Namespace Mdl
 
 				Dim mdlData As CEnumBase.ValInf
 
-				m_oLogger.DmpTrace(ETraceIO.START, Me)
+				m_oLogger.DmpTrace(ETraceIO.TRACE_IN, Me)
 
 				MyBase.Copy(v_mdlData)
 
@@ -188,7 +188,7 @@ Namespace Mdl
 					.m_sValue = Me.m_sValue
 				End With
 
-				m_oLogger.DmpTrace(ETraceIO.FINISH, Me)
+				m_oLogger.DmpTrace(ETraceIO.TRACE_OUT, Me)
 
 			End Sub
 
@@ -514,7 +514,7 @@ Namespace Mdl
 
 			Dim mdlData As CEnumBase
 
-			m_oLogger.DmpTrace(ETraceIO.START, Me)
+			m_oLogger.DmpTrace(ETraceIO.TRACE_IN, Me)
 
 			MyBase.Copy(v_mdlData)
 
@@ -532,7 +532,7 @@ Namespace Mdl
 				.m_acsValList.SetParent(mdlData)
 			End With
 
-			m_oLogger.DmpTrace(ETraceIO.FINISH, Me)
+			m_oLogger.DmpTrace(ETraceIO.TRACE_OUT, Me)
 
 		End Sub
 

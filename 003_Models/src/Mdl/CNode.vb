@@ -581,7 +581,7 @@ Namespace Mdl
             If m_sUpdateTime.Length > 0 Then .AddData("UPDATE_TIME", m_sUpdateTime)
 
             ' The CONTS array is written even when there are no children.
-            Dim ndaConts As NodeArray = New NodeArray("CONTS", "REC", NodeArray.AryDtKind.Array)
+            Dim ndaConts As NodeArray = New NodeArray("CONTS", "REC", NodeArray.AryDtKind.GroupAry)
             .AddChild(ndaConts)
 
             ' Every child must be a CComponent, or the loop throws InvalidCastException.

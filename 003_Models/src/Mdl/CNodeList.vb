@@ -128,7 +128,7 @@ Public Class CNodeList
 
     '要素追加
     Public Overrides Sub AddRec(ByVal v_mdlData As CBaseElm)
-        m_oLogger.DmpTrace(CLogMgr.ETraceIO.INPUT, Me)
+        m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
         Dim recData As CNode = v_mdlData
         'Id採番
         pInitId(recData)
@@ -138,7 +138,7 @@ Public Class CNodeList
         Else
             MyBase.AddRec(recData)
         End If
-        m_oLogger.DmpTrace(CLogMgr.ETraceIO.OUTPUT, Me)
+        m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
     End Sub
     Public Overrides Sub AddRecTo(ByVal v_mdlData As CBaseElm, ByVal v_iIdx As Integer)
         Dim recData As CNode = v_mdlData
@@ -255,7 +255,7 @@ Public Class CNodeList
 
     '指定ディレクトリからXMLを読み込む
     Public Sub LoadXmlFrom(ByVal v_sXmlPath As String)
-        m_oLogger.DmpTrace(CLogMgr.ETraceIO.INPUT, Me)
+        m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
         Dim oXml As New Util.CXml
         Dim oRoot As CXml.NodeTree = oXml.LoadData(v_sXmlPath)
         '2010/11/19 CXmlライブラリの仕様変更によりrootノードは常に返される用になった。
@@ -267,7 +267,7 @@ Public Class CNodeList
                 GetInfoByNode(oRoot)
             End If
         End If
-        m_oLogger.DmpTrace(CLogMgr.ETraceIO.OUTPUT, Me)
+        m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
     End Sub
 
     'データをXMLファイルから生成し、データに追加する(input モデル)

@@ -60,13 +60,13 @@ Namespace Mdl
         End Property
 
         Public Overrides Sub Copy(v_mdlData As CBaseElm)
-            m_oLogger.DmpTrace(ETraceIO.CALL_IN, Me)
+            m_oLogger.DmpTrace(ETraceIO.TRACE_IN, Me)
             MyBase.Copy(v_mdlData)
             Dim recElm As CSubElm = CType(v_mdlData, CSubElm)
             ' The argument is given this element's parent and list, not the other way round.
             recElm.ParentRec = Me.ParentRec
             recElm.ParentList = Me.ParentList
-            m_oLogger.DmpTrace(ETraceIO.CALL_OUT, Me)
+            m_oLogger.DmpTrace(ETraceIO.TRACE_OUT, Me)
         End Sub
 
         Public Overrides Function ChkNmDup(ByVal v_sNm As String) As Boolean

@@ -141,7 +141,7 @@ Namespace Mdl
         End Sub
 
         Public Overrides Function ChkDiff(v_mdlAcs As CBaseList) As Boolean
-            Me.m_oLogger.DmpTrace(ETraceIO.CALL_IN, Me)
+            Me.m_oLogger.DmpTrace(ETraceIO.TRACE_IN, Me)
             ' In multi-language check mode any element difference counts, through the
             ' multi-language comparison.
             If CMainCtrl.MultiLangDiffChk Then

@@ -757,7 +757,7 @@ Namespace Mdl
 		''' <param name="v_ndGroup">Node Information which data is set</param>
 		''' <remarks></remarks>
 		Public Overrides Sub SetInfoToNode(ByVal v_ndGroup As Utility.CXml.NodeGroup)
-			m_oLogger.DmpTrace(Utility.CLogMgr.ETraceIO.Entry, Me)
+			m_oLogger.DmpTrace(Utility.CLogMgr.ETraceIO.TRACE_IN, Me)
 			MyBase.SetInfoToNode(v_ndGroup)
 			With v_ndGroup
 				.AddData("INPUT_MODE", m_eInputMode)
@@ -796,7 +796,7 @@ Namespace Mdl
 				Dim aryAllPttrn As String() = m_tblPttrn.MakeStrAry(DELIMITER)
 				.AddStrAryAsNodeAry(aryAllPttrn, "VAR_SETTINGS")
 			End With
-			m_oLogger.DmpTrace(Utility.CLogMgr.ETraceIO.Exit, Me)
+			m_oLogger.DmpTrace(Utility.CLogMgr.ETraceIO.TRACE_OUT, Me)
 		End Sub
 		'-----------------------------------------------------------
 		''' <summary>
@@ -805,7 +805,7 @@ Namespace Mdl
 		''' <param name="v_ndGroup">Node group</param>
 		''' <remarks></remarks>
 		Public Overrides Sub GetInfoByNode(ByVal v_ndGroup As Utility.CXml.NodeTree)
-			m_oLogger.DmpTrace(Utility.CLogMgr.ETraceIO.Entry, Me)
+			m_oLogger.DmpTrace(Utility.CLogMgr.ETraceIO.TRACE_IN, Me)
 			MyBase.GetInfoByNode(v_ndGroup)
 			With v_ndGroup
 				' When the current element name is absent, the fallback name is read instead.
@@ -901,7 +901,7 @@ Namespace Mdl
 				' After loading, the previous default equals the loaded default.
 				m_sBefDefVal = m_sDefVal
 			End With
-			m_oLogger.DmpTrace(Utility.CLogMgr.ETraceIO.Exit, Me)
+			m_oLogger.DmpTrace(Utility.CLogMgr.ETraceIO.TRACE_OUT, Me)
 		End Sub
 
 		'-----------------------------------------------------------

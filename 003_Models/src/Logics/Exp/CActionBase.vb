@@ -430,7 +430,7 @@ Namespace Logics.Exp
                 .Txt = recTgt.ExpSymbol
                 .GrpItem = recTgt.MakeViewItemByGrp()
 Os_End:
-                .SetImageAsFill( bmp, TypeSC.kcEmMarginOfTextAndPicture )
+                .SetImageAsFill( bmp, .TextMargin )
             End With
 
         End Sub
@@ -578,7 +578,7 @@ Os_End:
 
         Public Function GetBgItem( ByVal v_szSize As Size ) As BoxView.CElm
             Dim oBoxItem As New BoxView.CElmBox
-            oBoxItem.Shape = BoxView.CElmBox.ShapeMode.RECT
+            oBoxItem.Shape = BoxView.CElmBox.ShapeMode.RECTANGLE
             oBoxItem.Size = v_szSize
             oBoxItem.BgColor = Me.GetViewBgColor()
             oBoxItem.NoBg = False
@@ -726,11 +726,11 @@ Os_End:
 			End Function
 
             ''' <summary>
-            ''' By default the item is a light-yellow rhombus.
+            ''' By default the item is a light-yellow rectangle.
             ''' </summary>
             Public Sub New()
                 Me.BgColor = Color.LightYellow
-                Shape = BoxView.CElmBox.ShapeMode.RHOMBUS
+                Shape = BoxView.CElmBox.ShapeMode.RECTANGLE
             End Sub
 		End Class
 	End Class

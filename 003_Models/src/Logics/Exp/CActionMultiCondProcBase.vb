@@ -519,7 +519,7 @@ Namespace Logics.Exp
         ' The loop stops one column before the action column, so action cells keep their default
         ' alignment.
         For iClm As Integer = 0 To iTargetCnt + iSettingCnt
-          Call elmTbl.SetAlign(idxRow, iClm, BoxView.CElmTable.ETextAlign.VC_R)
+          Call elmTbl.SetAlign(idxRow, iClm, BoxView.CElmTable.ETextAlign.MIDDLE_RIGHT)
         Next
       Next
 

@@ -438,7 +438,7 @@ Namespace Logics.Exp
                 Dim nL As Util.CXml.NodeArray = .AddArrayOfArray("SETTING_PTRN")
                 With m_oSettingTbl
                     For ifor_Ptrn As Integer = 0 To .RowCnt - 1
-                        Dim nRec As Util.CXml.NodeArray = nL.AddArray("REC", Util.CXml.NodeArray.AryDtKind.SMPL)
+                        Dim nRec As Util.CXml.NodeArray = nL.AddArray("REC", Util.CXml.NodeArray.AryDtKind.DataAry)
                         Dim sList() As String = m_oSettingTbl.GetRow(ifor_Ptrn)
                         nRec.AddStrAry(sList)
                     Next ifor_Ptrn

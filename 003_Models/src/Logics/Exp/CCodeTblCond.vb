@@ -505,7 +505,7 @@ Public Class CCodeTblCond
       Dim ndArySel As NodeArray = v_ndGroup.AddArrayOfArray("SELECTION")
       ' Each row is stored as one "REC" array, with one group per cell in column order.
       For iRow As Integer = 0 To PtrnCnt - 1
-         Dim ndArySelRow As NodeArray = ndArySel.AddArray("REC", NodeArray.AryDtKind.GROUP)
+         Dim ndArySelRow As NodeArray = ndArySel.AddArray("REC", NodeArray.AryDtKind.GroupAry)
          For iClm As Integer = 0 To TargetCnt - 1
             Me.Cond(iRow, iClm).SetInfoToNode(ndArySelRow.AddGroup())
          Next

@@ -1706,7 +1706,7 @@ Namespace Logics.Exp
                         .Shape = BoxView.CElmBox.ShapeMode.Oval
                         .BgColor = Me.pGetBgColor()
                     Else
-                        .Shape = BoxView.CElmBox.ShapeMode.Diamond
+                        .Shape = BoxView.CElmBox.ShapeMode.SIDE_ARC
                         .IsDoubleFrame = True
                         If Me.StateKind = CElmState.EStateKind.ORIGIN Then
                             .BgColor = CCommon.GetColor("d1e8ff")
@@ -1746,9 +1746,7 @@ Namespace Logics.Exp
                 MyBase.SetInfoToNode(v_ndGroup)
                 With v_ndGroup
                     .AddData("STATE_KIND", CInt(Me.m_eStateKind))
-                    With .AddGroup("PROC_EXP")
-                        Me.m_recProcExp.SetInfoToNode(.Node)
-                    End With
+                    Me.m_recProcExp.SetInfoToNode(.AddGroup("PROC_EXP"))
                 End With
             End Sub
 

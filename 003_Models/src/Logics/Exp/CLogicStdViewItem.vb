@@ -76,7 +76,7 @@ Namespace Logics.Exp
             ''' </summary>
             Public Sub ExpSet(ByVal v_oExpItem As CActionBase.CViewItem)
                 CType(v_oExpItem, BoxView.CElm).Mgr = Me.Mgr
-                v_oExpItem.Shape = BoxView.CElmBox.ShapeMode.NORMAL
+                v_oExpItem.Shape = BoxView.CElmBox.ShapeMode.RECTANGLE
                 v_oExpItem.Rect = Me.ClientRelArea
                 With m_oItemGrp
                     .Mgr = Me.Mgr
@@ -140,7 +140,7 @@ Namespace Logics.Exp
             End Sub
             Public Sub New()
                 Me.BgColor = Color.LightYellow
-                MyBase.Shape = BoxView.CElmBox.ShapeMode.ROUND
+                MyBase.Shape = BoxView.CElmBox.ShapeMode.ROUNDED_RECT
                 MyBase.RoundArcW = 20
                 MyBase.LabelTxtAutoSize = False
             End Sub

@@ -219,9 +219,9 @@ Namespace Mdl.Behavior
                 .SetDeclare(Me.Nm, Me.Arg, Me.PreAttr, Me.PostAttr)
                 .InnerCode = sInner
                 If Me.IsStatic() Then
-                    .Scope = EScope.Static
+                    .Scope = EScope.SC_PRIVATE
                 Else
-                    .Scope = EScope.Dynamic
+                    .Scope = EScope.SC_PUBLIC
                 End If
             End With
             v_oRepStack.Pop()

@@ -392,7 +392,7 @@ Public Class CRect : Inherits CFigure
 	''' <param name="v_ndGroup">[Set/Get:CXml.Node]Node value is set</param>
 	''' <remarks></remarks>
 	Public Overrides Sub SetInfoToNode(ByVal v_ndGroup As CXml.NodeGroup)
-		m_oLogger.DmpTrace(CLogMgr.ETraceIO.MTHD_I, Me)	'it is not push/pop log
+		m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)	'it is not push/pop log
 		MyBase.SetInfoToNode(v_ndGroup)
 
 		With m_tanRectangle
@@ -410,14 +410,14 @@ Public Class CRect : Inherits CFigure
 		'ARW output
 		v_ndGroup.AddData("OUT_ARW", m_acsPosDirOutList.GetKeyByCommaAry())
 
-		m_oLogger.DmpTrace(CLogMgr.ETraceIO.MTHD_O, Me)	'it is not push/pop log
+		m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)	'it is not push/pop log
 	End Sub
 
 	''' <summary>Funtion to get model data from XML Node</summary>
 	''' <param name="v_ndGroup">[Set/Get:CXml.Node]Node value is set</param>
 	''' <remarks></remarks>
 	Public Overrides Sub GetInfoByNode(ByVal v_ndGroup As Util.CXml.NodeTree)
-		m_oLogger.DmpTrace(CLogMgr.ETraceIO.MTHD_I, Me)	'it is not push/pop log
+		m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)	'it is not push/pop log
 
 		MyBase.GetInfoByNode(v_ndGroup)
 
@@ -452,7 +452,7 @@ Public Class CRect : Inherits CFigure
 			m_acsPosDirOutList.GetMdlKey(v_ndGroup, "POS_OUT_LIST")
 		End If
 		nd = Nothing
-		m_oLogger.DmpTrace(CLogMgr.ETraceIO.MTHD_O, Me)	'it is not push/pop log
+		m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)	'it is not push/pop log
 
 	End Sub
 
@@ -474,7 +474,7 @@ Public Class CRect : Inherits CFigure
 	''' <summary>Copy property(Different)</summary>
 	''' <param name="v_mdlData">Property to Copy</param>
 	Public Overrides Sub Copy(ByVal v_mdlData As CBaseElm)
-		m_oLogger.DmpTrace(CLogMgr.ETraceIO.MTHD_I, Me)	'it is not push/pop log
+		m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)	'it is not push/pop log
 		MyBase.Copy(v_mdlData)
 		Dim recData As CRect
 
@@ -488,7 +488,7 @@ Public Class CRect : Inherits CFigure
 		m_acsPosDirOutList.Clone(recData.m_acsPosDirOutList)
 
 		recData = Nothing
-		m_oLogger.DmpTrace(CLogMgr.ETraceIO.MTHD_O, Me)	'it is not push/pop log
+		m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)	'it is not push/pop log
 
 	End Sub
 
@@ -549,7 +549,7 @@ Public Class CRect : Inherits CFigure
 
 	Public Overloads Sub SetMdlLink(ByVal v_acsPosDirList As CLineList)
 		'connect dir area from/to
-		m_oLogger.DmpTrace(CLogMgr.ETraceIO.MTHD_I, Me)	'it is not push/pop log
+		m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)	'it is not push/pop log
 		MyBase.SetMdlLink()
 
 		' The in-list is resolved against v_acsPosDirList first, and then each found arrow gets
@@ -567,7 +567,7 @@ Public Class CRect : Inherits CFigure
 				CType(.GetElm(ii), CLine).PosAreaFrom = Me
 			Next
 		End With
-		m_oLogger.DmpTrace(CLogMgr.ETraceIO.MTHD_O, Me)	'it is not push/pop log
+		m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)	'it is not push/pop log
 	End Sub
 
 
@@ -649,7 +649,7 @@ Public Class CRect : Inherits CFigure
 				Dim itmChild As CElm = .ChildItemGet(ii)	'Area Item
 				' Only box children that are not memo items are treated as CRect. The call
 				' recurses through every nested box.
-				If itmChild.ItemKind <> CElm.EItemKind.BOX Then Continue For
+				If itmChild.ItemKind <> CElm.EItemKind.BLOCK Then Continue For
 				If itmChild.IsMemoItem = True Then Continue For		'memo item
 				Dim recChild As CRect = CType(itmChild.LinkObj, CRect)
 				recChild.ReflectToDispObjWithChild()
@@ -659,13 +659,13 @@ Public Class CRect : Inherits CFigure
 	End Sub
 
 	Public Overloads Sub ReflectItemLink()
-		' Incoming arrows attach at the box's right centre and outgoing arrows at its left centre.
+		' Incoming arrows are linked by their end and outgoing arrows by their start.
 		For Each recWk As CLine In Me.PosDirInList
-			Me.DispItemAsBox.LinkWithArrow(CType(recWk.DispItem, CElmLine), TField.EArrowLinkEdge.RIGHT_CENTER)
+			Me.DispItemAsBox.LinkWithArrow(CType(recWk.DispItem, CElmLine), TField.EArrowLinkEdge.EndOfArrow)
 		Next
 
 		For Each recWk As CLine In Me.PosDirOutList
-			Me.DispItemAsBox.LinkWithArrow(CType(recWk.DispItem, CElmLine), TField.EArrowLinkEdge.LEFT_CENTER)
+			Me.DispItemAsBox.LinkWithArrow(CType(recWk.DispItem, CElmLine), TField.EArrowLinkEdge.StartOfArrow)
 		Next
 	End Sub
 

@@ -351,7 +351,7 @@ Partial Public MustInherit Class CFigure
       If IsNothing(v_ndGroup.GetChild("LINK_DATA")) = False Then
         ' Only a parameter node carries the key. Any other node kind leaves the previous key in
         ' place.
-        If .GetChild("LINK_DATA").NodeKind = Util.CXml.Node.Kind.PARAMETER Then
+        If .GetChild("LINK_DATA").NodeKind = Util.CXml.Node.Kind.Data Then
           m_sLinkDataKey = .GetChildVal("LINK_DATA")
         End If
       End If
@@ -419,7 +419,7 @@ Partial Public MustInherit Class CFigure
 
 #Region "クローンデータのコピー"
   Public Overrides Sub Copy(ByVal v_mdlData As CBaseElm)
-    m_oLogger.DmpTrace(CLogMgr.ETraceIO.I, Me)
+    m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
 
     MyBase.Copy(v_mdlData)
 
@@ -436,7 +436,7 @@ Partial Public MustInherit Class CFigure
       .m_bEditAreaIsMaxized = m_bEditAreaIsMaxized
     End With
 
-    m_oLogger.DmpTrace(CLogMgr.ETraceIO.O, Me)
+    m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
   End Sub
 #End Region
 

@@ -50,17 +50,17 @@ Namespace Mdl.Pos
         ''' <returns>存していた場合はそのリンクデータを,無ければNothng</returns>
         Public Overridable Overloads Function GetLinkRecByKey(ByVal v_sKey As String) As CBaseElm
 
-            m_oLogger.DmpTrace(CLogMgr.ETraceIO._IN, Me)
+            m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
             For iRecIdx As Integer = 0 To Me.Count - 1
                 Dim rec As CFigure = CType(GetElm(iRecIdx), CFigure)
                 ' Every figure must have link data here, because its Key is read without a check
                 ' for Nothing.
                 If rec.LinkData.Key = v_sKey Then
-                    m_oLogger.DmpTrace(CLogMgr.ETraceIO._OUT, Me)
+                    m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
                     Return rec.LinkData
                 End If
             Next
-            m_oLogger.DmpTrace(CLogMgr.ETraceIO._OUT, Me)
+            m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
             Return Nothing
         End Function
         ''' <summary>
@@ -138,17 +138,17 @@ Namespace Mdl.Pos
         ''' <returns>図形</returns>
         Public Function GetRecByLinkData(ByVal v_oLinkData As CBaseElm) As CFigure
 
-            m_oLogger.DmpTrace(CLogMgr.ETraceIO._IN, Me)
+            m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
             Dim recItem As CFigure = Nothing
             For iRecIdx As Integer = 0 To Me.Count - 1
                 recItem = CType(GetElm(iRecIdx), CFigure)
                 If IsNothing(recItem.LinkData) = False AndAlso _
                     recItem.LinkData.Equals(v_oLinkData) Then
-                    m_oLogger.DmpTrace(CLogMgr.ETraceIO._OUT, Me)
+                    m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
                     Return recItem
                 End If
             Next
-            m_oLogger.DmpTrace(CLogMgr.ETraceIO._OUT, Me)
+            m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
             Return Nothing
         End Function
         ''' <summary>
@@ -162,7 +162,7 @@ Namespace Mdl.Pos
         ''' </remarks>
         Public Function RemoveByLinkData(ByVal v_oLinkData As Object) As CFigure
 
-            m_oLogger.DmpTrace(CLogMgr.ETraceIO._IN, Me)
+            m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
             ' Matches are collected first and removed afterwards, because removing inside the
             ' index loop would skip elements.
             Dim recRemoveList As New CList()
@@ -170,7 +170,7 @@ Namespace Mdl.Pos
             For iRecIdx As Integer = 0 To Me.Count - 1
                 recPosRec = CType(GetElm(iRecIdx), CFigure)
                 If (recPosRec.LinkData.Equals(v_oLinkData) = True) Then
-                    m_oLogger.DmpTrace(CLogMgr.ETraceIO._OUT, Me)
+                    m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
                     'リストに追加
                     recRemoveList.Add(recPosRec, Nothing)
                 End If
@@ -189,7 +189,7 @@ Namespace Mdl.Pos
             End With
             recRemoveList.Clear()
             recRemoveList = Nothing
-            m_oLogger.DmpTrace(CLogMgr.ETraceIO._OUT, Me)
+            m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
             ' When several figures were removed, the last one removed is returned.
             Return recPosRec
         End Function
@@ -240,7 +240,7 @@ Namespace Mdl.Pos
         ''' </summary>
         ''' <param name="v_acsMdl">一覧リスト</param>
         Public Sub MakeLinkDtList(ByVal v_acsMdl As CBaseList)
-            m_oLogger.DmpTrace(CLogMgr.ETraceIO._IN, Me)
+            m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
             ' The target list is cleared first. Each linked data is then added once, in figure
             ' order, even if several figures point at it.
             v_acsMdl.ClearRec()
@@ -252,7 +252,7 @@ Namespace Mdl.Pos
                     v_acsMdl.AddRec(recPosRec.LinkData)
                 End If
             Next
-            m_oLogger.DmpTrace(CLogMgr.ETraceIO._OUT, Me)
+            m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
         End Sub
         ''' <summary>
         ''' 親とリンクデータを一通り設定する
@@ -291,7 +291,7 @@ Namespace Mdl.Pos
         Public Sub ReflectItemLink()
             For Each recPosRect As CFigure In Me
                 ' Only RECT figures have item links to reflect, and they are cast to CRect.
-                If recPosRect.PosKind = ERecKind.RECT Then
+                If recPosRect.PosKind = CFigure.EPosKind.AREA Then
                     CType(recPosRect, CRect).ReflectItemLink()
                 End If
             Next

@@ -16,7 +16,7 @@ Namespace Mdl.Pos
         Private m_oLogger As Util.CLogMgr.Logger = CMainCtrl.GetLogger("MdlAcs.Pos.Dir.Rec")
 
         ''' <summary>既定のラインの描画モード</summary>
-        Private Shared ms_DefLineMode As BoxView.CElmLine.ECurveMode = BoxView.CElmLine.ECurveMode.STRAIGHT
+        Private Shared ms_DefLineMode As BoxView.CElmLine.ECurveMode = BoxView.CElmLine.ECurveMode.StraightLine
 
         ''' <summary>既定のラインの描画モード</summary>
         Public Shared Property DefLineMode() As BoxView.CElmLine.ECurveMode
@@ -258,14 +258,14 @@ Namespace Mdl.Pos
         ''' <param name="v_pntaPosAry"></param>
         ''' <remarks></remarks>
         Public Sub UpdatePos(ByVal v_pntaPosAry() As Point)
-            m_oLogger.DmpTrace(CLogMgr.ETraceIO.Fm1In, Me)
+            m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
             ' Copies element by element into a new array, so later changes to the caller's array
             ' do not reach this line. An empty argument gives an empty point array.
             ReDim m_poaPoint(0 To v_pntaPosAry.Length - 1)
             For iIdx As Integer = 0 To v_pntaPosAry.Length - 1
                 m_poaPoint(iIdx) = v_pntaPosAry(iIdx)
             Next
-            m_oLogger.DmpTrace(CLogMgr.ETraceIO.Fm1Out, Me)
+            m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
         End Sub
 
         ''' <summary>
@@ -416,7 +416,7 @@ Namespace Mdl.Pos
         ''' <param name="v_ndGroup"></param>
         ''' <remarks></remarks>
         Public Overrides Sub SetInfoToNode(ByVal v_ndGroup As Util.CXml.NodeGroup)
-            m_oLogger.DmpTrace(CLogMgr.ETraceIO.Fm1In, Me)
+            m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
             ' Ends are written by key through pSetInfoToXmlNodeAsKey. GetInfoByNode reads back
             ' only the number.
             MyBase.SetInfoToNode(v_ndGroup)
@@ -449,7 +449,7 @@ Namespace Mdl.Pos
                 ' ラインの取り回し
                 .AddData("LINE_KIND", CStr(CInt(m_eLineKind)))
             End With
-            m_oLogger.DmpTrace(CLogMgr.ETraceIO.Fm1Out, Me)
+            m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
         End Sub
 
 
@@ -459,7 +459,7 @@ Namespace Mdl.Pos
         ''' <param name="v_ndGroup"></param>
         ''' <remarks></remarks>
         Public Overrides Sub GetInfoByNode(ByVal v_ndGroup As Util.CXml.NodeTree)
-            m_oLogger.DmpTrace(CLogMgr.ETraceIO.Fm1In, Me)
+            m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
             MyBase.GetInfoByNode(v_ndGroup)
             ' 始端オブジェクト管理項目取得
             If v_ndGroup.GetChildVal("AREA_FROM").Length > 0 Then
@@ -505,7 +505,7 @@ Namespace Mdl.Pos
                     m_eLineKind = CType(CInt(.GetChildVal("LINE_KIND")), Mdl.Pos.CLine.ELineKind)
                 End If
             End With
-            m_oLogger.DmpTrace(CLogMgr.ETraceIO.Fm1Out, Me)
+            m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
         End Sub
 
         ''' <summary>
@@ -550,7 +550,7 @@ Namespace Mdl.Pos
         ''' <param name="v_mdlData"></param>
         ''' <remarks></remarks>
         Public Overrides Sub Copy(ByVal v_mdlData As CBaseElm)
-            m_oLogger.DmpTrace(CLogMgr.ETraceIO.Fm1In, Me)
+            m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
             ' Data flows from this object into the argument, which is the destination.
             Dim mdlLine As Mdl.Pos.CLine = CType(v_mdlData, Mdl.Pos.CLine)
             Call MyBase.Copy(mdlLine)
@@ -569,7 +569,7 @@ Namespace Mdl.Pos
                 .m_eLineKind = m_eLineKind
                 .m_oTmpCmb = m_oTmpCmb
             End With
-            m_oLogger.DmpTrace(CLogMgr.ETraceIO.Fm1Out, Me)
+            m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
         End Sub
 
         ''' <summary>
@@ -711,11 +711,11 @@ Namespace Mdl.Pos
                 If PosAreaFrom IsNot Nothing Then
                     ' Requires DispItem to be set and each end box's DispItem to be a CElmBox.
                     .LinkBlockStart = CType(PosAreaFrom.DispItem, BoxView.CElmBox)
-                    PosAreaFrom.DispItemAsBox.LinkArrowAdd(CType(DispItem, BoxView.CElmLine), BoxView.TField.EArrowLinkEdge.OUT_EDGE)
+                    PosAreaFrom.DispItemAsBox.LinkArrowAdd(CType(DispItem, BoxView.CElmLine), BoxView.TField.EArrowLinkEdge.StartOfArrow)
                 End If
                 If PosAreaTo IsNot Nothing Then
                     .LinkBlockEnd = CType(PosAreaTo.DispItem, BoxView.CElmBox)
-                    PosAreaTo.DispItemAsBox.LinkArrowAdd(CType(DispItem, BoxView.CElmLine), BoxView.TField.EArrowLinkEdge.IN_EDGE)
+                    PosAreaTo.DispItemAsBox.LinkArrowAdd(CType(DispItem, BoxView.CElmLine), BoxView.TField.EArrowLinkEdge.EndOfArrow)
                 End If
             End With
         End Sub
@@ -799,11 +799,11 @@ Namespace Mdl.Pos
                         ' Reads the shared default at the time of the call.
                         .CurveMode = ms_DefLineMode
                     Case CLine.ELineKind.STRAIGHT
-                        .CurveMode = BoxView.CElmLine.ECurveMode.STRAIGHT
+                        .CurveMode = BoxView.CElmLine.ECurveMode.StraightLine
                     Case CLine.ELineKind.TWO_LINES
-                        .CurveMode = BoxView.CElmLine.ECurveMode.TWO_LINES
+                        .CurveMode = BoxView.CElmLine.ECurveMode.TwoLines
                     Case CLine.ELineKind.THREE_LINES
-                        .CurveMode = BoxView.CElmLine.ECurveMode.THREE_LINES
+                        .CurveMode = BoxView.CElmLine.ECurveMode.ThreeLines
                 End Select
             End With
         End Sub
@@ -816,10 +816,10 @@ Namespace Mdl.Pos
             ' 起点、終点からの距離を算出し、他を無視するようなコードにしないと、
             ' 矢印の側にデータが来るべきときに反対の起点終点の処理が走り、すでに存在すると判断し起点終点の判断で設定していまう?
             If Not IsNothing(PosAreaFrom) Then
-                PosAreaFrom.DispItemAsBox.LinkWithArrow(CType(DispItem, BoxView.CElmLine), BoxView.TField.EArrowLinkEdge.OUT_EDGE)
+                PosAreaFrom.DispItemAsBox.LinkWithArrow(CType(DispItem, BoxView.CElmLine), BoxView.TField.EArrowLinkEdge.StartOfArrow)
             End If
             If Not IsNothing(PosAreaTo) Then
-                PosAreaTo.DispItemAsBox.LinkWithArrow(CType(DispItem, BoxView.CElmLine), BoxView.TField.EArrowLinkEdge.IN_EDGE)
+                PosAreaTo.DispItemAsBox.LinkWithArrow(CType(DispItem, BoxView.CElmLine), BoxView.TField.EArrowLinkEdge.EndOfArrow)
             End If
             ' 領域 + ポジション
             If Not IsNothing(ParentPosArea) Then

@@ -313,7 +313,7 @@ Namespace Mdl.Subs
         ''' <param name="v_ndGroup">Xmlノード</param>
         Public Overrides Sub SetInfoToNode(ByVal v_ndGroup As CXml.NodeGroup)
 
-            m_oLogger.DmpTrace(CLogMgr.ETraceIO._IN, Me)
+            m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
             MyBase.SetInfoToNode(v_ndGroup)
             ' The node names written here must match the ones read in GetInfoByNode.
             With v_ndGroup
@@ -322,10 +322,10 @@ Namespace Mdl.Subs
                 'パラメータリスト
                 .AddChild(Me.m_acsParamList.MakeXmlNode("PARAM_LIST"))
                 'パターンテーブル
-                Dim asTmp() As String = m_tblPttrn.MakeStrAry(TABLE_ROW_DEL_VALS)
+                Dim asTmp() As String = m_tblPttrn.MakeStrAry(CSubParamInf.DELIMITER)
                 CType(v_ndGroup, CXml.NodeTree).AddStrAryAsNodeAry(asTmp, "PARAM_SET_PTTRN")
             End With
-            m_oLogger.DmpTrace(CLogMgr.ETraceIO._OUT, Me)
+            m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
         End Sub
         ''' <summary>
         ''' Xmlデータより属性取得
@@ -333,7 +333,7 @@ Namespace Mdl.Subs
         ''' <param name="v_ndGroup">Xmlノード</param>
         Public Overrides Sub GetInfoByNode(ByVal v_ndGroup As CXml.NodeTree)
 
-            m_oLogger.DmpTrace(CLogMgr.ETraceIO._IN, Me)
+            m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
             MyBase.GetInfoByNode(v_ndGroup)
             With v_ndGroup
                 'デフォルト値
@@ -342,9 +342,9 @@ Namespace Mdl.Subs
                 Me.m_acsParamList.GetInfoByNode(CType(.GetChild("PARAM_LIST"), CXml.NodeTree))
                 'パターンテーブル
                 Dim vTmp As String() = .GetStrAryFromNodeAry("PARAM_SET_PTTRN")
-                Me.m_tblPttrn.SetFromStrAry(vTmp, TABLE_ROW_DEL_VALS)
+                Me.m_tblPttrn.SetFromStrAry(vTmp, CSubParamInf.DELIMITER)
             End With
-            m_oLogger.DmpTrace(CLogMgr.ETraceIO._OUT, Me)
+            m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
         End Sub
         ''' <summary>
         ''' 所属モデルの設定

@@ -1472,7 +1472,7 @@ Public Class CField
             Dim oBox As BoxView.CElmBox = DispItemAsBox
 
             If BlockKind = CArea.EBlockKind.PROC Then
-                oBox.Shape = BoxView.CElmBox.ShapeMode.R_DEM
+                oBox.Shape = BoxView.CElmBox.ShapeMode.ROUNDED_RECT
 
                 ' MistyRose is the default, and also the colour when the process has no logic
                 ' object. A nested diagram is LightCyan and a process with logic is Moccasin.
@@ -1501,7 +1501,7 @@ Public Class CField
                 End If
 
             Else
-                oBox.Shape = BoxView.CElmBox.ShapeMode.RECT
+                oBox.Shape = BoxView.CElmBox.ShapeMode.RECTANGLE
 
                 oBox.BgColor = Color.WhiteSmoke
                 Dim oFlow As Dt.CFlow = CType(LinkData, Dt.CFlow)
@@ -1728,14 +1728,14 @@ Public Class CField
                     Case Dt.CDtBase.EObjType.DT_INNTERPRC, _
                         Dt.CDtBase.EObjType.DT_EXT
                         '処理内データ。定常データ
-                        oLine.LineStyle = BoxView.CElmLine.ELineStyle.NORMAL
+                        oLine.LineStyle = BoxView.CElmLine.ELineStyle.Solid
                     Case Dt.CDtBase.EObjType.EVNT
                         '割込み発生データはスタティックイベントデータであるため
                         '定常データと異なった表示とする
-                        oLine.LineStyle = BoxView.CElmLine.ELineStyle.ONE250
+                        oLine.LineStyle = BoxView.CElmLine.ELineStyle.Dashed
                 End Select
             Else
-                oLine.LineStyle = BoxView.CElmLine.ELineStyle.NORMAL
+                oLine.LineStyle = BoxView.CElmLine.ELineStyle.Solid
             End If
 
         End Sub

@@ -104,7 +104,7 @@ Namespace Mdl.Tmg.Tsk
         ''' <param name="v_ndGroup"></param>
         ''' <remarks></remarks>
         Public Overrides Sub SetInfoToNode(ByVal v_ndGroup As NodeGroup)
-            m_oLogger.DmpTrace(ETraceIO.SUB_START, Me)
+            m_oLogger.DmpTrace(ETraceIO.TRACE_IN, Me)
             MyBase.SetInfoToNode(v_ndGroup)
 
             ' The child names TASK_LIST and DT_LIST written here are the names GetInfoByNode looks
@@ -118,7 +118,7 @@ Namespace Mdl.Tmg.Tsk
             ''' タスク繋がりの空間情報
             ndList = m_acsTaskDtPosList.MakeXmlNode("DT_LIST")
             v_ndGroup.AddChild(ndList)
-            m_oLogger.DmpTrace(ETraceIO.SUB_END, Me)
+            m_oLogger.DmpTrace(ETraceIO.TRACE_OUT, Me)
         End Sub
 
         ''' <summary>
@@ -153,7 +153,7 @@ Namespace Mdl.Tmg.Tsk
         ''' </summary>
         ''' <remarks></remarks>
         Public Overrides Sub SetMdlLink()
-            m_oLogger.DmpTrace(ETraceIO.SUB_START, Me)
+            m_oLogger.DmpTrace(ETraceIO.TRACE_IN, Me)
             m_acsTaskPosList.SetPosDataLink(m_acsTaskDtPosList)
             Throw New Exception("未対応")
         End Sub
@@ -163,7 +163,7 @@ Namespace Mdl.Tmg.Tsk
         ''' </summary>
         ''' <remarks></remarks>
         Public Sub MakeTaskDfd()
-            m_oLogger.DmpTrace(ETraceIO.SUB_START, Me)
+            m_oLogger.DmpTrace(ETraceIO.TRACE_IN, Me)
 
             '' タスク
             Throw New Exception("未対応")
@@ -434,7 +434,7 @@ Namespace Mdl.Tmg.Tsk
         ''' <param name="v_mdlData"></param>
         ''' <remarks></remarks>
         Public Overrides Sub Copy(ByVal v_mdlData As CBaseElm)
-            m_oLogger.DmpTrace(ETraceIO.SUB_START, Me)
+            m_oLogger.DmpTrace(ETraceIO.TRACE_IN, Me)
             ' The base data is copied first. After that, the boxes are copied before the lines,
             ' with ReverseCopyFlg passed through to both.
             MyBase.Copy(v_mdlData)
@@ -454,7 +454,7 @@ Namespace Mdl.Tmg.Tsk
             target.m_acsTaskPosList.SetCloneDataLink(target.m_acsTaskDtPosList, ReverseCopyFlg)
 
             target = Nothing
-            m_oLogger.DmpTrace(ETraceIO.SUB_END, Me)
+            m_oLogger.DmpTrace(ETraceIO.TRACE_OUT, Me)
         End Sub
 
         ''' <summary>
@@ -852,7 +852,7 @@ Namespace Mdl.Tmg.Tsk
             ''' <remarks></remarks>
             Public Sub New()
                 ' Task links are drawn with the MESH line style.
-                LineStyle = CElmLine.ELineStyle.MESH
+                LineStyle = CElmLine.ELineStyle.Dotted
 
             End Sub
 

@@ -95,26 +95,26 @@ Namespace Mdl.Tmg.Tsk
                     Return bRet
                 End Function
                 Public Overrides Sub SetInfoToNode(v_ndGroup As CXml.NodeGroup)
-                    m_oLogger.DmpTrace(CLogMgr.ETraceIO.IN, Me)
+                    m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
                     MyBase.SetInfoToNode(v_ndGroup)
                     ' CStr writes a Boolean as "True" or "False", which CBool in GetInfoByNode
                     ' reads back. The tag names here must match the ones read there.
                     CType(v_ndGroup, CXml.NodeTree).AddData("USE_COPY", CStr(m_bUseCopy))
                     CType(v_ndGroup, CXml.NodeTree).AddData("SYMBOL_DEF_BY_USR", CStr(m_bSymbolDefByUsr))
                     CType(v_ndGroup, CXml.NodeTree).AddData("COPY_SYMBOL", m_sCopySymbol)
-                    m_oLogger.DmpTrace(CLogMgr.ETraceIO.OUT, Me)
+                    m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
                 End Sub
                 Public Overrides Sub GetInfoByNode(v_ndGroup As CXml.NodeTree)
-                    m_oLogger.DmpTrace(CLogMgr.ETraceIO.IN, Me)
+                    m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
                     MyBase.GetInfoByNode(v_ndGroup)
                     m_bUseCopy = CBool(v_ndGroup.GetChildVal("USE_COPY"))
                     m_bSymbolDefByUsr = CBool(v_ndGroup.GetChildVal("SYMBOL_DEF_BY_USR"))
                     m_sCopySymbol = v_ndGroup.GetChildVal("COPY_SYMBOL")
-                    m_oLogger.DmpTrace(CLogMgr.ETraceIO.OUT, Me)
+                    m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
                 End Sub
                 Public Overrides Sub SetMdlLink()
-                    m_oLogger.DmpTrace(CLogMgr.ETraceIO.IN, Me)
-                    m_oLogger.DmpTrace(CLogMgr.ETraceIO.OUT, Me)
+                    m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
+                    m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
                 End Sub
                 Public Overrides Function HasDiff(v_mdlData As CBaseElm) As Boolean
                     If MyBase.HasDiff(v_mdlData) Then
@@ -135,14 +135,14 @@ Namespace Mdl.Tmg.Tsk
                     Return False
                 End Function
                 Public Overrides Sub Copy(v_mdlData As CBaseElm)
-                    m_oLogger.DmpTrace(CLogMgr.ETraceIO.IN, Me)
+                    m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
                     ' The target must be a CopyInf, or CType throws InvalidCastException.
                     Dim recDest As CopyInf = CType(v_mdlData, CopyInf)
                     MyBase.Copy(recDest)
                     recDest.m_bUseCopy = m_bUseCopy
                     recDest.m_bSymbolDefByUsr = m_bSymbolDefByUsr
                     recDest.m_sCopySymbol = m_sCopySymbol
-                    m_oLogger.DmpTrace(CLogMgr.ETraceIO.OUT, Me)
+                    m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
                 End Sub
                 Public Overrides Function CreateEditForm() As FBaseEdit
                     Return Nothing
@@ -236,17 +236,17 @@ Namespace Mdl.Tmg.Tsk
                 End If
             End Sub
             Public Overrides Sub SetInfoToNode(v_ndGroup As CXml.NodeGroup)
-                m_oLogger.DmpTrace(CLogMgr.ETraceIO.IN, Me)
+                m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
                 MyBase.SetInfoToNode(v_ndGroup)
                 pSetInfoToXmlNodeAsKey(v_ndGroup, m_recDt, "DT_KEY")
                 ' Dt must be set before saving, because its flow data is written as a second key.
                 pSetInfoToXmlNodeAsKey(v_ndGroup, m_recDt.GetFlowData(), "FLW_KEY")
                 m_recCopyInfFr.SetInfoToNode(CType(v_ndGroup, CXml.NodeTree).AddGroup("COPY_INF_FR"))
                 m_recCopyInfTo.SetInfoToNode(CType(v_ndGroup, CXml.NodeTree).AddGroup("COPY_INF_TO"))
-                m_oLogger.DmpTrace(CLogMgr.ETraceIO.OUT, Me)
+                m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
             End Sub
             Public Overrides Sub GetInfoByNode(v_ndGroup As CXml.NodeTree)
-                m_oLogger.DmpTrace(CLogMgr.ETraceIO.IN, Me)
+                m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
                 MyBase.GetInfoByNode(v_ndGroup)
                 ' The keys are read in the same order and under the same names that SetInfoToNode
                 ' wrote them. m_recDt itself is not assigned here.
@@ -254,7 +254,7 @@ Namespace Mdl.Tmg.Tsk
                 pAddKeyFromXml(v_ndGroup, "FLW_KEY")
                 m_recCopyInfFr.GetInfoByNode(CType(v_ndGroup.GetChild("COPY_INF_FR"), CXml.NodeTree))
                 m_recCopyInfTo.GetInfoByNode(CType(v_ndGroup.GetChild("COPY_INF_TO"), CXml.NodeTree))
-                m_oLogger.DmpTrace(CLogMgr.ETraceIO.OUT, Me)
+                m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
             End Sub
             Public Overrides Sub SetMdlLink()
             End Sub
@@ -278,7 +278,7 @@ Namespace Mdl.Tmg.Tsk
                 Return False
             End Function
             Public Overrides Sub Copy(v_mdlData As CBaseElm)
-                m_oLogger.DmpTrace(CLogMgr.ETraceIO.IN, Me)
+                m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
                 MyBase.Copy(v_mdlData)
                 With CType(v_mdlData, GroupDt)
                     ' Dt is assigned as is, while both copy settings are copied field by field
@@ -287,7 +287,7 @@ Namespace Mdl.Tmg.Tsk
                     m_recCopyInfFr.Copy(.m_recCopyInfFr)
                     m_recCopyInfTo.Copy(.m_recCopyInfTo)
                 End With
-                m_oLogger.DmpTrace(CLogMgr.ETraceIO.OUT, Me)
+                m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
             End Sub
             Public Overrides Function CreateEditForm() As FBaseEdit
 
@@ -509,23 +509,23 @@ Namespace Mdl.Tmg.Tsk
             End With
         End Sub
         Public Overrides Sub SetInfoToNode(v_ndGroup As CXml.NodeGroup)
-            Me.m_oLogger.DmpTrace(CLogMgr.ETraceIO.IN, Me)
+            Me.m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
             MyBase.SetInfoToNode(v_ndGroup)
             pSetInfoToXmlNodeAsKey(v_ndGroup, m_recTaskFr, "TASK_FR")
             pSetInfoToXmlNodeAsKey(v_ndGroup, m_recTaskTo, "TASK_TO")
             v_ndGroup.AddChild(m_acsTaskDtList.MakeXmlNode("DT_LIST"))
-            Me.m_oLogger.DmpTrace(CLogMgr.ETraceIO.OUT, Me)
+            Me.m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
         End Sub
         Public Overrides Sub GetInfoByNode(v_ndGroup As CXml.NodeTree)
-            Me.m_oLogger.DmpTrace(CLogMgr.ETraceIO.IN, Me)
+            Me.m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
             MyBase.GetInfoByNode(v_ndGroup)
             pAddKeyFromXml(v_ndGroup, "TASK_FR")
             pAddKeyFromXml(v_ndGroup, "TASK_TO")
             m_acsTaskDtList.GetInfoByNode(CType(v_ndGroup.GetChild("DT_LIST"), CXml.NodeTree))
-            Me.m_oLogger.DmpTrace(CLogMgr.ETraceIO.OUT, Me)
+            Me.m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
         End Sub
         Public Overrides Sub SetMdlLink()
-            Me.m_oLogger.DmpTrace(CLogMgr.ETraceIO.IN, Me)
+            Me.m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
             Throw New Exception("–¢‘Î‰ž")
         End Sub
 

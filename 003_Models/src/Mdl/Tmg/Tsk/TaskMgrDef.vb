@@ -460,7 +460,7 @@ Namespace Mdl.Tmg.Tsk
         End Sub
 
         Public Overrides Sub SetMdlLink()
-            m_oLogger.DmpTrace(CLogMgr.ETraceIO.IN_, Me)
+            m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
             With MyCtrl
                 Dim sKey As String = pGetLinkKey("TIMING")
                 If sKey.Length > 0 _
@@ -490,7 +490,7 @@ Namespace Mdl.Tmg.Tsk
         End Function
 
         Public Overrides Sub Copy(ByVal v_mdlData As CBaseElm)
-            m_oLogger.DmpTrace(CLogMgr.ETraceIO.IN_, Me)
+            m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
 
             MyBase.Copy(v_mdlData)
             With DirectCast(v_mdlData, CWorkerGroup)
@@ -508,7 +508,7 @@ Namespace Mdl.Tmg.Tsk
 
             End With
 
-            Me.m_oLogger.DmpTrace(ETraceIO.OUT_, Me)
+            Me.m_oLogger.DmpTrace(ETraceIO.TRACE_OUT, Me)
         End Sub
 
         ''' <summary>

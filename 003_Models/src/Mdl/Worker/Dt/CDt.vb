@@ -272,7 +272,7 @@ Namespace Mdl.Worker.Dt
         ''' </summary>
         Public Overrides Function MakeCopyDataAndAdd() As Mdl.CNode
             Dim recNew As CDt = CType(MyBase.MakeCopyDataAndAdd(), CDt)
-            If recNew.ObjType <> CDtBase.EObjType.VAR Then
+            If recNew.AccessMode <> CComEnumValue.AccessMode.VAR Then
                 recNew.UpdateSymbolNm()
             End If
 
@@ -485,7 +485,7 @@ Namespace Mdl.Worker.Dt
         ''' records those keys.
         ''' </summary>
         Public Overrides Sub SetInfoToNode(ByVal v_ndGroup As Util.CXml.NodeGroup)
-            m_oLogger.DmpTrace(CLogMgr.ETraceIO.START_BOUND, Me)
+            m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
 
             MyBase.SetInfoToNode(v_ndGroup)
 
@@ -503,12 +503,12 @@ Namespace Mdl.Worker.Dt
                 m_acsDtList.SetInfoToNode(.AddGrpArray("DT_LST"))
             End With
 
-            m_oLogger.DmpTrace(CLogMgr.ETraceIO.END_BOUND, Me)
+            m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
         End Sub
         ''' <summary>変数に値を転記します。</summary>
         ''' <param name="v_ndGroup">XMLノード</param>
         Public Overrides Sub GetInfoByNode(ByVal v_ndGroup As Util.CXml.NodeTree)
-            m_oLogger.DmpTrace(CLogMgr.ETraceIO.START_BOUND, Me)
+            m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
 
             MyBase.GetInfoByNode(v_ndGroup)
             pAddKeyFromXml(v_ndGroup, "CNST_GRP")
@@ -523,7 +523,7 @@ Namespace Mdl.Worker.Dt
             m_sDefValInput = v_ndGroup.GetChildVal("DEFAULT_VALUE_STR")
             m_eIo = CType(CInt(v_ndGroup.GetChildVal("IO")), CComEnumValue.IoKind)
 
-            m_oLogger.DmpTrace(CLogMgr.ETraceIO.END_BOUND, Me)
+            m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
         End Sub
         Public Overrides Sub SetMdlLink()
             MyBase.SetMdlLink()
