@@ -11,7 +11,7 @@ Public Module TestApp
     Private ms_frmMain As Main.FMain
 
     Public Function MainForm() As Main.FMain
-        If ms_frmMain Is Nothing Then
+        If ms_frmMain Is Nothing OrElse ms_frmMain.IsDisposed Then
             CPrjInfo.PRJ_FILE_EXT = "mprj"
             CMainCtrl.ApTitle = "ModelerTest"
             CMainCtrl.UsrDirNm = "ModelerTest"
@@ -52,6 +52,19 @@ Public Module TestApp
             tmr.Dispose()
         End Try
         Return lstSeen
+    End Function
+
+    ''' <summary>
+    ''' The menu item reached through the captions, as a user clicks through the menu bar.
+    ''' </summary>
+    Public Function MenuPath(ByVal ParamArray v_saCaptions() As String) As ToolStripMenuItem
+        Dim colItems As ToolStripItemCollection = MainForm().MainMenuStrip.Items
+        Dim mnuItem As ToolStripMenuItem = Nothing
+        For Each sCaption As String In v_saCaptions
+            mnuItem = colItems.OfType(Of ToolStripMenuItem).First(Function(m) m.Text = sCaption)
+            colItems = mnuItem.DropDownItems
+        Next
+        Return mnuItem
     End Function
 
     Private Function AllTexts(ByVal v_ctl As Control) As List(Of String)
