@@ -21,11 +21,12 @@ Public Class ModelsTests
             Dim iDone As Integer = 0
             AddHandler frm.UpdateDone, Sub(f) iDone += 1
             CType(pFind(frm, "cmbTitleBy"), TComCmbDef).SelectedKey = "Name"
+            File.Delete(sEnvPath)
             pClick(frm, "btnOk")
             Assert.True(frm.IsDisposed)
             Assert.Equal(1, iDone)
             Assert.Equal("Name", oConf.GetVal("TITLE_BY", ""))
-            Assert.Matches("TITLE_BY[^<]*<[^>]*>\s*Name|TITLE_BY[^>]*>\s*Name", File.ReadAllText(sEnvPath))
+            Assert.Contains("<TITLE_BY>Name</TITLE_BY>", File.ReadAllText(sEnvPath))
 
             frm = pOpenApOption()
             iDone = 0
@@ -38,6 +39,7 @@ Public Class ModelsTests
         Finally
             oConf("TITLE_BY") = sTitleBy
             CMainCtrl.TitleByDscn = bTitleByDscn
+            CMainCtrl.StoreApConf()
         End Try
     End Sub
 
@@ -55,7 +57,7 @@ Public Class ModelsTests
         pFind(frm, "txtNameSpace").Text = "ns_edit"
         Dim lstSeen As List(Of String) = TestApp.WithDialogs(Sub() frm.Close(), DialogResult.Cancel)
         Assert.Single(lstSeen)
-        Assert.Contains(CComMsgRes.DATA_MODIFIED.Split("{"c)(0).Trim(), lstSeen(0))
+        Assert.Contains(CComMsgRes.DATA_MODIFIED, lstSeen(0))
         Assert.False(frm.IsDisposed)
 
         TestApp.WithDialogs(Sub() frm.Close(), DialogResult.No)
@@ -123,8 +125,9 @@ Public Class ModelsTests
 
 #Region "helpers"
     Private Function pOpenApOption() As FApOption
+        Dim lstOpen As List(Of FApOption) = TestApp.MainForm().MdiChildren.OfType(Of FApOption)().ToList()
         CMainCtrl.AppConfInfo.ViewEditForm()
-        Return TestApp.MainForm().MdiChildren.OfType(Of FApOption)().Single()
+        Return TestApp.MainForm().MdiChildren.OfType(Of FApOption)().Except(lstOpen).Single()
     End Function
 
     Private Function pFind(ByVal v_ctl As Control, ByVal v_sNm As String) As Control
