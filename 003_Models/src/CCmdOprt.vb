@@ -374,8 +374,9 @@ Public Class CCmdOprt
 
             'ファイルを開く
             Try
-                ' Opens the file with its associated program. Any failure to open is ignored.
-                Process.Start(sFilePath)
+                ' Opens the file with its associated program (CCommon.OpenDoc, which also serves
+                ' Mono off Windows). Any failure to open is ignored.
+                CCommon.OpenDoc(sFilePath)
             Catch excp As Exception
 
             End Try

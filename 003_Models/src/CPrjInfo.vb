@@ -491,12 +491,15 @@ Public Class CPrjInfo
       Dim sFileNm As String = .GetFileNm(sPath)
       Dim sDirPath As String = .GetParentDirPath(sPath)
       ' A path not ending in the project extension is treated as the project folder. It is created
-      ' if needed, and its last element becomes the project name.
+      ' if needed, and its last element becomes the project name. A path ending in it is the
+      ' project file, whose name without the extension is the project name.
       If sFileNm.EndsWith("." + PRJ_FILE_EXT) = False Then
         If .MakeDirIfNotExists(sPath) = False Then
           CMsgMgr.ViewErr(CComMsgRes.FAILED_TO_MAKE, CMainWordRes.Inst.PRJ_FOLDER(), sPath, "")
         End If
         sDirPath = sPath
+      Else
+        sFileNm = .GetFileNmWithoutExt(sPath)
       End If
       m_sPrjNm = sFileNm
       m_sPrjDirPath = sDirPath
@@ -1013,9 +1016,10 @@ Public Class CPrjInfo
     Dim sDirBase As String = GenDirPathAbs() + "\"
     ' The $src$ token becomes the absolute gen folder plus GenFileNm, with no extension added. For
     ' example, "C:\w\p1\gen" and "p1" give "C:\w\p1\gen\p1". Replace is case-sensitive and
-    ' substitutes every occurrence.
+    ' substitutes every occurrence. The command gets the separator of the system it runs on
+    ' ("/w/p1/gen/p1" under Mono on Linux, where a backslash is no separator).
     If sCmd.IndexOf("$src$") >= 0 Then
-      sCmd = sCmd.Replace("$src$", sDirBase + GenFileNm)
+      sCmd = sCmd.Replace("$src$", (sDirBase + GenFileNm).Replace("\"c, IO.Path.DirectorySeparatorChar))
     End If
     If sCmd.IndexOf("$prj$") >= 0 Then
       sCmd = sCmd.Replace("$prj$", PrjNm)

@@ -328,8 +328,14 @@ Public Class CCommon
     Public Shared Function OpenDoc(ByVal v_sDocPath As String) As Boolean
         Try
             ' A path passed to Start goes through the shell, so a document opens with its
-            ' associated program. True only means Start did not throw.
-            System.Diagnostics.Process.Start(v_sDocPath)
+            ' associated program. True only means Start did not throw. Mono's shell start off
+            ' Windows runs no associated program, so there the desktop's opener (xdg-open) gets
+            ' the path, with the system's separator.
+            If IO.Path.DirectorySeparatorChar = "\"c Then
+                System.Diagnostics.Process.Start(v_sDocPath)
+            Else
+                System.Diagnostics.Process.Start("xdg-open", """" & v_sDocPath.Replace("\"c, "/"c) & """")
+            End If
         Catch ex As Exception
             Return False
         End Try

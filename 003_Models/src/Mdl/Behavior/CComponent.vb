@@ -108,15 +108,15 @@ Namespace Mdl.Behavior
 
         ''' <summary>
         ''' Fills the file with this component: includes, variables, a function for each behavior
-        ''' and a class for each class child. A class component puts its members into a class of
-        ''' its own inside v_oFile, declared "[PreAttr ][static ]class Nm[ PostAttr]"; its includes
-        ''' still go to v_oFile.
+        ''' and the members of each component child. In Java a component puts its members into a
+        ''' class of its own inside v_oFile, declared "[PreAttr ][static ]class Nm[ PostAttr]"; its
+        ''' includes still go to v_oFile.
         ''' </summary>
         Public Sub SetFileCodeInfo(ByVal v_oFile As CFile, _
             ByVal v_oRepStack As CRepStack)
             Dim oTarget As CFile = v_oFile
 
-            If Me.IsClass Then
+            If v_oFile.IsJava() Then
                 Dim oClass As CClass = v_oFile.AddClass()
                 Dim sDeclare As String = "class " & Me.Nm
                 If Me.IsStatic Then
