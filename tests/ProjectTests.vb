@@ -1,23 +1,279 @@
 Imports Models
 
+''' <summary>
+''' The project jobs of the File and Project menus and the model manager, on a project with a
+''' folder, a component and two behaviors; and the path and load rules they rest on.
+''' </summary>
 Public Class ProjectTests
+    Implements IDisposable
+
+    ''' <summary> Each test ends with its project closed, its changes dropped. </summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If CMainCtrl.CurPrj IsNot Nothing Then FileMenu(CMainMnuRes.Inst.CLOSE_PROJECT, "")
+    End Sub
+
+#Region "Helpers"
+    ''' <summary> A new folder under the temp path for one test's projects. </summary>
+    Private Shared Function TempDir() As String
+        Return IO.Path.Combine(IO.Path.GetTempPath(), "hprj_" & Guid.NewGuid().ToString("N"))
+    End Function
+
+    ''' <summary>
+    ''' Clicks File > v_sItem, typing v_sPath into the file dialog(s) (v_sPath2 into a second one)
+    ''' and answering message boxes with v_eBox. Returns the boxes seen.
+    ''' </summary>
+    Private Shared Function FileMenu(ByVal v_sItem As String, ByVal v_sPath As String, Optional ByVal v_sPath2 As String = "",
+                                     Optional ByVal v_eBox As DialogResult = DialogResult.No) As List(Of String)
+        Dim iDlg As Integer = 0
+        Return WithDialogs(Sub() MenuPath(CMainMnuRes.Inst.FILE, v_sItem).PerformClick(), v_eBox,
+                           Sub(f)
+                               Dim cmb As ComboBox = f.Controls.OfType(Of ComboBox)().FirstOrDefault(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
+                               If cmb Is Nothing Then
+                                   f.DialogResult = v_eBox
+                                   Return
+                               End If
+                               iDlg += 1
+                               ' A dialog that comes back (the path was refused) is cancelled.
+                               If iDlg > 2 Then
+                                   f.DialogResult = DialogResult.Cancel
+                                   Return
+                               End If
+                               cmb.Text = If(iDlg = 2 AndAlso v_sPath2 <> "", v_sPath2, v_sPath)
+                               CType(f.AcceptButton, Button).PerformClick()
+                           End Sub)
+    End Function
+
+    Private Shared Function Tree() As TreeView
+        Dim frm As FMdlMgr = MainForm().MdiChildren.OfType(Of FMdlMgr)().Single()
+        Return CType(frm.Controls.Find("trvMdl", True)(0), TreeView)
+    End Function
+
+    ''' <summary> Selects the node and clicks the model manager's context menu item v_sKey. </summary>
+    Private Shared Function TreeMenu(ByVal v_nd As TreeNode, ByVal v_sKey As String) As List(Of String)
+        Dim frm As FMdlMgr = MainForm().MdiChildren.OfType(Of FMdlMgr)().Single()
+        v_nd.TreeView.SelectedNode = v_nd
+        Dim mnu As CComMnu = CType(GetType(FMdlMgr).GetField("_m_mnuTree", Reflection.BindingFlags.Instance Or
+                                                              Reflection.BindingFlags.NonPublic).GetValue(frm), CComMnu)
+        Return WithDialogs(Sub() mnu.GetContext().Items.Find(v_sKey, True)(0).PerformClick())
+    End Function
+
+    Private Shared Function TreeMenu(ByVal v_nd As TreeNode, ByVal v_eKey As CComMnu.EMenu) As List(Of String)
+        Return TreeMenu(v_nd, CStr(CInt(v_eKey)))
+    End Function
+
+    Private Shared Function TreeText(ByVal v_nds As TreeNodeCollection) As String
+        Dim s As String = ""
+        For Each nd As TreeNode In v_nds
+            s &= nd.Text & "(" & nd.ImageKey & ")[" & TreeText(nd.Nodes) & "]"
+        Next
+        Return s
+    End Function
+
+    ''' <summary>
+    ''' New Project at dir/p1.mprj, then, from the model manager, a folder, a component in it and
+    ''' two behaviors in that. Returns the project file path.
+    ''' </summary>
+    Private Shared Function NewPrjWithTree(ByVal v_sDir As String) As String
+        Dim sPath As String = v_sDir & "/p1.mprj"
+        FileMenu(CMainMnuRes.Inst.NEW_PROJECT, sPath)
+        TreeMenu(Tree().Nodes(0), "AddFolder")
+        TreeMenu(Tree().Nodes(0).Nodes(0), "AddComponent")
+        TreeMenu(Tree().Nodes(0).Nodes(0).Nodes(0), "AddBehavior")
+        TreeMenu(Tree().Nodes(0).Nodes(0).Nodes(0), "AddBehavior")
+        Return sPath
+    End Function
+
+    Private Const MDL_TREE As String = "p1(project)[Node(node)[Component(element)[Behavior(behavior)[]Behavior(behavior)[]]]]"
+#End Region
+
+#Region "Jobs"
+    <Fact>
+    Public Sub NewProject_WritesProjectFoldersAndOpensModelManager()
+        Dim sDir As String = TempDir()
+        FileMenu(CMainMnuRes.Inst.NEW_PROJECT, sDir & "/p1.mprj")
+
+        Assert.Equal("p1", CMainCtrl.CurPrj.PrjNm)
+        Assert.True(IO.File.Exists(sDir & "/p1.mprj"))
+        Assert.True(IO.Directory.Exists(sDir & "/mdl/behavior"))
+        Assert.True(IO.Directory.Exists(sDir & "/gen"))
+        Assert.Equal("p1(project)[]", TreeText(Tree().Nodes))
+        Assert.True(MenuPath(CMainMnuRes.Inst.FILE, CMainMnuRes.Inst.SAVE).Enabled)
+        Assert.Equal(CMainCtrl.CurPrj.PrjFilePath, CMainCtrl.AppConfInfo.LastPrjPath)
+    End Sub
+
+    ''' <summary> Save Project, Close Project and Open from the recent-projects list. </summary>
+    <Fact>
+    Public Sub ModelManagerTree_SavedClosedAndReopenedFromRecentList()
+        Dim sDir As String = TempDir()
+        Dim sPath As String = NewPrjWithTree(sDir)
+        Assert.Equal(MDL_TREE, TreeText(Tree().Nodes))
+
+        MenuPath(CMainMnuRes.Inst.FILE, CMainMnuRes.Inst.SAVE).PerformClick()
+        Assert.True(IO.File.Exists(sDir & "/mdl/behavior/Node/Component.mdl"))
+        Assert.Empty(WithDialogs(Sub() MenuPath(CMainMnuRes.Inst.FILE, CMainMnuRes.Inst.CLOSE_PROJECT).PerformClick()))
+        Assert.Null(CMainCtrl.CurPrj)
+        Assert.Empty(MainForm().MdiChildren)
+
+        MenuPath(CMainMnuRes.Inst.FILE).DropDownItems.OfType(Of ToolStripItem)().First(Function(m) m.Text.StartsWith("&1 ")).PerformClick()
+        Assert.Equal(MDL_TREE, TreeText(Tree().Nodes))
+    End Sub
 
     <Fact>
-    Public Sub Probe()
-        Dim frm As Main.FMain = MainForm()
-        Dim lst = WithDialogs(Sub() MenuPath(CMainMnuRes.Inst.FILE, CMainMnuRes.Inst.NEW_PROJECT).PerformClick(), DialogResult.Cancel,
-                              Sub(f)
-                                  IO.File.AppendAllText("/tmp/hprj/probe.txt", f.GetType().FullName & vbLf)
-                                  Dump(f, "")
-                                  f.DialogResult = DialogResult.Cancel
-                              End Sub)
-        IO.File.AppendAllText("/tmp/hprj/probe.txt", String.Join(vbLf, lst))
+    Public Sub OpenProject_DialogLoadsTree_BadFileGivesFailedToRead()
+        Dim sDir As String = TempDir()
+        Dim sPath As String = NewPrjWithTree(sDir)
+        MenuPath(CMainMnuRes.Inst.FILE, CMainMnuRes.Inst.SAVE).PerformClick()
+
+        IO.File.WriteAllText(sDir & "/bad.mprj", "<ND><MDL_VERSION>040001</MDL_VERSION></ND>")
+        Dim lstBox As List(Of String) = FileMenu(CMainMnuRes.Inst.OPEN_PROJECT, sDir & "/bad.mprj")
+        Assert.Contains(CMainMsgRes.FAILED_TO_READ_PRJ, lstBox.Last())
+        Assert.Null(CMainCtrl.CurPrj)
+
+        FileMenu(CMainMnuRes.Inst.OPEN_PROJECT, sPath)
+        Assert.Equal(MDL_TREE, TreeText(Tree().Nodes))
     End Sub
 
-    Private Sub Dump(c As Control, ind As String)
-        For Each cc As Control In c.Controls
-            IO.File.AppendAllText("/tmp/hprj/probe.txt", ind & cc.GetType().FullName & " " & cc.Name & " [" & cc.Text & "]" & vbLf)
-            Dump(cc, ind & "  ")
-        Next
+    <Fact>
+    Public Sub NewProjectFromExisting_CopiesTreeUnderNewName()
+        Dim sDir As String = TempDir()
+        Dim sBase As String = NewPrjWithTree(sDir)
+        MenuPath(CMainMnuRes.Inst.FILE, CMainMnuRes.Inst.SAVE).PerformClick()
+
+        FileMenu(CMainMnuRes.Inst.NEW_PRJ_FROM_PRJ, sBase, sDir & "/nf/p4.mprj")
+
+        Assert.Equal("p4", CMainCtrl.CurPrj.PrjNm)
+        Assert.True(IO.File.Exists(sDir & "/nf/p4.mprj"))
+        Assert.True(IO.File.Exists(sDir & "/nf/mdl/behavior/Node/Component.mdl"))
+        Assert.Equal(MDL_TREE.Replace("p1(", "p4("), TreeText(Tree().Nodes))
     End Sub
+
+    ''' <summary> A changed model asks MODEL_CHANGED: Cancel keeps the project, No closes it. </summary>
+    <Fact>
+    Public Sub CloseProject_ChangedModelAsks()
+        NewPrjWithTree(TempDir())
+
+        Dim lstBox As List(Of String) = FileMenu(CMainMnuRes.Inst.CLOSE_PROJECT, "", v_eBox:=DialogResult.Cancel)
+        Assert.Contains(CMainMsgRes.MODEL_CHANGED, lstBox.Single())
+        Assert.NotNull(CMainCtrl.CurPrj)
+
+        FileMenu(CMainMnuRes.Inst.CLOSE_PROJECT, "", v_eBox:=DialogResult.No)
+        Assert.Null(CMainCtrl.CurPrj)
+        Assert.False(MenuPath(CMainMnuRes.Inst.FILE, CMainMnuRes.Inst.SAVE).Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub SaveModelAndSaveAs_WriteModelAndACopyThatOpens()
+        Dim sDir As String = TempDir()
+        NewPrjWithTree(sDir)
+
+        MenuPath(CMainMnuRes.Inst.FILE, CMainMnuRes.Inst.SAVE_MODEL).PerformClick()
+        Assert.True(IO.File.Exists(sDir & "/mdl/behavior/Node/Component.mdl"))
+        Assert.False(CMainCtrl.CurPrj.MdlCtrl.IsMdlChanged())
+
+        FileMenu(CMainMnuRes.Inst.SAVE_AS, sDir & "/as/p3.mprj")
+        Assert.True(IO.File.Exists(sDir & "/as/mdl/behavior/Node/Component.mdl"))
+        FileMenu(CMainMnuRes.Inst.OPEN_PROJECT, sDir & "/as/p3.mprj")
+        Assert.Equal(MDL_TREE, TreeText(Tree().Nodes))
+    End Sub
+
+    ''' <summary> FPrjInfo: an empty name gives the code's message; OK rewrites the project file. </summary>
+    <Fact>
+    Public Sub ProjectConfiguration_EmptyNameRefused_OkRewritesFile()
+        Dim sDir As String = TempDir()
+        NewPrjWithTree(sDir)
+        MenuPath(CComWordRes.Inst.PROJECT(), CMainMnuRes.Inst.PRJ_CONF).PerformClick()
+        Dim frm As FPrjInfo = MainForm().MdiChildren.OfType(Of FPrjInfo)().Single()
+        Dim btnOk As Button = frm.Controls.Find("btnOk", True)(0).Controls.OfType(Of Button)().Single()
+
+        frm.Controls.Find("txtPrjNm", True)(0).Text = ""
+        Dim lstBox As List(Of String) = WithDialogs(Sub() btnOk.PerformClick())
+        Assert.Contains(Util.CMsgMgr.MakeMsg(CComMsgRes.NOT_INPUT, CMainWordRes.Inst.PRJ_NM, "", ""), lstBox.Single())
+        Assert.False(frm.IsDisposed)
+
+        frm.Controls.Find("txtPrjNm", True)(0).Text = "q1"
+        btnOk.PerformClick()
+        Assert.True(frm.IsDisposed)
+        Assert.False(IO.File.Exists(sDir & "/p1.mprj"))
+        Assert.Contains("<PRJ_NM>q1</PRJ_NM>", IO.File.ReadAllText(sDir & "/q1.mprj"))
+    End Sub
+
+    ''' <summary> Copy/paste, delete, node options and element editors from the context menu. </summary>
+    <Fact>
+    Public Sub ModelManager_CopyPasteDeleteAndEditors()
+        Dim sDir As String = TempDir()
+        NewPrjWithTree(sDir)
+        Dim ndFolder As TreeNode = Tree().Nodes(0).Nodes(0)
+
+        TreeMenu(ndFolder.Nodes(0), CComMnu.EMenu.COPY)
+        TreeMenu(ndFolder, CComMnu.EMenu.PASTE)
+        TreeMenu(Tree().Nodes(0).Nodes(0).Nodes(0).Nodes(0), CComMnu.EMenu.COPY)
+        TreeMenu(Tree().Nodes(0).Nodes(0).Nodes(1), CComMnu.EMenu.PASTE)
+        Dim ndCopy As TreeNode = Tree().Nodes(0).Nodes(0).Nodes(1)
+        Assert.Equal("Component_1", ndCopy.Text)
+        Assert.Equal("Behavior(behavior)[]Behavior(behavior)[]Behavior_1(behavior)[]", TreeText(ndCopy.Nodes))
+        TreeMenu(Tree().Nodes(0).Nodes(0).Nodes(1), CComMnu.EMenu.DELETE)
+        Assert.Equal(MDL_TREE, TreeText(Tree().Nodes))
+
+        TreeMenu(Tree().Nodes(0).Nodes(0), "Option")
+        TreeMenu(Tree().Nodes(0).Nodes(0).Nodes(0), CComMnu.EMenu.EDIT)
+        TreeMenu(Tree().Nodes(0).Nodes(0).Nodes(0).Nodes(1), CComMnu.EMenu.EDIT)
+        Assert.Equal({"FEffector", "FrmComponent", "FrmBehavior"},
+                     MainForm().MdiChildren.Select(Function(f) f.GetType().Name).Where(Function(s) s <> "FMdlMgr").ToArray())
+
+        ' Window > Close All leaves the model manager.
+        WithDialogs(Sub() MenuPath(CMainMnuRes.Inst.WINDOW, CMainMnuRes.Inst.CLOSE_ALL).PerformClick())
+        Assert.IsType(Of FMdlMgr)(MainForm().MdiChildren.Single())
+    End Sub
+#End Region
+
+#Region "Rules"
+    ''' <summary>
+    ''' A path ending in the extension is the project file; any other path is the project folder,
+    ''' named by its last element. ResetInfo keeps the command lists unless told to clear them.
+    ''' </summary>
+    <Fact>
+    Public Sub ResetInfo_FilePathOrFolderPath()
+        MainForm()
+        Dim sDir As String = TempDir()
+        Dim infPrj As New CPrjInfo()
+
+        infPrj.ResetInfo(sDir & "/a.mprj", True)
+        Assert.Equal({"a", "a.mprj", sDir, "a"}, {infPrj.PrjNm, infPrj.PrjFileNm, infPrj.PrjDirPath, infPrj.GenFileNm})
+        Assert.True(IO.Directory.Exists(sDir & "/mdl") AndAlso IO.Directory.Exists(sDir & "/gen"))
+
+        infPrj.BuildCmdList.Add("make")
+        infPrj.ResetInfo(sDir & "/b", False)
+        Assert.Equal({"b", "b.mprj", sDir & "/b"}, {infPrj.PrjNm, infPrj.PrjFileNm, infPrj.PrjDirPath})
+        Assert.True(IO.Directory.Exists(sDir & "/b/mdl"))
+        Assert.Equal(1, infPrj.BuildCmdList.Count)
+
+        infPrj.ChangePath(sDir & "/c.mprj")
+        Assert.Equal({"c", "c.mprj"}, {infPrj.PrjNm, infPrj.PrjFileNm})
+        infPrj.ResetInfo(sDir & "/c.mprj", True)
+        Assert.Equal(0, infPrj.BuildCmdList.Count)
+    End Sub
+
+    ''' <summary>
+    ''' LoadConf takes the folder and file name from where the file lies; a file without PRJ_NM
+    ''' is refused.
+    ''' </summary>
+    <Fact>
+    Public Sub LoadConf_TakesRealLocation_MissingNameFails()
+        MainForm()
+        Dim sDir As String = TempDir()
+        Dim infPrj As New CPrjInfo()
+        infPrj.ResetInfo(sDir & "/a.mprj", True)
+        infPrj.StoreConf()
+        IO.Directory.CreateDirectory(sDir & "/moved")
+        IO.File.Copy(sDir & "/a.mprj", sDir & "/moved/z.mprj")
+
+        Dim infLoad As New CPrjInfo()
+        Assert.True(infLoad.LoadConf(sDir & "/moved/z.mprj"))
+        Assert.Equal({"a", "z.mprj", sDir & "/moved"}, {infLoad.PrjNm, infLoad.PrjFileNm, infLoad.PrjDirPath})
+
+        IO.File.WriteAllText(sDir & "/noname.mprj", IO.File.ReadAllText(sDir & "/a.mprj").Replace("<PRJ_NM>a</PRJ_NM>", ""))
+        Assert.False(New CPrjInfo().LoadConf(sDir & "/noname.mprj"))
+    End Sub
+#End Region
+
 End Class

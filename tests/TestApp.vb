@@ -16,6 +16,9 @@ Public Module TestApp
             CMainCtrl.ApTitle = "ModelerTest"
             CMainCtrl.UsrDirNm = "ModelerTest"
             CMainCtrl.Init()
+            ' A new start after Exit (StartTests) begins as a new process would.
+            CMainCtrl.ApClosing = False
+            CMainCtrl.CurPrj = Nothing
             ms_frmMain = New Main.FMain()
             CMainCtrl.InitApp(ms_frmMain)
             ms_frmMain.Show()

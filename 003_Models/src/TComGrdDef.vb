@@ -1119,7 +1119,9 @@ Partial Public Class TComGrdDef
             ' The key becomes the column Name.
             .Name = v_sKey
             If v_iWidth >= 0 Then
-                .Width = v_iWidth
+                ' Below MinimumWidth (a hidden key column's 0) the width is the minimum, as .NET
+                ' sets it; Mono's setter throws instead.
+                .Width = Math.Max(v_iWidth, .MinimumWidth)
             Else
                 ' A negative width means nearly the full control width. Example: ClientSize.Width
                 ' 300 gives 280. The Resize handler uses the same 20-pixel margin for a single
