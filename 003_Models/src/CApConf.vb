@@ -522,9 +522,10 @@ Public Class CApConf
 
     ''' <summary>
     ''' The call order must follow EFontTarget, because the Font property looks entries up by
-    ''' position. A new target needs a call here in its enum position.
+    ''' position. A new target needs a call here in its enum position. DEF_FONT holding a single
+    ''' font reads back as an array (CXml), so it is taken as a NodeTree.
     ''' </summary>
-    Private Sub pLoadDefFont(ByVal v_ndGrp As CXml.NodeGroup)
+    Private Sub pLoadDefFont(ByVal v_ndGrp As CXml.NodeTree)
         pLoadDefFontSub(v_ndGrp, EFontTarget.TXT_FIXED)
         pLoadDefFontSub(v_ndGrp, EFontTarget.TXT_FREE)
         pLoadDefFontSub(v_ndGrp, EFontTarget.TXT_CODE)
@@ -536,14 +537,15 @@ Public Class CApConf
         pLoadDefFontSub(v_ndGrp, EFontTarget.GRD_TTBL)
     End Sub
 
-    Private Sub pLoadDefFontSub(ByVal v_ndGrp As CXml.NodeGroup, ByVal v_eFontKey As EFontTarget)
+    Private Sub pLoadDefFontSub(ByVal v_ndGrp As CXml.NodeTree, ByVal v_eFontKey As EFontTarget)
 
         Dim oFont As Font = m_oDefFont
         If Not IsNothing(v_ndGrp) Then
             Dim ndFont As CXml.NodeGroup
             ' The group is named by the enum member name, so renaming a member loses its saved
-            ' font.
-            ndFont = CType(v_ndGrp, CXml.NodeTree).GetChild(v_eFontKey.ToString)
+            ' font. The children of an array have no keys, so the child is found by scanning (no
+            ' target's name is part of another's).
+            ndFont = CType(v_ndGrp, CXml.NodeTree).GetChildByPartialNm(v_eFontKey.ToString)
             If Not IsNothing(ndFont) Then
                 With CType(ndFont, CXml.NodeTree)
                     oFont = New Font(.GetChildVal("NM"), _

@@ -680,12 +680,17 @@ Public Class CMainCtrl
         With ms_frmMdlInfoView
             .MdiParent = MainFrm()
             .Dock = DockStyle.Bottom
+            ' Mono's MDI layout loops while a docked child is maximized: the list is not to be
+            ' maximized, and one that opens maximized (as Mono opens a child when the active one
+            ' is) is restored.
+            .MaximizeBox = False
             .ViewMode = v_eViewMode
             ' An empty title keeps the form's own default text.
             If v_sTitle.Length > 0 Then
                 .Text = v_sTitle
             End If
             .ViewData(v_lstErrInfoList)
+            .WindowState = FormWindowState.Normal
         End With
     End Sub
 
@@ -862,7 +867,12 @@ Public Class CMainCtrl
         For Each sRep As CListStr.Info In v_lstRepList.Items
             iHitCnt += ctrlMdl.ReplaceMdlInfo(sRep.Key, sRep.Val, lstTarget)
         Next
-        Debug.Assert(False, "未対応")
+        ' The replaced elements are reported as updated: the model counts as changed and its views
+        ' are redrawn.
+        For Each elm As Models.Mdl.CNode In lstTarget
+            ctrlMdl.ElmUpdated(elm)
+        Next
+        CMsgMgr.ViewInfo(CMainMsgRes.REPLACE_DONE, CStr(iHitCnt), "", "")
     End Sub
 
     '----------------------------------------------------------------------

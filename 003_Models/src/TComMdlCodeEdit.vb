@@ -242,9 +242,11 @@ Public Class TComMdlCodeEdit
     ''' <param name="v_sTarget">対象のテキスト</param>
     ''' <remarks></remarks>
     Public Overrides Sub HighlightText(ByVal v_sTarget As String)
-        ' m_sHighlightText is shown in edit mode and m_sHighlightTitle in read-only mode.
+        ' m_sHighlightText is shown in edit mode and m_sHighlightTitle in read-only mode. The base's
+        ' UpdateHighlightText shows its own selected text, never set here, so the target is shown
+        ' directly.
         m_sHighlightText = v_sTarget
-        MyBase.UpdateHighlightText()
+        txtData.HighlightText(v_sTarget)
     End Sub
 
     ''' <summary>

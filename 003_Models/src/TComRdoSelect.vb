@@ -260,6 +260,9 @@ Public Class TComRdoSelect
             .TabIndex = m_lstItemList.Count
         End With
         pApplyViewMode(rdo)
+        ' Mono's layout only grows an AutoSize radio button from its designer size (TRdoBase,
+        ' 188x34), so the text's size is set here for the placement and wrap check below.
+        rdo.Size = rdo.PreferredSize
         grpRdo.Controls.Add(rdo)
         If IsNothing(v_oImage) = False Then
             ' The image is always scaled to a 31x16 bitmap, whatever its source size.

@@ -410,9 +410,10 @@ Namespace Mdl
       ByVal v_sSearch As String _
       , ByVal v_lstInfoList As CComMdlViewInfoList _
       ) As Integer
-         ' Count is the base matches plus the matches found in Detail.
+         ' Count is the base matches plus the matches found in Detail and in the child nodes.
          Return MyBase.MakeSearchInfoList(v_sSearch, v_lstInfoList) _
-         + pSearchStrAndAddToList(m_sDetail, v_sSearch, v_lstInfoList)
+         + pSearchStrAndAddToList(m_sDetail, v_sSearch, v_lstInfoList) _
+         + ChildNodes.MakeSearchInfoList(v_sSearch, v_lstInfoList)
       End Function
 
       ''' <summary>
@@ -436,8 +437,15 @@ Namespace Mdl
       , ByVal v_sReplace As String _
       , ByVal v_acsReplacedList As CNodeList _
       ) As Integer
-         ' Here the list argument is left unchanged; only the replace count is returned.
-         Return ReplaceMdlInfo(v_sSearch, v_sReplace)
+         ' This node and its child nodes; each node with a replacement is added to the list.
+         Dim iCnt As Integer = ReplaceMdlInfo(v_sSearch, v_sReplace)
+         If iCnt > 0 Then
+            v_acsReplacedList.AddRecWithoutKey(Me)
+         End If
+         For Each elmChild As CNode In ChildNodes
+            iCnt += elmChild.ReplaceAndGetMdl(v_sSearch, v_sReplace, v_acsReplacedList)
+         Next
+         Return iCnt
       End Function
 
       ''' <summary>
