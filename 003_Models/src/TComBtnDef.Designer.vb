@@ -30,6 +30,8 @@ Partial Class TComBtnDef
         Me.btnBase.Dock = System.Windows.Forms.DockStyle.Fill
         Me.btnBase.Location = New System.Drawing.Point(0, 0)
         Me.btnBase.Name = "btnBase"
+        ' Lets the caption of a 20 px button fit: Mono leaves out a caption higher than the inner area.
+        Me.btnBase.Padding = New System.Windows.Forms.Padding(0, -3, 0, -3)
         Me.btnBase.Size = New System.Drawing.Size(60, 24)
         Me.btnBase.TabIndex = 0
         Me.btnBase.UseVisualStyleBackColor = True
