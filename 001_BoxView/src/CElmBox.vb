@@ -590,7 +590,9 @@ Public Class CElmBox
         grandLenerBrush = New LinearGradientBrush(Me.Rect, Color.White, Me.BgColor, LinearGradientMode.Vertical)
         blend = grandLenerBrush.Blend
         blend.Factors(0) = CSng(blend.Factors(0) + 0.9)
-        grandLenerBrush.Blend = blend
+        ' Mono takes only blends that run from position 0 to 1, so the raised factor of this
+        ' one-point blend is given at the bottom end of such a blend.
+        grandLenerBrush.Blend = New Blend(2) With {.Factors = {0, blend.Factors(0)}, .Positions = {0, 1}}
         backBrush = grandLenerBrush
         rctArea = pCalcModArea()
         ' In auto-size mode the text is measured at no less than 150 px width. The box is then

@@ -131,8 +131,10 @@ Public Class TLogicElementConts
         Dim v_wrdModels As Models.Mdl.CWordRes = Models.Mdl.CWordRes.Inst
         Dim v_wrdStd As CComWordRes = CComWordRes.Inst
 
-        ' Overlap checking is off for this chart; SetInfo sets it again after new data is loaded.
-        Me.pnlBoxView.OverlapChkMode = TField.EOverlapChkMode.NO_CHK
+        ' Flows are linked to the blocks their ends touch (a flow drawn in Flow mode is kept only
+        ' when both ends are linked), but blocks never contain each other; SetInfo sets it again
+        ' after new data is loaded.
+        Me.pnlBoxView.OverlapChkMode = TField.EOverlapChkMode.NO_CONTAIN
 
         With Me.m_mnuAction
             .HasCut = True
@@ -194,7 +196,7 @@ Public Class TLogicElementConts
 
             Me.ItemMgr = v_recLogicCls.MakeViewItemForEdit()
 
-            Me.pnlBoxView.OverlapChkMode = TField.EOverlapChkMode.NO_CHK
+            Me.pnlBoxView.OverlapChkMode = TField.EOverlapChkMode.NO_CONTAIN
 
             Me.pLinkDisplayItem(.ActionPosList, .ConnectorPosList)
         End With

@@ -691,6 +691,10 @@ Namespace Mdl
                .m_elmEffector = CType(m_elmEffector.Clone, CMdlEffector)
             End If
 
+            ' An edited copy written back (ReverseCopy) leaves the original's children as they
+            ' are: its form does not edit them, and they keep their own editors.
+            If ReverseCopyFlg Then Exit Sub
+
             For Each elmChild As CNode In ChildNodes
                Dim elmChild2 As CNode
 
