@@ -19,27 +19,6 @@ Public Class EditTests
     End Sub
 
 #Region "Helpers"
-    ''' <summary> A field or property of v_o's class or its bases, public or not. </summary>
-    Private Shared Function Fld(ByVal v_o As Object, ByVal v_sNm As String) As Object
-        Const BF As BindingFlags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly
-        Dim t As Type = v_o.GetType()
-        Do
-            Dim p As PropertyInfo = t.GetProperty(v_sNm, BF)
-            If p IsNot Nothing Then Return p.GetValue(v_o, Nothing)
-            Dim f As FieldInfo = t.GetField(v_sNm, BF)
-            If f IsNot Nothing Then Return f.GetValue(v_o)
-            t = t.BaseType
-        Loop
-    End Function
-
-    ''' <summary> Clicks the item v_sKey of a context menu (Mono's Find does not look into submenus). </summary>
-    Private Shared Sub Menu(ByVal v_mnu As Util.CMnu, ByVal v_sKey As String, Optional ByVal v_oLink As Object = Nothing)
-        If v_oLink IsNot Nothing Then v_mnu.LinkData = v_oLink
-        Dim fnFind As Func(Of ToolStripItemCollection, ToolStripItem) = Nothing
-        fnFind = Function(col) col.OfType(Of ToolStripItem).Select(Function(i) If(i.Name = v_sKey, i, If(TypeOf i Is ToolStripMenuItem, fnFind(CType(i, ToolStripMenuItem).DropDownItems), Nothing))).FirstOrDefault(Function(i) i IsNot Nothing)
-        fnFind(v_mnu.GetContext().Items).PerformClick()
-    End Sub
-
     Private Shared Sub Click(ByVal v_btn As Object)
         CType(Fld(v_btn, "btnBase"), Button).PerformClick()
     End Sub
@@ -83,34 +62,6 @@ Public Class EditTests
         dg.EditingControl.Text = v_s
         dg.EndEdit()
     End Sub
-
-    Private Shared Function Tree() As TreeView
-        Return CType(Fld(MainForm().MdiChildren.OfType(Of FMdlMgr)().Single(), "trvMdl"), TreeView)
-    End Function
-
-    ''' <summary> Selects the node and clicks the model manager's context menu item v_sKey. </summary>
-    Private Shared Function TreeMenu(ByVal v_nd As TreeNode, ByVal v_sKey As String) As List(Of String)
-        v_nd.TreeView.SelectedNode = v_nd
-        Return WithDialogs(Sub() Menu(CType(Fld(MainForm().MdiChildren.OfType(Of FMdlMgr)().Single(), "m_mnuTree"), Util.CMnu), v_sKey))
-    End Function
-
-    ''' <summary>
-    ''' File > New Project (the file dialog answered), then a folder Node with a component in it
-    ''' and two behaviors in that, added from the model manager's menu. Returns the project folder.
-    ''' </summary>
-    Private Shared Function NewPrj() As String
-        Dim sDir As String = IO.Path.Combine(IO.Path.GetTempPath(), "hedit_" & Guid.NewGuid().ToString("N"))
-        WithDialogs(Sub() MenuPath(CMainMnuRes.Inst.FILE, CMainMnuRes.Inst.NEW_PROJECT).PerformClick(), DialogResult.Cancel,
-                    Sub(f)
-                        f.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = sDir & "/p1.mprj"
-                        CType(f.AcceptButton, Button).PerformClick()
-                    End Sub)
-        TreeMenu(Tree().Nodes(0), "AddFolder")
-        TreeMenu(Tree().Nodes(0).Nodes(0), "AddComponent")
-        TreeMenu(Tree().Nodes(0).Nodes(0).Nodes(0), "AddBehavior")
-        TreeMenu(Tree().Nodes(0).Nodes(0).Nodes(0), "AddBehavior")
-        Return sDir
-    End Function
 
     Private Shared Function CompNode() As TreeNode
         Return Tree().Nodes(0).Nodes(0).Nodes(0)

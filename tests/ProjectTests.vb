@@ -13,11 +13,6 @@ Public Class ProjectTests
     End Sub
 
 #Region "Helpers"
-    ''' <summary> A new folder under the temp path for one test's projects. </summary>
-    Private Shared Function TempDir() As String
-        Return IO.Path.Combine(IO.Path.GetTempPath(), "hprj_" & Guid.NewGuid().ToString("N"))
-    End Function
-
     ''' <summary>
     ''' Clicks File > v_sItem, typing v_sPath into the file dialog(s) (v_sPath2 into a second one)
     ''' and answering message boxes with v_eBox. Returns the boxes seen.
@@ -43,44 +38,12 @@ Public Class ProjectTests
                            End Sub)
     End Function
 
-    Private Shared Function Tree() As TreeView
-        Dim frm As FMdlMgr = MainForm().MdiChildren.OfType(Of FMdlMgr)().Single()
-        Return CType(frm.Controls.Find("trvMdl", True)(0), TreeView)
-    End Function
-
-    ''' <summary> Selects the node and clicks the model manager's context menu item v_sKey. </summary>
-    Private Shared Function TreeMenu(ByVal v_nd As TreeNode, ByVal v_sKey As String) As List(Of String)
-        Dim frm As FMdlMgr = MainForm().MdiChildren.OfType(Of FMdlMgr)().Single()
-        v_nd.TreeView.SelectedNode = v_nd
-        Dim mnu As CComMnu = CType(GetType(FMdlMgr).GetField("_m_mnuTree", Reflection.BindingFlags.Instance Or
-                                                              Reflection.BindingFlags.NonPublic).GetValue(frm), CComMnu)
-        Return WithDialogs(Sub() mnu.GetContext().Items.Find(v_sKey, True)(0).PerformClick())
-    End Function
-
-    Private Shared Function TreeMenu(ByVal v_nd As TreeNode, ByVal v_eKey As CComMnu.EMenu) As List(Of String)
-        Return TreeMenu(v_nd, CStr(CInt(v_eKey)))
-    End Function
-
     Private Shared Function TreeText(ByVal v_nds As TreeNodeCollection) As String
         Dim s As String = ""
         For Each nd As TreeNode In v_nds
             s &= nd.Text & "(" & nd.ImageKey & ")[" & TreeText(nd.Nodes) & "]"
         Next
         Return s
-    End Function
-
-    ''' <summary>
-    ''' New Project at dir/p1.mprj, then, from the model manager, a folder, a component in it and
-    ''' two behaviors in that. Returns the project file path.
-    ''' </summary>
-    Private Shared Function NewPrjWithTree(ByVal v_sDir As String) As String
-        Dim sPath As String = v_sDir & "/p1.mprj"
-        FileMenu(CMainMnuRes.Inst.NEW_PROJECT, sPath)
-        TreeMenu(Tree().Nodes(0), "AddFolder")
-        TreeMenu(Tree().Nodes(0).Nodes(0), "AddComponent")
-        TreeMenu(Tree().Nodes(0).Nodes(0).Nodes(0), "AddBehavior")
-        TreeMenu(Tree().Nodes(0).Nodes(0).Nodes(0), "AddBehavior")
-        Return sPath
     End Function
 
     Private Const MDL_TREE As String = "p1(project)[Node(node)[Component(element)[Behavior(behavior)[]Behavior(behavior)[]]]]"
@@ -105,7 +68,7 @@ Public Class ProjectTests
     <Fact>
     Public Sub ModelManagerTree_SavedClosedAndReopenedFromRecentList()
         Dim sDir As String = TempDir()
-        Dim sPath As String = NewPrjWithTree(sDir)
+        Dim sPath As String = NewPrj(sDir) & "/p1.mprj"
         Assert.Equal(MDL_TREE, TreeText(Tree().Nodes))
 
         MenuPath(CMainMnuRes.Inst.FILE, CMainMnuRes.Inst.SAVE).PerformClick()
@@ -121,7 +84,7 @@ Public Class ProjectTests
     <Fact>
     Public Sub OpenProject_DialogLoadsTree_BadFileGivesFailedToRead()
         Dim sDir As String = TempDir()
-        Dim sPath As String = NewPrjWithTree(sDir)
+        Dim sPath As String = NewPrj(sDir) & "/p1.mprj"
         MenuPath(CMainMnuRes.Inst.FILE, CMainMnuRes.Inst.SAVE).PerformClick()
 
         IO.File.WriteAllText(sDir & "/bad.mprj", "<ND><MDL_VERSION>040001</MDL_VERSION></ND>")
@@ -136,7 +99,7 @@ Public Class ProjectTests
     <Fact>
     Public Sub NewProjectFromExisting_CopiesTreeUnderNewName()
         Dim sDir As String = TempDir()
-        Dim sBase As String = NewPrjWithTree(sDir)
+        Dim sBase As String = NewPrj(sDir) & "/p1.mprj"
         MenuPath(CMainMnuRes.Inst.FILE, CMainMnuRes.Inst.SAVE).PerformClick()
 
         FileMenu(CMainMnuRes.Inst.NEW_PRJ_FROM_PRJ, sBase, sDir & "/nf/p4.mprj")
@@ -150,7 +113,7 @@ Public Class ProjectTests
     ''' <summary> A changed model asks MODEL_CHANGED: Cancel keeps the project, No closes it. </summary>
     <Fact>
     Public Sub CloseProject_ChangedModelAsks()
-        NewPrjWithTree(TempDir())
+        NewPrj(TempDir())
 
         Dim lstBox As List(Of String) = FileMenu(CMainMnuRes.Inst.CLOSE_PROJECT, "", v_eBox:=DialogResult.Cancel)
         Assert.Contains(CMainMsgRes.MODEL_CHANGED, lstBox.Single())
@@ -164,7 +127,7 @@ Public Class ProjectTests
     <Fact>
     Public Sub SaveModelAndSaveAs_WriteModelAndACopyThatOpens()
         Dim sDir As String = TempDir()
-        NewPrjWithTree(sDir)
+        NewPrj(sDir)
 
         MenuPath(CMainMnuRes.Inst.FILE, CMainMnuRes.Inst.SAVE_MODEL).PerformClick()
         Assert.True(IO.File.Exists(sDir & "/mdl/behavior/Node/Component.mdl"))
@@ -180,7 +143,7 @@ Public Class ProjectTests
     <Fact>
     Public Sub ProjectConfiguration_EmptyNameRefused_OkRewritesFile()
         Dim sDir As String = TempDir()
-        NewPrjWithTree(sDir)
+        NewPrj(sDir)
         MenuPath(CComWordRes.Inst.PROJECT(), CMainMnuRes.Inst.PRJ_CONF).PerformClick()
         Dim frm As FPrjInfo = MainForm().MdiChildren.OfType(Of FPrjInfo)().Single()
         Dim btnOk As Button = frm.Controls.Find("btnOk", True)(0).Controls.OfType(Of Button)().Single()
@@ -201,7 +164,7 @@ Public Class ProjectTests
     <Fact>
     Public Sub ModelManager_CopyPasteDeleteAndEditors()
         Dim sDir As String = TempDir()
-        NewPrjWithTree(sDir)
+        NewPrj(sDir)
         Dim ndFolder As TreeNode = Tree().Nodes(0).Nodes(0)
 
         TreeMenu(ndFolder.Nodes(0), CComMnu.EMenu.COPY)

@@ -20,25 +20,12 @@ Public Class SearchTests
     End Sub
 
 #Region "Helpers"
-    ''' <summary> Types v_sPath into a file dialog; message boxes are answered No. </summary>
-    Private Shared Function FileAnswer(ByVal v_sPath As String) As Action(Of Form)
-        Return Sub(f)
-                   Dim cmb As ComboBox = f.Controls.OfType(Of ComboBox)().FirstOrDefault(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
-                   If cmb Is Nothing Then
-                       f.DialogResult = DialogResult.No
-                   Else
-                       cmb.Text = v_sPath
-                       CType(f.AcceptButton, Button).PerformClick()
-                   End If
-               End Sub
-    End Function
-
     ''' <summary>
     ''' File > New Project, then a component "MotorCtl" (Motor speed control) with the behaviors
     ''' "MotorStart" (start the motor) and "Stop" (stop the Motor), added as the model manager adds
     ''' them. Returns the component.
     ''' </summary>
-    Private Function NewPrj() As Mdl.CNode
+    Private Function NewMotorPrj() As Mdl.CNode
         IO.Directory.CreateDirectory(m_sDir)
         WithDialogs(Sub() MenuPath(CMainMnuRes.Inst.FILE, CMainMnuRes.Inst.NEW_PROJECT).PerformClick(), DialogResult.No,
                     FileAnswer(m_sDir & "/s.mprj"))
@@ -94,7 +81,7 @@ Public Class SearchTests
 #Region "Jobs"
     <Fact>
     Public Sub Find_HighlightsListsHitsAndOpensElement()
-        Dim elmComp As Mdl.CNode = NewPrj()
+        Dim elmComp As Mdl.CNode = NewMotorPrj()
         Dim elmStart As Object = elmComp.ChildNodes.GetElm(0)
         elmStart.ElementLogic.ActionPosList.GetElm(0).Action().Code = "MotorSpeed = 1;"
         elmStart.ViewEditForm()
@@ -125,7 +112,7 @@ Public Class SearchTests
 
     <Fact>
     Public Sub ReplaceMultiWord_PairFileInAndOutThenReplacesInModel()
-        Dim elmComp As Mdl.CNode = NewPrj()
+        Dim elmComp As Mdl.CNode = NewMotorPrj()
         IO.File.WriteAllText(m_sDir & "/pairs.txt", "Motor=Drive" & vbLf & "stop=halt" & vbLf & "no pair" & vbLf)
         With CMainMnuRes.Inst
             MenuPath(.EDIT, .REPLACE, .MULTI_WORD).PerformClick()
@@ -145,7 +132,7 @@ Public Class SearchTests
 
     <Fact>
     Public Sub ViewTitleById_RetitlesAndIsKeptInEnvXml()
-        NewPrj()
+        NewMotorPrj()
         With CMainMnuRes.Inst
             If MenuPath(.VIEW, .VIEW_TITLE_BY_ID).Checked Then MenuPath(.VIEW, .VIEW_TITLE_BY_ID).PerformClick()
             Assert.Equal("Motor speed control", TreeNodes()(0).Text)
@@ -234,7 +221,7 @@ Public Class SearchTests
 #Region "Rules"
     <Fact>
     Public Sub Find_BlankInputDoesNothingAndNoHitSaysSo()
-        NewPrj()
+        NewMotorPrj()
         With CMainMnuRes.Inst
             MenuPath(.EDIT, .SEARCH).PerformClick()
         End With
@@ -253,7 +240,7 @@ Public Class SearchTests
     ''' <summary> Both reach the behaviors inside the component, case-sensitively. </summary>
     <Fact>
     Public Sub ModelSearchAndReplace_CoverNestedNamesAndListReplacedNodes()
-        Dim elmComp As Mdl.CNode = NewPrj()
+        Dim elmComp As Mdl.CNode = NewMotorPrj()
         Dim ctrlMdl As Mdl.CCtlr = CMainCtrl.CurMdlCtrl
         Dim lstInfo As New CComMdlViewInfoList()
         Assert.Equal(4, ctrlMdl.MakeSearchInfoList("Motor", lstInfo))
@@ -268,7 +255,7 @@ Public Class SearchTests
 
     <Fact>
     Public Sub Title_ByDescriptionOrByIdFallingBackToName()
-        Dim elmComp As Mdl.CNode = NewPrj()
+        Dim elmComp As Mdl.CNode = NewMotorPrj()
         Dim elmStop As Mdl.CBaseElm = elmComp.ChildNodes.GetElm(1)
         Try
             CMainCtrl.TitleByDscn = False
