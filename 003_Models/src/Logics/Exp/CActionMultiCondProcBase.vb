@@ -617,8 +617,8 @@ Namespace Logics.Exp
       With DirectCast(v_mdlData, CActionMultiCondProcBase)
         m_recCondTblBase.Copy(.m_recCondTblBase)
         m_recSettingTbl.Copy(.m_recSettingTbl)
-        m_lstProcList.Clear()
-        For Each recProc As CLogicElement In .m_lstProcList
+        .m_lstProcList.Clear()
+        For Each recProc As CLogicElement In m_lstProcList
           Dim recProcMdl As CLogicElement = Nothing
           Try
             recProcMdl = recProc.Clone
@@ -626,7 +626,7 @@ Namespace Logics.Exp
           End Try
           ' If a clone throws, Nothing is added instead, so the list always keeps the same length
           ' as the source's.
-          Call m_lstProcList.Add(recProcMdl)
+          Call .m_lstProcList.Add(recProcMdl)
         Next
       End With
     End Sub
