@@ -39,4 +39,18 @@ Public Class CodeStructTests
         Assert.Contains("second */", sOut)
     End Sub
 
+    <Fact>
+    Public Sub MakeElm_SwitchDefaultLabelHasNoCondition()
+        Dim sCode As String = "switch (m) { case 1: speed = 3; break; case 2: speed = 4; break; default: speed = 0; break; }" & vbCrLf
+        Dim oSw As CLogicBranch = DirectCast(DirectCast(CMakeFragment.MakeElm(sCode), CBlock).CodeElmList.Item(0), CLogicBranch)
+
+        Assert.Equal(3, oSw.CondPrcList.Count)
+        Dim oDef As CUnitCondProc = DirectCast(oSw.CondPrcList.Item(2), CUnitCondProc)
+        Assert.Equal("", oDef.CondCode)
+        Assert.Contains("speed = 0;", oDef.Proc.GetCode())
+        Dim sOut As String = oSw.GetCode()
+        Assert.Contains("default:", sOut)
+        Assert.DoesNotContain("case default", sOut)
+    End Sub
+
 End Class

@@ -370,13 +370,13 @@ Finish:
         Dim Stp As CCodeFragment = Nothing
         Dim WkElm As CCodeFragment = Start
         ' Fragment codes are joined with no separator. Example: "case", "1", "+", "2", ":" gives
-        ' sCond "1+2" and Stp on "2".
+        ' sCond "1+2" and Stp on "2". A default label's word is not joined: its condition is empty.
         While WkElm IsNot Nothing
           If (WkElm.Code = ":") Then
             Stp = WkElm.ElmPre
             WkElm = WkElm.ElmNext
             Exit While
-          Else
+          ElseIf (WkElm.Code <> "default") Then
             sCond &= WkElm.Code
           End If
           WkElm = WkElm.ElmNext
