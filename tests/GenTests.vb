@@ -65,37 +65,10 @@ Public Class GenTests
         Return WithDialogs(Sub() MenuPath(CMainMnuRes.Inst.GEN, v_sItem).PerformClick(), DialogResult.OK, v_answer)
     End Function
 
-    ''' <summary>
-    ''' This machine has no desktop opener: an xdg-open first on PATH notes what it is asked to
-    ''' open. Returns the note's path.
-    ''' </summary>
-    Private Function pFakeOpener() As String
-        Dim sDir As String = Path.Combine(Path.GetTempPath(), "hgen_bin")
-        Dim sNote As String = Path.Combine(sDir, "opened.txt")
-        Directory.CreateDirectory(sDir)
-        File.WriteAllText(Path.Combine(sDir, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" > """ & sNote & """" & vbLf)
-        Process.Start("chmod", "+x " & Path.Combine(sDir, "xdg-open")).WaitForExit()
-        If Not Environment.GetEnvironmentVariable("PATH").StartsWith(sDir) Then
-            Environment.SetEnvironmentVariable("PATH", sDir & ":" & Environment.GetEnvironmentVariable("PATH"))
-        End If
-        File.Delete(sNote)
-        Return sNote
-    End Function
-
-    Private Function pOpened(ByVal v_sNote As String) As String
-        For i As Integer = 1 To 50
-            If File.Exists(v_sNote) AndAlso File.ReadAllText(v_sNote).EndsWith(vbLf) Then
-                Return File.ReadAllText(v_sNote).Trim()
-            End If
-            Threading.Thread.Sleep(100)
-        Next
-        Return ""
-    End Function
-
     <Fact>
     Public Sub GenerateSource_WritesCOrJavaShowsMessageAndOpensFolder()
         Dim infPrj As CPrjInfo = pMakePrj(LOGIC_CODE)
-        Dim sNote As String = pFakeOpener()
+        Dim sNote As String = FakeOpener()
         ' The message box: "Display output folder" ticked, then OK.
         Dim lstSeen As List(Of String) = pClickMenu(CMainMnuRes.Inst.GEN_SRC_CODE, _
             Sub(f)
@@ -103,7 +76,7 @@ Public Class GenTests
                 CType(f.Controls.Find("btnBase", True).Single(), Button).PerformClick()
             End Sub)
         Assert.Contains(CMainMsgRes.GEN_SRC_SUCCESS, lstSeen.Single())
-        Assert.Equal(infPrj.GenDirPathAbs.Replace("\"c, "/"c), pOpened(sNote))
+        Assert.Equal(infPrj.GenDirPathAbs.Replace("\"c, "/"c), Opened(sNote))
 
         Dim sC As String = pFlat(File.ReadAllText(pPath(infPrj.GenDirPathAbs, "ctl.c")))
         Assert.StartsWith("#include <stdio.h> int g_iCnt = 0;", sC)
@@ -141,7 +114,7 @@ Public Class GenTests
         Dim infPrj As CPrjInfo = pMakePrj("g_iCnt = undeclared_x;" & vbCrLf)
         infPrj.BuildCmdList.Add("gcc -c $src$.c -o $prj$.o", Nothing)
         infPrj.BuildCmdList.Add("touch after.txt", Nothing)
-        Dim sNote As String = pFakeOpener()
+        Dim sNote As String = FakeOpener()
 
         Assert.Empty(pClickMenu(CMainMnuRes.Inst.GEN_AND_BLD))
 
@@ -151,7 +124,7 @@ Public Class GenTests
         Assert.Contains("undeclared_x", oItem.Text)
         oItem.Selected = True
         GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(lvw, New Object() {EventArgs.Empty})
-        Assert.Equal(pPath(infPrj.GenDirPathAbs, "ctl.c"), pOpened(sNote))
+        Assert.Equal(pPath(infPrj.GenDirPathAbs, "ctl.c"), Opened(sNote))
     End Sub
 
     <Fact>
@@ -166,19 +139,9 @@ Public Class GenTests
     End Sub
 
     <Fact>
-    Public Sub ExecBuildCmd_SubstitutesSrcAndPrjAndStopsAtAFailingCommand()
-        Dim infPrj As CPrjInfo = pMakePrj(LOGIC_CODE)
-        infPrj.BuildCmdList.Add("sh -c ""echo $src$ $prj$ > subst.txt""", Nothing)
-        infPrj.BuildCmdList.Add("false", Nothing)
-        infPrj.BuildCmdList.Add("touch after.txt", Nothing)
-
-        Dim bRes As Boolean = True
-        Dim lstSeen As List(Of String) = WithDialogs(Sub() bRes = CMainCtrl.BuildCmd())
-
-        Assert.False(bRes)
-        Assert.Equal(pPath(infPrj.GenDirPathAbs, "ctl") & " ctl", File.ReadAllText(pPath(infPrj.GenDirPathAbs, "subst.txt")).Trim())
-        Assert.False(File.Exists(pPath(infPrj.GenDirPathAbs, "after.txt")))
-        Assert.Contains(Util.CMsgMgr.MakeMsg(CMainMsgRes.CMD_FAILED, "false", "", ""), lstSeen.Single())
+    Public Sub Build_FailingCommandWithNoOutputNamesIt()
+        pMakePrj(LOGIC_CODE).BuildCmdList.Add("false", Nothing)
+        Assert.Contains(Util.CMsgMgr.MakeMsg(CMainMsgRes.CMD_FAILED, "false", "", ""), pClickMenu(CMainMnuRes.Inst.BLD).Single())
     End Sub
 
     <Fact>

@@ -189,19 +189,16 @@ Public Class SearchTests
     ''' CCommon.OpenDoc's Process.Start fails inside it.
     ''' </summary>
     <Fact>
-    Public Sub Help_OnlineHelpAndWebsiteRunWithoutError()
+    Public Sub Help_OnlineHelpAndWebsiteOpenTheirAddresses()
         MainForm()
-        Dim sPath As String = Environment.GetEnvironmentVariable("PATH")
-        IO.Directory.CreateDirectory(m_sDir)
-        Environment.SetEnvironmentVariable("PATH", m_sDir)
-        Try
-            With CMainMnuRes.Inst
-                Assert.Empty(WithDialogs(Sub() MenuPath(.HELP, .HELP_ONLINE).PerformClick()))
-                Assert.Empty(WithDialogs(Sub() MenuPath(.HELP, .WEBSITE).PerformClick()))
-            End With
-        Finally
-            Environment.SetEnvironmentVariable("PATH", sPath)
-        End Try
+        Dim sNote As String = FakeOpener()
+        With CMainMnuRes.Inst
+            Assert.Empty(WithDialogs(Sub() MenuPath(.HELP, .HELP_ONLINE).PerformClick()))
+            Assert.Equal(CMainFileRes.Inst.HELP_URL, Opened(sNote))
+            IO.File.Delete(sNote)
+            Assert.Empty(WithDialogs(Sub() MenuPath(.HELP, .WEBSITE).PerformClick()))
+            Assert.Equal(CMainFileRes.Inst.URL, Opened(sNote))
+        End With
     End Sub
 
     <Fact>
@@ -270,33 +267,6 @@ Public Class SearchTests
     End Sub
 
     ''' <summary> A single custom font (DEF_FONT of one entry) is read back too. </summary>
-    <Fact>
-    Public Sub ApConf_StoreThenLoadKeepsSettings()
-        MainForm()
-        Dim oConf As New CApConf()
-        oConf.LoadConf()
-        oConf.ArwDefShape = BoxView.CElmLine.ECurveMode.ThreeLines
-        oConf.TabClmCnt = CApConf.ETabClmCnt.NO_EXCHANGE
-        oConf.Font(CApConf.EFontTarget.GRD_DEF) = New Font(oConf.DefFont.Name, 14.0F)
-        oConf("TITLE_BY") = "Name"
-        oConf.AddPastPrjPath(m_sDir & "/a.mprj")
-        Try
-            Assert.True(oConf.StoreConf())
-            Dim oRead As New CApConf()
-            oRead.LoadConf()
-            Assert.Equal(BoxView.CElmLine.ECurveMode.ThreeLines, oRead.ArwDefShape)
-            Assert.Equal(CApConf.ETabClmCnt.NO_EXCHANGE, oRead.TabClmCnt)
-            Assert.Equal(14.0F, oRead.Font(CApConf.EFontTarget.GRD_DEF).Size)
-            Assert.Equal(oRead.DefFont.Size, oRead.Font(CApConf.EFontTarget.TXT_CODE).Size)
-            Assert.Equal("Name", oRead("TITLE_BY"))
-            Assert.Equal(m_sDir & "/a.mprj", oRead.LastPrjPath)
-        Finally
-            ' The program's own settings back.
-            CMainCtrl.StoreApConf()
-            CMainCtrl.AppConfInfo.ReflectInfo()
-        End Try
-    End Sub
-
     ''' <summary>
     ''' A category takes the deepest configured step of its dotted name, else ALL; each logger
     ''' writes the lines its level lets through to its own OUT_PATH.

@@ -140,6 +140,33 @@ Public Module TestApp
         Return v_sDir
     End Function
 
+    ''' <summary>
+    ''' This machine has no desktop opener: an xdg-open first on PATH notes what it is asked to
+    ''' open. Returns the note's path.
+    ''' </summary>
+    Public Function FakeOpener() As String
+        Dim sDir As String = IO.Path.Combine(IO.Path.GetTempPath(), "hgen_bin")
+        Dim sNote As String = IO.Path.Combine(sDir, "opened.txt")
+        IO.Directory.CreateDirectory(sDir)
+        IO.File.WriteAllText(IO.Path.Combine(sDir, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" > """ & sNote & """" & vbLf)
+        Process.Start("chmod", "+x " & IO.Path.Combine(sDir, "xdg-open")).WaitForExit()
+        If Not Environment.GetEnvironmentVariable("PATH").StartsWith(sDir) Then
+            Environment.SetEnvironmentVariable("PATH", sDir & ":" & Environment.GetEnvironmentVariable("PATH"))
+        End If
+        IO.File.Delete(sNote)
+        Return sNote
+    End Function
+
+    Public Function Opened(ByVal v_sNote As String) As String
+        For i As Integer = 1 To 50
+            If IO.File.Exists(v_sNote) AndAlso IO.File.ReadAllText(v_sNote).EndsWith(vbLf) Then
+                Return IO.File.ReadAllText(v_sNote).Trim()
+            End If
+            Threading.Thread.Sleep(100)
+        Next
+        Return ""
+    End Function
+
     Private Function AllTexts(ByVal v_ctl As Control) As List(Of String)
         Dim lst As New List(Of String)
         ' Mono's message box draws its text: read it from the form's own string fields.

@@ -213,7 +213,7 @@ Partial Public Class FBaseEdit
     ''' </summary>
     Private Sub pSetBtnMode()
         Dim bViewCancel As Boolean = True
-        Dim iBtnWidth As Integer = 30
+        Dim iBtnWidth As Integer = 42
         If m_eBtnMode = EBtnMode.BTN_UP_CL Then
             btnOk.BtnKind = TComBtnDef.EBtnKind.BTN_UPDATE
             btnOk.Text = "Update"
@@ -225,7 +225,7 @@ Partial Public Class FBaseEdit
             btnOk.BtnKind = TComBtnDef.EBtnKind.BTN_OK
             btnOk.Text = "OK"
             btnCancel.BtnKind = TComBtnDef.EBtnKind.BTN_CLOSE
-            btnCancel.Text = "X"
+            btnCancel.Text = CComWordRes.Inst.CLOSE()
         End If
         btnOk.Bounds = New Rectangle(1, 0, iBtnWidth, 24)
         btnCancel.Bounds = New Rectangle(btnOk.Right, 0, iBtnWidth, 24)

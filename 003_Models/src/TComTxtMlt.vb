@@ -108,7 +108,7 @@ Public Class TComTxtMlt
          End Select
 
          Select Case v_eTextKind
-            ' Code kinds restrict input to NUM_FORMULA. Descriptive kinds accept any text.
+            ' Code kinds restrict input to KIND_CODE. Descriptive kinds accept any text (KIND_ANY_J).
             Case ETextKind.CODE_S, ETextKind.CODE_M, ETextKind.CODE_L
                .StrKind = Util.TRchTxtBase.EStrKind.KIND_CODE
             Case ETextKind.DSCN1, ETextKind.DSCN2, ETextKind.DETAIL

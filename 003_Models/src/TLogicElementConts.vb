@@ -100,7 +100,7 @@ Public Class TLogicElementConts
                 Case EChartEditMode.Move
                     v_pnlBoxView.EditMode = TField.EEditMode.Move
                 Case EChartEditMode.Elm
-                    ' Elm maps to the panel's EXP mode and Flow to its ARW mode.
+                    ' Elm maps to the panel's Block mode and Flow to its ArwLine mode.
                     v_pnlBoxView.EditMode = TField.EEditMode.Block
                 Case EChartEditMode.Flow
                     v_pnlBoxView.EditMode = TField.EEditMode.ArwLine

@@ -34,7 +34,7 @@ Namespace Logics
             Select Case CodeElm.ElmKind
                 Case CBase.EElmKind.FILE, CBase.EElmKind.DIR
                     ' Every direct child of a file or namespace is cast to CFuncGrpExp, so these
-                    ' children must be groups. Getter-setters and other kinds get no arrows.
+                    ' children must be groups. BLOCK and other kinds get no arrows.
                     For Each oBoxPos As CBoxExpGrp.CBoxPosInf In m_acsBoxPosList
                         DirectCast(oBoxPos.Box, CFuncGrpExp).MakeFuncLinkArrow()
                     Next

@@ -96,6 +96,7 @@ Namespace Mdl.Behavior
 
         ''' <summary>
         ''' The source text of this component alone, with the options of its parents applied.
+        ''' CBehavior overrides it with its function's text.
         ''' </summary>
         Public Overridable Function MakeCode() As String
             Dim oRepStack As New CRepStack()
