@@ -46,7 +46,7 @@ Public Class ProjectTests
         Return s
     End Function
 
-    Private Const MDL_TREE As String = "p1(project)[Node(node)[Component(element)[Behavior(behavior)[]Behavior(behavior)[]]]]"
+    Private Const MDL_TREE As String = "p1(project)[Node(node)[Component(element)[Behavior(behavior)[]Behavior_1(behavior)[]]]]"
 #End Region
 
 #Region "Jobs"
@@ -108,6 +108,55 @@ Public Class ProjectTests
         Assert.True(IO.File.Exists(sDir & "/nf/p4.mprj"))
         Assert.True(IO.File.Exists(sDir & "/nf/mdl/behavior/Node/Component.mdl"))
         Assert.Equal(MDL_TREE.Replace("p1(", "p4("), TreeText(Tree().Nodes))
+    End Sub
+
+    ''' <summary>
+    ''' A folder, component or behavior added beside one of its kind is named as a pasted one is,
+    ''' so each has its own folder, file or function and all come back from Save and reopen.
+    ''' </summary>
+    <Fact>
+    Public Sub ModelManager_AddedBesideSiblingsGetOwnNamesAndFiles()
+        Dim sDir As String = NewPrj()
+        TreeMenu(Tree().Nodes(0), "AddFolder")
+        TreeMenu(Tree().Nodes(0).Nodes(0), "AddComponent")
+        Dim fnAll As Func(Of TreeNodeCollection, IEnumerable(Of String)) = Nothing
+        fnAll = Function(nds) nds.Cast(Of TreeNode)().SelectMany(Function(nd) fnAll(nd.Nodes).Concat({nd.FullPath}))
+        Dim fnTree As Func(Of String) = Function() String.Join("|", fnAll(Tree().Nodes).OrderBy(Function(s) s, StringComparer.Ordinal))
+        Const ALL As String = "p1|p1\Node|p1\Node\Component|p1\Node\Component\Behavior|p1\Node\Component\Behavior_1|p1\Node\Component_1|p1\Node_1"
+        Assert.Equal(ALL, fnTree())
+
+        MenuPath(CMainMnuRes.Inst.FILE, CMainMnuRes.Inst.SAVE).PerformClick()
+        Assert.True(IO.File.Exists(sDir & "/mdl/behavior/Node/Component_1.mdl") AndAlso IO.Directory.Exists(sDir & "/mdl/behavior/Node_1"))
+        FileMenu(CMainMnuRes.Inst.CLOSE_PROJECT, "")
+        FileMenu(CMainMnuRes.Inst.OPEN_PROJECT, sDir & "/p1.mprj")
+        Assert.Equal(ALL, fnTree())
+    End Sub
+
+    ''' <summary>
+    ''' Exit and Close Project: Cancel at a changed editor's own check, or No there and Cancel at
+    ''' MODEL_CHANGED, keeps the project with its model manager.
+    ''' </summary>
+    <Fact>
+    Public Sub CancelledExitOrCloseProject_KeepsModelManager()
+        Dim frmMain As Main.FMain = MainForm()
+        NewPrj()
+        For Each sItem As String In {CMainMnuRes.Inst.EXIT_AP, CMainMnuRes.Inst.CLOSE_PROJECT}
+            For Each eEditor As DialogResult In {DialogResult.Cancel, DialogResult.No}
+                TreeMenu(Tree().Nodes(0).Nodes(0).Nodes(0), CComMnu.EMenu.EDIT)
+                frmMain.MdiChildren.OfType(Of FrmComponent)().Single().Controls.Find("txtNameSpace", True)(0).Text = "ns_edit"
+                Dim iBox As Integer = 0
+                Dim lstBox As List(Of String) = WithDialogs(Sub() MenuPath(CMainMnuRes.Inst.FILE, sItem).PerformClick(), v_answer:=
+                    Sub(f)
+                        iBox += 1
+                        f.DialogResult = If(iBox = 1, eEditor, DialogResult.Cancel)
+                    End Sub)
+                Assert.Contains(CComMsgRes.DATA_MODIFIED, lstBox(0))
+                If eEditor = DialogResult.No Then Assert.Contains(CMainMsgRes.MODEL_CHANGED, lstBox(1))
+                Assert.False(frmMain.IsDisposed)
+                Assert.NotNull(CMainCtrl.CurPrj)
+                Assert.Single(frmMain.MdiChildren.OfType(Of FMdlMgr)())
+            Next
+        Next
     End Sub
 
     ''' <summary> A changed model asks MODEL_CHANGED: Cancel keeps the project, No closes it. </summary>
@@ -173,7 +222,7 @@ Public Class ProjectTests
         TreeMenu(Tree().Nodes(0).Nodes(0).Nodes(1), CComMnu.EMenu.PASTE)
         Dim ndCopy As TreeNode = Tree().Nodes(0).Nodes(0).Nodes(1)
         Assert.Equal("Component_1", ndCopy.Text)
-        Assert.Equal("Behavior(behavior)[]Behavior(behavior)[]Behavior_1(behavior)[]", TreeText(ndCopy.Nodes))
+        Assert.Equal("Behavior(behavior)[]Behavior_1(behavior)[]Behavior_2(behavior)[]", TreeText(ndCopy.Nodes))
         TreeMenu(Tree().Nodes(0).Nodes(0).Nodes(1), CComMnu.EMenu.DELETE)
         Assert.Equal(MDL_TREE, TreeText(Tree().Nodes))
 

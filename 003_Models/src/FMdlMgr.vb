@@ -213,22 +213,30 @@ Public Class FMdlMgr
 
 #Region "モデル操作"
     Private Sub pAddFolder(ByVal v_elmTarget As Mdl.CNode)
-        Dim elmNew As Mdl.CNode = v_elmTarget.AddChildNode()
+        Dim elmNew As Mdl.CNode = CType(Mdl.CNode.GetNewRec(), Mdl.CNode)
         elmNew.IsFolderNode = True
-        pAddedOprt(elmNew)
+        pAddNewElm(v_elmTarget, elmNew, "Node")
     End Sub
 
     Private Sub pAddComponent(ByVal v_elmTarget As Mdl.CNode)
-        ' Named and initialised before it is added, as AddChildNode and AddBehaviorNode do.
-        Dim elmNew As Mdl.CNode = v_elmTarget.CreateElm("class")
-        elmNew.Nm = "Component"
-        elmNew.InitOprt()
-        v_elmTarget.AddChild(elmNew)
-        pAddedOprt(elmNew)
+        pAddNewElm(v_elmTarget, v_elmTarget.CreateElm("class"), "Component")
     End Sub
 
     Private Sub pAddBehavior(ByVal v_elmTarget As Mdl.CNode)
-        pAddedOprt(v_elmTarget.AddBehaviorNode())
+        pAddNewElm(v_elmTarget, v_elmTarget.CreateElm("behavior"), "Behavior")
+    End Sub
+
+    ''' <summary>
+    ''' Named and initialised before it is added, as AddChildNode and AddBehaviorNode do. A name a
+    ''' sibling has becomes "Nm_1", "Nm_2"... as a pasted one's does (SetCopyNm), since a
+    ''' component's file, a folder's directory and a behavior's function are made from it.
+    ''' </summary>
+    Private Sub pAddNewElm(ByVal v_elmTarget As Mdl.CNode, ByVal v_elmNew As Mdl.CNode, ByVal v_sNm As String)
+        v_elmNew.Nm = v_sNm
+        v_elmNew.InitOprt()
+        v_elmTarget.ChildNodes.SetCopyNm(v_elmNew)
+        v_elmTarget.AddChild(v_elmNew)
+        pAddedOprt(v_elmNew)
     End Sub
 
     ''' <summary>
