@@ -293,6 +293,12 @@ Public Class FComModifier
             Return False
         End If
 
+        If Not pChkNmDup(txtNm.Text) Then
+            txtNm.HighlightAndFocus()
+            CMsgMgr.ViewWarn(CComMsgRes.DUP, lblNm.Text, "", "")
+            Return False
+        End If
+
         If pnlFormula.ChkErr = False Then
             Return False
         End If
@@ -316,7 +322,7 @@ Public Class FComModifier
                 Next
             End With
 
-            If bFound Then
+            If Not bFound Then
                 txtDefVal.HighlightAndFocus()
                 CMsgMgr.ViewWarn(CComMsgRes.INVALID_DATA, lblDefVal.Text, "", "")
                 Return False

@@ -35,6 +35,14 @@ Public Class TComTxtDef
                 txtData.Text = value
         End Set
     End Property
+    Overrides Property Val() As String
+        Get
+            Return Text
+        End Get
+        Set(ByVal value As String)
+            Text = value
+        End Set
+    End Property
     Overrides Property TextBackColor() As System.Drawing.Color
         Get
             Return txtData.TextBackColor

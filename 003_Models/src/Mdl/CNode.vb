@@ -988,8 +988,8 @@ Namespace Mdl
          ' path, e.g. "out/A/B/C" for component C.
          Dim sPth As String = v_sBasePath & "/" & GetPath()
 
-         ' Every node visited pushes its options, and reading Effector here gives each visited
-         ' node an effector.
+         ' Every node visited pushes its options for itself and its children, and pops them at the
+         ' end; reading Effector here gives each visited node an effector.
          v_oRepStack.Push(Effector.MakeRepInfo)
 
          If IsFolderNode Then
@@ -1012,6 +1012,7 @@ Namespace Mdl
             mdlComp.SetFileCodeInfo(oFile, v_oRepStack)
             v_oParentFolder.FileList.Add(oFile, Nothing)
          End If
+         v_oRepStack.Pop()
 
          Return True
       End Function
