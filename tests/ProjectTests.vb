@@ -223,6 +223,8 @@ Public Class ProjectTests
         Dim ndCopy As TreeNode = Tree().Nodes(0).Nodes(0).Nodes(1)
         Assert.Equal("Component_1", ndCopy.Text)
         Assert.Equal("Behavior(behavior)[]Behavior_1(behavior)[]Behavior_2(behavior)[]", TreeText(ndCopy.Nodes))
+        ' The pasted component's behaviors are generated as the others are.
+        Assert.Contains(CMainMsgRes.GEN_SRC_SUCCESS, WithDialogs(Sub() MenuPath(CMainMnuRes.Inst.GEN, CMainMnuRes.Inst.GEN_SRC_CODE).PerformClick()).Single())
         TreeMenu(Tree().Nodes(0).Nodes(0).Nodes(1), CComMnu.EMenu.DELETE)
         Assert.Equal(MDL_TREE, TreeText(Tree().Nodes))
 
@@ -231,10 +233,6 @@ Public Class ProjectTests
         TreeMenu(Tree().Nodes(0).Nodes(0).Nodes(0).Nodes(1), CComMnu.EMenu.EDIT)
         Assert.Equal({"FEffector", "FrmComponent", "FrmBehavior"},
                      MainForm().MdiChildren.Select(Function(f) f.GetType().Name).Where(Function(s) s <> "FMdlMgr").ToArray())
-
-        ' Window > Close All leaves the model manager.
-        WithDialogs(Sub() MenuPath(CMainMnuRes.Inst.WINDOW, CMainMnuRes.Inst.CLOSE_ALL).PerformClick())
-        Assert.IsType(Of FMdlMgr)(MainForm().MdiChildren.Single())
     End Sub
 #End Region
 

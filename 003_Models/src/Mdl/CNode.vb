@@ -695,11 +695,12 @@ Namespace Mdl
             ' are: its form does not edit them, and they keep their own editors.
             If ReverseCopyFlg Then Exit Sub
 
+            .MyCtrl = MyCtrl
             For Each elmChild As CNode In ChildNodes
                Dim elmChild2 As CNode
 
                ' Children are cloned deeply and attached through AddChild, so each cloned child
-               ' gets the copy as its parent.
+               ' gets the copy as its parent and this node's controller.
                elmChild2 = CType(elmChild.Clone, CNode)
                .AddChild(elmChild2)
             Next
