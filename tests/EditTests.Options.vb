@@ -137,8 +137,6 @@ Partial Public Class EditTests
     <Fact>
     Public Sub GenerateSource_ComponentOptionsHoldForItOnly()
         NewPrj()
-        ' The model manager names every new component "Component" and has no rename.
-        CType(CompNode().Tag, CComponent).Nm = "Motor"
         TreeMenu(Tree().Nodes(0).Nodes(0), "AddComponent")
         TreeMenu(Tree().Nodes(0).Nodes(0).Nodes(1), "AddBehavior")
         SetReplacer(Tree().Nodes(0).Nodes(0), "LIMIT", "50")
@@ -146,8 +144,8 @@ Partial Public Class EditTests
         SetCode(CompNode(), "int w = LIMIT;")
         SetCode(Tree().Nodes(0).Nodes(0).Nodes(1), "int w = LIMIT;")
 
-        Assert.Contains("int w = 75;", GenSrc("Motor.java"))
-        Assert.Contains("int w = 50;", GenSrc("Component.java"))
+        Assert.Contains("int w = 75;", GenSrc("Component.java"))
+        Assert.Contains("int w = 50;", GenSrc("Component_1.java"))
     End Sub
 
 End Class
