@@ -87,6 +87,7 @@ Partial Class TLogicElementFrame
         '
         'pnlChart
         '
+        Me.pnlChart.BackColor = System.Drawing.SystemColors.Control
         Me.pnlChart.EditMode = Models.TLogicElementConts.EChartEditMode.Fix
         Me.pnlChart.Location = New System.Drawing.Point(0, 26)
         Me.pnlChart.Name = "pnlChart"

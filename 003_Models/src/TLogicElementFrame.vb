@@ -202,6 +202,7 @@ Partial Public Class TLogicElementFrame
 
     Private Sub TLogicElementFrame_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         ' The chart is repainted every time this frame paints.
+        ' The chart has its own back colour (designer), so its repaint does not paint this frame again.
         Me.pnlChart.Refresh()
     End Sub
 
