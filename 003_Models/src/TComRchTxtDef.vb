@@ -349,7 +349,7 @@ Partial Public Class TComRchTxtDef
 
         If m_bEnterToLeave Then
             If e.KeyCode = Keys.Enter Then
-                e.Handled = True
+                e.SuppressKeyPress = True
                 Me.OnLeave(New EventArgs)
                 Exit Sub
 
