@@ -979,9 +979,9 @@ Public Class TLogicElementConts
     Private Sub pDelWithUndoInfo(ByVal v_recPos As CFigure)
         ' A block with flows is deleted as a group, which takes its flows along.
         If v_recPos.PosKind = CFigure.EPosKind.AREA AndAlso CType(v_recPos, CRect).PosDirInList.Count + CType(v_recPos, CRect).PosDirOutList.Count > 0 Then
-            Dim v_acsPos As New CFigureList
-            v_acsPos.AddRecordWithoutKey(v_recPos)
-            Me.pDelWithUndoInfo(v_acsPos, v_recPos.Location)
+            Dim acsPos As New CFigureList
+            acsPos.AddRecordWithoutKey(v_recPos)
+            Me.pDelWithUndoInfo(acsPos, v_recPos.Location)
             Return
         End If
         ' The undo entry is taken while the figure is still in the chart.
@@ -992,16 +992,16 @@ Public Class TLogicElementConts
     Private Sub pDelWithUndoInfo(ByVal v_acsPosList As CFigureList, ByVal v_pntBasePos As Point)
         ' The flows into and out of a deleted block go with it, in the same undo entry. The
         ' caller's list (a cut group's clipboard) is left as it was.
-        Dim v_acsDel As New CFigureList
-        For Each v_recPos As CFigure In v_acsPosList
-            v_acsDel.AddRecordWithoutKey(v_recPos)
+        Dim acsDel As New CFigureList
+        For Each recPos As CFigure In v_acsPosList
+            acsDel.AddRecordWithoutKey(recPos)
         Next
-        For Each v_recArea As CRect In v_acsPosList.OfType(Of CRect)()
-            For Each v_recFlow As CLine In v_recArea.PosDirInList.Cast(Of CLine)().Concat(v_recArea.PosDirOutList.Cast(Of CLine)())
-                If Not v_acsDel.ElmExistsByObj(v_recFlow) Then v_acsDel.AddRecordWithoutKey(v_recFlow)
+        For Each recArea As CRect In v_acsPosList.OfType(Of CRect)()
+            For Each recFlow As CLine In recArea.PosDirInList.Cast(Of CLine)().Concat(recArea.PosDirOutList.Cast(Of CLine)())
+                If Not acsDel.ElmExistsByObj(recFlow) Then acsDel.AddRecordWithoutKey(recFlow)
             Next
         Next
-        v_acsPosList = v_acsDel
+        v_acsPosList = acsDel
         Me.pSetUndoMoveInfo(EUndoId.DEL, v_acsPosList, v_pntBasePos)
 
         With CType(v_acsPosList, CFigureList)
