@@ -13,9 +13,7 @@ Public Class EditTests
 
     ''' <summary> Each test ends with its project closed, its changes dropped. </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
-        If CMainCtrl.CurPrj IsNot Nothing Then
-            WithDialogs(Sub() MenuPath(CMainMnuRes.Inst.FILE, CMainMnuRes.Inst.CLOSE_PROJECT).PerformClick(), DialogResult.No)
-        End If
+        ClosePrj()
     End Sub
 
 #Region "Helpers"
@@ -70,7 +68,7 @@ Public Class EditTests
     ''' <summary> Save Project, Close Project, and open it again from the recent-projects list. </summary>
     Private Shared Function SaveAndReopen() As CComponent
         MenuPath(CMainMnuRes.Inst.FILE, CMainMnuRes.Inst.SAVE).PerformClick()
-        WithDialogs(Sub() MenuPath(CMainMnuRes.Inst.FILE, CMainMnuRes.Inst.CLOSE_PROJECT).PerformClick(), DialogResult.No)
+        ClosePrj()
         MenuPath(CMainMnuRes.Inst.FILE).DropDownItems.OfType(Of ToolStripItem)().First(Function(m) m.Text.StartsWith("&1 ")).PerformClick()
         Return CType(CompNode().Tag, CComponent)
     End Function

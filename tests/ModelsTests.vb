@@ -39,7 +39,7 @@ Public Class ModelsTests
         Assert.True(frm.IsDisposed)
         Assert.Equal("ns_edit", comp.NameSpace_)
         Assert.Contains("ns_edit", IO.File.ReadAllText(comp.ContsPath.Replace("\"c, "/"c)))
-        WithDialogs(Sub() MenuPath(CMainMnuRes.Inst.FILE, CMainMnuRes.Inst.CLOSE_PROJECT).PerformClick(), DialogResult.No)
+        ClosePrj()
     End Sub
 
 End Class

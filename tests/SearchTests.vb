@@ -14,9 +14,7 @@ Public Class SearchTests
 
     ''' <summary> Each test ends with its project closed, its changes dropped. </summary>
     Public Sub Dispose() Implements IDisposable.Dispose
-        If CMainCtrl.CurPrj IsNot Nothing Then
-            WithDialogs(Sub() MenuPath(CMainMnuRes.Inst.FILE, CMainMnuRes.Inst.CLOSE_PROJECT).PerformClick(), DialogResult.No)
-        End If
+        ClosePrj()
     End Sub
 
 #Region "Helpers"

@@ -58,7 +58,7 @@ Public Class StartTests
         End With
         Assert.IsType(Of FMdlMgr)(frm.MdiChildren.Single())
         Assert.Equal(frm.MdiChildren, fnBar())
-        WithDialogs(Sub() MenuPath(CMainMnuRes.Inst.FILE, CMainMnuRes.Inst.CLOSE_PROJECT).PerformClick(), DialogResult.No)
+        ClosePrj()
     End Sub
 
 End Class

@@ -105,6 +105,13 @@ Public Module TestApp
                End Sub
     End Function
 
+    ''' <summary> File > Close Project when a project is open, its changes dropped. </summary>
+    Public Sub ClosePrj()
+        If CMainCtrl.CurPrj IsNot Nothing Then
+            WithDialogs(Sub() MenuPath(CMainMnuRes.Inst.FILE, CMainMnuRes.Inst.CLOSE_PROJECT).PerformClick(), DialogResult.No)
+        End If
+    End Sub
+
     ''' <summary> A new folder under the temp path for one test's projects. </summary>
     Public Function TempDir() As String
         Return IO.Path.Combine(IO.Path.GetTempPath(), "hprj_" & Guid.NewGuid().ToString("N"))
