@@ -92,7 +92,7 @@ Partial Public Class EditTests
 
     ''' <summary>
     ''' Text settings of two code modifiers show their defaults, take what is typed, and keep it
-    ''' through the options' update and reopen, which then closes without asking.
+    ''' through the options' update, Save, Close and Open Project; the options then close without asking.
     ''' </summary>
     <Fact>
     Public Sub ModifierTextSettings_ShowDefaultsAndKeepTypedValue()
@@ -103,6 +103,7 @@ Partial Public Class EditTests
         Assert.Equal({"5", "1"}, {SettingTxt(frm, 0).Text, SettingTxt(frm, 1).Text})
         SettingTxt(frm, 1).Text = "7"
         Assert.Contains("Update?", WithDialogs(Sub() frm.Close(), DialogResult.Yes).Single())
+        SaveAndReopen()
 
         frm = OptionForm(Tree().Nodes(0).Nodes(0))
         Assert.Equal({"5", "7"}, {SettingTxt(frm, 0).Text, SettingTxt(frm, 1).Text})
@@ -110,24 +111,37 @@ Partial Public Class EditTests
     End Sub
 
     ''' <summary>
-    ''' FComModifier's OK: a name that another modifier has, and a check box's default that is not
-    ''' one of its choices, are warned of and the form stays open; the default 0 is saved.
+    ''' FComModifier's OK: a name that another modifier has, and a default that is not one of the
+    ''' choices' code values (a pull-down's Value column, a check box's 1 or 0), are warned of and the
+    ''' form stays open; the defaults 8 and 0 are saved, and the pull-down's is shown on the settings tab.
     ''' </summary>
     <Fact>
     Public Sub ModifierOk_WarnsOfDuplicateNameAndUnlistedDefault()
         NewPrj()
         Dim frm As FEffector = OptionForm(Tree().Nodes(0).Nodes(0))
         Click(Fld(NewModifier(frm, "P_A", "5"), "btnOk"))
-        Dim frmParam As FComModifier = NewModifier(frm, "P_A", "2")
+        Dim frmParam As FComModifier = NewModifier(frm, "P_A", "high")
         Assert.Contains("is duplicated", WithDialogs(Sub() Click(Fld(frmParam, "btnOk"))).Single())
         CType(Fld(frmParam, "txtNm"), Control).Text = "P_B"
+        CType(Fld(frmParam, "cmbInputMode"), TComCmbEnum).SelectedKey = CStr(CInt(CComEnumValue.InputMode.SLCT))
+        Dim grd As TComGrdDef = CType(Fld(frmParam, "grdChoices"), TComGrdDef)
+        EditCell(grd, 0, 0, "low") : EditCell(grd, 0, 1, "2") : EditCell(grd, 1, 0, "high") : EditCell(grd, 1, 1, "8")
+        Assert.Contains("Default", WithDialogs(Sub() Click(Fld(frmParam, "btnOk"))).Single())
+        CType(Fld(frmParam, "txtDefVal"), Control).Text = "8"
+        Assert.Empty(WithDialogs(Sub() Click(Fld(frmParam, "btnOk"))))
+        ' The new pull-down on the settings tab shows the default's row.
+        Dim pnlSet As Object = CType(Fld(Fld(frm, "pnlParamSelect"), "m_lstItem"), Util.CList).Item(1)
+        Assert.Equal("high", CType(Fld(pnlSet, "cmbVal"), Control).Controls(0).Text)
+
+        frmParam = NewModifier(frm, "P_C", "2")
         CType(Fld(frmParam, "cmbInputMode"), TComCmbEnum).SelectedKey = CStr(CInt(CComEnumValue.InputMode.CHK))
         Assert.Contains("Default", WithDialogs(Sub() Click(Fld(frmParam, "btnOk"))).Single())
         Assert.False(frmParam.IsDisposed)
         CType(Fld(frmParam, "txtDefVal"), Control).Text = "0"
         Assert.Empty(WithDialogs(Sub() Click(Fld(frmParam, "btnOk"))))
         Assert.True(frmParam.IsDisposed)
-        Assert.Equal("0", CType(CType(frm.DataInfo, Mdl.CMdlEffector).ParamList.GetElm(1), Mdl.CSubParamInf).DefVal)
+        Dim lstParam As Object = CType(frm.DataInfo, Mdl.CMdlEffector).ParamList
+        Assert.Equal({"8", "0"}, {CType(lstParam.GetElm(1), Mdl.CSubParamInf).DefVal, CType(lstParam.GetElm(2), Mdl.CSubParamInf).DefVal})
     End Sub
 
     ''' <summary>

@@ -93,6 +93,15 @@ Public Class GenTests
         Assert.Contains(CMainMsgRes.GEN_SRC_FAIL, pClickMenu(CMainMnuRes.Inst.GEN_SRC_CODE).Single())
     End Sub
 
+    ''' <summary> Generate > Source makes the output folder that a top-level component is written to. </summary>
+    <Fact>
+    Public Sub GenerateSource_MakesAMissingOutputFolder()
+        Dim infPrj As CPrjInfo = pMakePrj(LOGIC_CODE)
+        Directory.Delete(infPrj.GenDirPathAbs, True)
+        Assert.Contains(CMainMsgRes.GEN_SRC_SUCCESS, pClickMenu(CMainMnuRes.Inst.GEN_SRC_CODE).Single())
+        Assert.True(File.Exists(pPath(infPrj.GenDirPathAbs, "ctl.c")))
+    End Sub
+
     <Fact>
     Public Sub GenerateBuildLoad_RunsGccAndTheLoadCommandInTheirFolders()
         Dim infPrj As CPrjInfo = pMakePrj(LOGIC_CODE)

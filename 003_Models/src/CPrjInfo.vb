@@ -540,6 +540,7 @@ Public Class CPrjInfo
     Dim oFileIo As New CFileIo
     oFileIo.EncodingId = m_iEncodeId
     Dim sDirBase As String = GenDirPathAbs()
+    oFileIo.MakeDirIfNotExists(sDirBase)
     For Each oRoot As CNode In MdlCtrl.BehaviorRoot.ChildNodes
       ' Generation stops at the first root that fails. Files already written by earlier roots stay
       ' in place.

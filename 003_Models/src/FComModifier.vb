@@ -311,11 +311,13 @@ Public Class FComModifier
                 Return False
             End If
         Else : Dim bFound As Boolean = False
+            ' A check box's code value is its check state, in column 0; the other modes use the Value column.
+            Dim iClm As Integer = If(InputMode = CComEnumValue.InputMode.CHK, 0, 1)
 
             With grdChoices
                 ' The last grid row is not compared.
                 For iIdx = 0 To .RowCnt - 2
-                    If .CellStr(iIdx, 0) = txtDefVal.Text Then
+                    If .CellStr(iIdx, iClm) = txtDefVal.Text Then
                         bFound = True
                         Exit For
                     End If

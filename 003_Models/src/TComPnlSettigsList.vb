@@ -78,15 +78,14 @@ Public Class TComPnlSettigsList
 
     ''' <summary>
     ''' The parameter must already have a panel; pGetParamPanel returns Nothing otherwise. A
-    ''' changed InputMode needs a different panel type, so the panel is replaced instead of
-    ''' reinitialised.
+    ''' changed InputMode needs a different panel type, so the panel is replaced first; either
+    ''' panel then takes a changed default.
     ''' </summary>
     Public Sub UpdateOneParam(ByVal v_recParam As CSubParamInf)
         Dim l_pnlParam As TComPnlParamSetBase = Me.pGetParamPanel(v_recParam)
 
         If l_pnlParam.InputMode <> v_recParam.InputMode Then
-            Me.pChangeParamPanel(v_recParam)
-            Exit Sub
+            l_pnlParam = Me.pChangeParamPanel(v_recParam)
         End If
         With l_pnlParam
             Dim l_sBefInput As String = .Val

@@ -338,7 +338,7 @@ Public Class CMdlEffector
             ' The PARAM_SETTINGS array is written only when it is non-empty. GetInfoByNode treats
             ' a missing array as no settings.
             If m_lstParamSettings.Count > 0 Then
-                Dim l_ndList As Util.CXml.NodeArray = .AddArray("PARAM_SETTINGS", Util.CXml.NodeArray.AryDtKind.GroupAry)
+                Dim l_ndList As Util.CXml.NodeArray = .AddGrpArray("PARAM_SETTINGS")
                 With Me.m_lstParamSettings
                     For ixParam As Integer = 0 To .Count - 1
                         Dim l_ndSetParam As Util.CXml.NodeGroup = l_ndList.AddGroup
