@@ -311,7 +311,8 @@ Public Class FComModifier
                 Return False
             End If
         Else : Dim bFound As Boolean = False
-            ' A check box's code value is its check state, in column 0; the other modes use the Value column.
+            ' A check box's code value is its check state, in column 0; the other modes use the Value
+            ' column.
             Dim iClm As Integer = If(InputMode = CComEnumValue.InputMode.CHK, 0, 1)
 
             With grdChoices
