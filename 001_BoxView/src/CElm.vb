@@ -844,7 +844,7 @@ Public Class CElm
             Else
                 ' The image rect is placed relative to the element's drawn top-left corner.
                 Dim oRct As Rectangle = pCalcModArea(m_rctImageRect)
-                oPjPos = New Point(oPjArea.Left + oRct.Left, oPjArea.Top + oRct.Top)
+                oPjPos = New Point(oPjArea.Left + oRct.Left - m_pntOffsetPos.X, oPjArea.Top + oRct.Top - m_pntOffsetPos.Y)
                 oPjSize = oRct.Size
             End If
             Dim oRctDraw As New Rectangle(oPjPos, oPjSize)
@@ -906,8 +906,9 @@ Public Class CElm
 
     Protected Sub pDrawLabel(ByVal g As Graphics, ByVal v_rctArea As Rectangle)
         pDrawText(g, Me.LabelTxt, v_rctArea)
-        Dim oPen As New Pen(Color.Gray, 1)
-        g.DrawRectangle(oPen, v_rctArea)
+        Using oPen As New Pen(Color.Gray, 1)
+            g.DrawRectangle(oPen, v_rctArea)
+        End Using
     End Sub
 
     Protected Function pCalcStringSize(ByVal g As Graphics, ByVal v_sStr As String, ByVal v_iWidth As Integer, ByVal v_fntFont As Font) As SizeF
@@ -943,9 +944,9 @@ Public Class CElm
         ' The pixel offset mode is saved here and restored after DrawString.
         m_ePxlOfstMode = g.PixelOffsetMode
         g.PixelOffsetMode = Drawing2D.PixelOffsetMode.HighQuality
-        ' Uses m_oMgr without a null check. The highlight is filled before DrawString, so the text
+        ' Highlighting needs a Mgr. The highlight is filled before DrawString, so the text
         ' is drawn over the yellow.
-        If IsNothing(m_oMgr.PanelBase) = False Then
+        If IsNothing(m_oMgr) = False AndAlso IsNothing(m_oMgr.PanelBase) = False Then
             Dim sHighlightTxt As String = m_oMgr.PanelBase.HighlightText
             If sHighlightTxt.Length > 0 Then
                 ' String.IndexOf(String) is case-sensitive and uses the current culture.
@@ -954,7 +955,9 @@ Public Class CElm
                 End If
             End If
         End If
-        g.DrawString(v_sText, v_fntFont, New SolidBrush(v_clrFont), rctArea, v_oStringFormat)
+        Using oBrush As New SolidBrush(v_clrFont)
+            g.DrawString(v_sText, v_fntFont, oBrush, rctArea, v_oStringFormat)
+        End Using
         g.PixelOffsetMode = m_ePxlOfstMode
     End Sub
 
