@@ -650,6 +650,12 @@ Public Class CElmBox
                 Me.pFillSideArc(g, backBrush, colFramePen, rctArea)
         End Select
 
+        penShadow.Dispose()
+        brushShadow.Dispose()
+        colFramePen.Dispose()
+        grandLenerBrush.Dispose()
+        penFrame.Dispose()
+
 
     End Sub
 
@@ -814,8 +820,10 @@ Public Class CElmBox
             g.FillRectangle(backBrush, rect)
         End If
         If Not Me.NoFrame Then
-            g.DrawLine(New Pen(Me.BorderColor), New Point(rect.Left, rect.Top), New Point(rect.Right, rect.Top))
-            g.DrawLine(New Pen(Me.BorderColor), New Point(rect.Left, rect.Bottom), New Point(rect.Right, rect.Bottom))
+            Using penBorder As New Pen(Me.BorderColor)
+                g.DrawLine(penBorder, New Point(rect.Left, rect.Top), New Point(rect.Right, rect.Top))
+                g.DrawLine(penBorder, New Point(rect.Left, rect.Bottom), New Point(rect.Right, rect.Bottom))
+            End Using
         End If
     End Sub
 
@@ -835,11 +843,13 @@ Public Class CElmBox
                 Dim iMargin As Integer = 2
                 ' The inner frame is inset 2 px on every side and reuses the same corner sizes.
                 Dim rctTemp As Rectangle = New Rectangle(rect.Left + iMargin, rect.Top + iMargin, rect.Width - iMargin * 2, rect.Height - iMargin * 2)
+                aPath.Dispose()
                 aPath = New GraphicsPath
                 pMakeRoundedRect(aPath, rctTemp, Me.m_iRoundArcW, Me.m_iRoundArcH)
                 g.DrawPath(pen, aPath)
             End If
         End If
+        aPath.Dispose()
     End Sub
 
     Private Sub pMakeRoundedRect(ByVal graphicPath As GraphicsPath, ByVal rect As Rectangle, ByVal iArcW As Integer, ByVal iArcH As Integer)
@@ -878,6 +888,7 @@ Public Class CElmBox
         If Not Me.NoFrame Then
             g.DrawPath(pen, aPath)
         End If
+        aPath.Dispose()
     End Sub
 
     Private Sub pFillOval(ByVal g As Graphics, ByVal backBrush As Brush, ByVal pen As Pen, ByVal rect As Rectangle)
@@ -975,7 +986,7 @@ Public Class CElmBox
 
         rctAreaClientRect = pCalcModArea(Me.ClientArea)
         rctArea = rctAreaClientRect
-        szdArea = pCalcStringSize(g, Me.LabelTxt, rctArea.Width, Me.ViewFont)
+        szdArea = pCalcStringSize(g, Me.Txt, rctArea.Width, Me.ViewFont)
 
         '---  タイトルエリア設定
 
