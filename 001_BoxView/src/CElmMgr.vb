@@ -534,13 +534,21 @@ Public Class CElmMgr
         ' default Transparent, the lower part fades out.
         Dim grBrush As Brush = New LinearGradientBrush(rctArea, Color.White, m_clrBgColor, LinearGradientMode.Vertical)
         g.FillPath(grBrush, oPath)
+        grBrush.Dispose()
+        oPath.Dispose()
 
         ' Mode 2 strokes the left and top edges in gray, and mode 1 the right and bottom edges in
         ' light gray. Light gray is drawn second, so it lies over gray where the two meet.
         oPath = pMakeRoundedRect(rctArea, 50, 50, 2)
-        g.DrawPath(New Pen(Color.Gray, 3), oPath)
+        Using oPen As Pen = New Pen(Color.Gray, 3)
+            g.DrawPath(oPen, oPath)
+        End Using
+        oPath.Dispose()
         oPath = pMakeRoundedRect(rctArea, 50, 50, 1)
-        g.DrawPath(New Pen(Color.LightGray, 3), oPath)
+        Using oPen As Pen = New Pen(Color.LightGray, 3)
+            g.DrawPath(oPen, oPath)
+        End Using
+        oPath.Dispose()
     End Sub
 
     ''' <summary>
@@ -1291,10 +1299,10 @@ Public Class CElmMgr
             If .Y < m_rctArea.Y Then
                 m_rctArea.Y = .Y
             End If
-            If .Right > m_rctArea.Width Then
+            If .Right >= m_rctArea.Width Then
                 m_rctArea.Width = .Right + 1
             End If
-            If .Bottom > m_rctArea.Height Then
+            If .Bottom >= m_rctArea.Height Then
                 m_rctArea.Height = .Bottom + 1
             End If
         End With
