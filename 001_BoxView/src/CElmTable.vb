@@ -225,11 +225,13 @@ Public Class CElmTable
                 If m_oaaColorTbl(iRow, iCol) IsNot Nothing Then
                     Dim cbr As New SolidBrush(CType(m_oaaColorTbl(iRow, iCol), Color))
                     g.FillRectangle(cbr, rct)
+                    cbr.Dispose()
                 End If
                 '***** draw text
                 Dim sCellText As String = sData(iCol)
                 Dim sfmt As StringFormat = pGetStrFormat(iRow, iCol)
                 pDrawText(g, sCellText, rct, 2, sfmt)
+                sfmt.Dispose()
                 g.DrawRectangle(Pens.Black, rct)
                 ' The next cell starts at this cell's right edge, so widths add up with no
                 ' gap.
@@ -253,12 +255,12 @@ Public Class CElmTable
             rct2.Y += iShadH
             rct2.X = rct2.Right
             rct2.Width = iShadW
-            g.FillRectangle(New SolidBrush(Color.LightGray), rct2)
+            g.FillRectangle(Brushes.LightGray, rct2)
             rct2 = rct
             rct2.Y = rct2.Bottom
             rct2.X += iShadW
             rct2.Height = iShadH
-            g.FillRectangle(New SolidBrush(Color.LightGray), rct2)
+            g.FillRectangle(Brushes.LightGray, rct2)
         End If
     End Sub
 
@@ -272,26 +274,26 @@ Public Class CElmTable
                     .Alignment = StringAlignment.Near
                     .LineAlignment = StringAlignment.Near
                 Case ETextAlign.TOP_CENTER
-                    .Alignment = StringAlignment.Near
-                    .LineAlignment = StringAlignment.Center
-                Case ETextAlign.TOP_RIGHT
-                    .Alignment = StringAlignment.Near
-                    .LineAlignment = StringAlignment.Far
-                Case ETextAlign.MIDDLE_LEFT
                     .Alignment = StringAlignment.Center
                     .LineAlignment = StringAlignment.Near
+                Case ETextAlign.TOP_RIGHT
+                    .Alignment = StringAlignment.Far
+                    .LineAlignment = StringAlignment.Near
+                Case ETextAlign.MIDDLE_LEFT
+                    .Alignment = StringAlignment.Near
+                    .LineAlignment = StringAlignment.Center
                 Case ETextAlign.MIDDLE_CENTER
                     .Alignment = StringAlignment.Center
                     .LineAlignment = StringAlignment.Center
                 Case ETextAlign.MIDDLE_RIGHT
-                    .Alignment = StringAlignment.Center
-                    .LineAlignment = StringAlignment.Far
-                Case ETextAlign.BOTTOM_LEFT
-                    .Alignment = StringAlignment.Far
-                    .LineAlignment = StringAlignment.Near
-                Case ETextAlign.BOTTOM_CENTER
                     .Alignment = StringAlignment.Far
                     .LineAlignment = StringAlignment.Center
+                Case ETextAlign.BOTTOM_LEFT
+                    .Alignment = StringAlignment.Near
+                    .LineAlignment = StringAlignment.Far
+                Case ETextAlign.BOTTOM_CENTER
+                    .Alignment = StringAlignment.Center
+                    .LineAlignment = StringAlignment.Far
                 Case ETextAlign.BOTTOM_RIGHT
                     .Alignment = StringAlignment.Far
                     .LineAlignment = StringAlignment.Far
