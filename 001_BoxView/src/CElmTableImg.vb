@@ -92,8 +92,9 @@ Partial Public Class CElmTableImg
                 Dim oColor As Object = m_oaaColorTbl(iRow, iClm)
                 ' The fill comes first so that text, images and the border are drawn over it.
                 If oColor IsNot Nothing Then
-                    Dim oBrush As New SolidBrush(CType(oColor, Color))
-                    g.FillRectangle(oBrush, rctGrid)
+                    Using oBrush As New SolidBrush(CType(oColor, Color))
+                        g.FillRectangle(oBrush, rctGrid)
+                    End Using
                 End If
 
                 Dim oCell As Object = oDt(iClm)
@@ -103,6 +104,7 @@ Partial Public Class CElmTableImg
                     If oCell.GetType.Equals(GetType(String)) Then
                         Dim oStrFmt As StringFormat = pGetStrFormat(iRow, iClm)
                         pDrawText(g, CType(oCell, String), rctGrid, 2, oStrFmt)
+                        oStrFmt.Dispose()
                     ElseIf oCell.GetType.Equals(GetType(CElmTableImg)) Then
                         Dim oElm As CElmTableImg = CType(oCell, CElmTableImg)
                         ' Nested elements get this manager and the cell rectangle on every
@@ -129,6 +131,8 @@ Partial Public Class CElmTableImg
             ' The next row starts back at the left edge, lower by the height of the last cell.
             rctGrid.Location = New Point(rctModArea.Left, rctGrid.Top + rctGrid.Height)
         Next iRow
+
+        oPen.Dispose()
     End Sub
 
     Private Sub pAjustCellSize()
