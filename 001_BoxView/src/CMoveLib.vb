@@ -94,7 +94,7 @@ Public Class CMoveLib
         If m_pntaDrawRange(1).X <= 0 Or m_pntaDrawRange(1).Y <= 0 Then Return
 
         Dim rctModfy As Rectangle = ChangePntToRect(m_pntaDrawRange)
-        If (rctModfy.Width = 0) Or (rctModfy.Height = 0) Then Return
+        If (v_eEditMode <> TField.EEditMode.ArwLine) And ((rctModfy.Width = 0) Or (rctModfy.Height = 0)) Then Return
 
         Dim oPen As New Pen(Color.Black, 1)
         oPen.DashStyle = Drawing2D.DashStyle.Dot
@@ -106,6 +106,7 @@ Public Class CMoveLib
         Else
             g.DrawRectangle(oPen, rctModfy)
         End If
+        oPen.Dispose()
 
     End Sub
 
@@ -116,7 +117,7 @@ Public Class CMoveLib
         Dim Xmin As Integer = Math.Min(pnt0.X, pnt1.X)
         Dim Ymin As Integer = Math.Min(pnt0.Y, pnt1.Y)
 
-        If (Xmin > 0) Or (Xmin > 0) Then
+        If (Xmin > 0) And (Ymin > 0) Then
             Return True
         End If
 
