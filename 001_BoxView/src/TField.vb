@@ -193,7 +193,7 @@ Public Class TField
         pnlChrt.GetScaledArea(v_iPercent)
         Call pUpdatePanelArea()
 
-        For Each ctrlChild As UserControl In Me.Controls
+        For Each ctrlChild As Control In Me.Controls
             If Not ctrlChild.Equals(pnlChrt) Then
                 Call UpdateControlPos(ctrlChild)
             End If
