@@ -931,6 +931,8 @@ Partial Public Class TFieldSub : Inherits UserControl
             Next
         End With
 
+        linBrush.Dispose()
+        linPen.Dispose()
         v_oGraphics.SmoothingMode = linSmoothModeTemp
         v_oGraphics.PixelOffsetMode = linPixelOffsetModeTemp
     End Sub
@@ -1159,7 +1161,7 @@ Partial Public Class TFieldSub : Inherits UserControl
         If lin_oItmLoc.Y + linDiff.Y < 0 Then
             linDiff.Y = 0
         End If
-        If linDiff.X + linDiff.Y <> 0 Then
+        If linDiff.X <> 0 OrElse linDiff.Y <> 0 Then
             pCurItem.MoveItemWithChild(linDiff)
         End If
     End Sub
