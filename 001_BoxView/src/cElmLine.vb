@@ -846,12 +846,16 @@ Public Class CElmLine
         Dim pntTo As Point = Me.EdgePos(CElmLine.EArrowEdge.EndOfArrow)
         If Not IsNothing(Me.m_oLinkBlockStart) Then
             Dim pntAnother As Point = pntTo
-            ' Clips the start along its first leg. For TwoLines it aims at a point level with the
-            ' start. For ThreeLines it aims at elbow 1, or at elbow 2 when the start already
-            ' shares elbow 1's X.
+            ' Clips the start along its first leg. For TwoLines it aims at the elbow, using the
+            ' same rule as PointUpdate. For ThreeLines it aims at elbow 1, or at elbow 2 when the
+            ' start already shares elbow 1's X.
             Select Case Me.CurveMode
                 Case ECurveMode.TwoLines
-                    pntAnother.Y = pntFr.Y
+                    If pntFr.Y < pntTo.Y Then
+                        pntAnother.Y = pntFr.Y
+                    Else
+                        pntAnother.X = pntFr.X
+                    End If
                 Case ECurveMode.ThreeLines
                     If pntFr.X <> Me.m_pntaArrwPos(1).X Then
                         pntAnother = Me.m_pntaArrwPos(1)
@@ -867,7 +871,11 @@ Public Class CElmLine
             Dim pntAnother As Point = pntFr
             Select Case Me.CurveMode
                 Case ECurveMode.TwoLines
-                    pntAnother.X = pntTo.X
+                    If pntFr.Y < pntTo.Y Then
+                        pntAnother.X = pntTo.X
+                    Else
+                        pntAnother.Y = pntTo.Y
+                    End If
                 Case ECurveMode.ThreeLines
                     If pntTo.X <> Me.m_pntaArrwPos(2).X Then
                         pntAnother = Me.m_pntaArrwPos(2)
@@ -969,10 +977,12 @@ Public Class CElmLine
             Dim iRightPlus As Integer = 3
             Dim iDownPlus As Integer = 2
             Me.PointTrans(iRightPlus, iDownPlus)
-            Me.pPutArrow(g, New Pen(Color.LightGray), New Pen(Color.LightGray), Me.m_pathDrawPath)
+            Using penShadow As New Pen(Color.LightGray), penShadowFrame As New Pen(Color.LightGray)
+                Me.pPutArrow(g, penShadow, penShadowFrame, Me.m_pathDrawPath)
+            End Using
             Me.PointTrans(-1 * iRightPlus, -1 * iDownPlus)
-            Me.pPutArrow(g, Me.m_penDrawPen, Me.m_penDrawFramePen, Me.m_pathDrawPath)
         End If
+        Me.pPutArrow(g, Me.m_penDrawPen, Me.m_penDrawFramePen, Me.m_pathDrawPath)
     End Sub
 
     Protected Overrides Sub pDrawForeGround(ByVal g As System.Drawing.Graphics)
