@@ -348,6 +348,7 @@ Public Class CCodeFragment
             End If
         Else
             Me.ElmNext = oChild
+            oChild.ElmPre = Me
         End If
         Me.ElmChild = Nothing
     End Sub
@@ -485,6 +486,9 @@ Public Class CCodeFragment
         End If
         Me.SubChild = Nothing
         Me.CommaNodes = Nothing
+        If Not Me.m_bDelFlag Then
+            DbgDeletedCnt += 1
+        End If
         Me.m_bDelFlag = True
         DbgDelCallCnt += 1
     End Sub
