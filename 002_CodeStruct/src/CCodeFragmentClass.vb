@@ -40,6 +40,15 @@ Public Class CCodeFragmentClass
                 End If
                 r_oClassNmElm = oRet.ElmNext
 
+                Dim oChk As CCodeFragment = r_oClassNmElm.ElmNext
+                Do While oChk IsNot Nothing AndAlso oChk.HasChild = False
+                    If oChk.Code = ";" Then
+                        r_oClassNmElm = Nothing
+                        Return False
+                    End If
+                    oChk = oChk.ElmNext
+                Loop
+
                 Return True
             End If
 
@@ -280,10 +289,14 @@ Public Class CCodeFragmentMethod
             oBlockIn = v_oFuncNmElm.ElmNext
 
             Do While oBlockIn IsNot Nothing
-                If pChkBlockBracket(oBlockIn) Then
+                If oBlockIn.HasChild AndAlso oBlockIn.ElmChild.HasNext AndAlso _
+                   oBlockIn.ElmChild.ElmNext.Code = "{" Then
                     'ブロック開始に到達した
                     oCurElm = oBlockIn.ElmNext
                     oBlockIn = oBlockIn.ElmChild.ElmNext
+                    Exit Do
+                ElseIf oBlockIn.Code = "{" Then
+                    oCurElm = oBlockIn.ElmNext
                     Exit Do
                 End If
                 oBlockIn = oBlockIn.ElmNext
