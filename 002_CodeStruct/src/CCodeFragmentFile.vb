@@ -24,6 +24,7 @@ Public Class CCodeFragmentFile
             oSwitchClass.Delete()
         Next
         MethodList.Clear()
+        Me.ClassList.Clear()
     End Sub
     Private Sub pDelListFrag(v_lstTarget As CList)
         For Each oElm As CCodeFragment In v_lstTarget
