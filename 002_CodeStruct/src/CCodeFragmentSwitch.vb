@@ -101,6 +101,7 @@ Public Class CCodeFragmentSwitch
                         End If
                         ' When several defined terms appear, CondCode ends as the last one found.
                         Me.CondCode = oCur.Target
+                        oElmAnd = oCur
                     End If
                     oFragCond = oFragCond.ElmNext
                 Loop
