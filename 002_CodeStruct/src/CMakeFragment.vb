@@ -46,7 +46,11 @@ Public Class CMakeFragment
         ' Cutting OTHER text into single tokens has to come before the increment merge and the
         ' bracket pass, which both expect one token per fragment.
         pClassifyByDlmt(oStartElm)
+        Dim oHeadNext As CCodeFragment = oStartElm.ElmNext
+        Dim bHeadMerged As Boolean = oStartElm.Mode = CCodeFragment.EMode.OTHER AndAlso _
+            CodeElm.CUnitCalcExp.IsIncrementalOperator(oStartElm)
         pMergeIncrementalOperator(oStartElm)
+        If bHeadMerged AndAlso oHeadNext Is Nothing = False Then oStartElm = oHeadNext
 
         ' pClassifyByDlmtSub leaves whitespace-only fragments with empty Code; they are dropped
         ' here, which may replace the head.
@@ -171,20 +175,20 @@ Public Class CMakeFragment
                         ' ElmNext step below land on the branch's first fragment, so switches
                         ' nested in the chosen branch are resolved by this same loop.
                         oElm = oTmp.ElmPre
+                        oElm = oElm.ElmNext
                     Else
-                        ' When the switch was the head, the branch becomes the new head, and the
-                        ' step below then moves past the branch's first fragment.
+                        ' When the switch was the head, the branch becomes the new head and the
+                        ' loop goes on from the branch's first fragment.
                         oTop = oTmp
                         oElm = oTop
                     End If
-                    oElm = oElm.ElmNext
                 Else
                     Dim oTmpElm As CCodeFragment = oElm.ElmNext
+                    If oElm.Equals(oTop) Then oTop = oTmpElm
                     oElm.Delete()
                     oElm = oTmpElm
-                    ' bFirst is True only on the first pass, so only a leading switch that yields
-                    ' nothing moves the head; if it was the only fragment the head becomes Nothing
-                    ' and the caller stops.
+                    ' A switch at the head that yields nothing moves the head to the fragment after
+                    ' it; if it was the only fragment the head becomes Nothing and the caller stops.
                     If bFirst Then oTop = oTmpElm
                 End If
             Else
@@ -203,12 +207,12 @@ Public Class CMakeFragment
     Private Function pDecideCodeBySwitchingListSub(ByVal v_oSwitch As CCodeFragmentSwitch, ByVal v_oSwitchHash As Util.CHash) As CCodeFragment
         Dim bIsNot As Boolean = False
         For Each oSub As CCodeFragmentSwitch.CSub In v_oSwitch.SwitchingList
+            bIsNot = False
             If oSub.CondCode.Length = 0 Then
                 Return oSub.Fragment
             End If
             If oSub.CondElm.Kind = CCodeFragmentSwitch.CCond.EKind.KIND_NOT Then
-                ' bIsNot is not reset inside the loop, so once one branch is negated every later
-                ' branch is read as negated as well.
+                ' bIsNot is cleared for each branch, so only a negated branch is read as negated.
                 bIsNot = True
             End If
             If Util.CCommon.IsNum(oSub.CondCode) Then
@@ -413,7 +417,7 @@ Public Class CMakeFragment
 
         ' A '*' right after a fragment ending in a letter, digit or '_' is split off as
         ' multiplication, unless that previous fragment holds '=' or ';' anywhere.
-        If sSub.StartsWith("*") Then
+        If sSub.StartsWith("*") AndAlso v_oTargetElm.ElmPre Is Nothing = False Then
             Dim sPreCode As String = v_oTargetElm.ElmPre.Code
             Dim cChk As Char = sPreCode(sPreCode.Length - 1)
             If Char.IsLetterOrDigit(cChk) Or cChk = "_" Then
@@ -824,6 +828,7 @@ Public Class CMakeFragment
             While oBracket Is Nothing = False AndAlso _
                 v_sFroms.IndexOf(oBracket.Code) < 0
                 oElm = oBracket.ElmNext
+                oBracket = Nothing
                 If oElm Is Nothing Then Exit While
                 oBracket = pSearchBracket(oElm, v_sFroms, v_sTos)
             End While
@@ -1072,7 +1077,7 @@ Public Class CMakeFragment
                                     i += 1
                                     If sLastLine.EndsWith("\") = False And oElm.Mode = CCodeFragment.EMode.QUART Then
                                         Dim iCommentPos As Integer = -1
-                                        For j As Integer = sLastLine.Length - 1 To 0
+                                        For j As Integer = sLastLine.Length - 1 To 0 Step -1
                                             Dim c As Char = sLastLine(j)
                                             If sLastLine.StartsWith("'") Then
                                                 If CStr(c) = "'" Then
@@ -1080,7 +1085,7 @@ Public Class CMakeFragment
                                                     Exit For
                                                 End If
                                             Else
-                                                If CStr(c) = """ Then" Then
+                                                If CStr(c) = """" Then
                                                     iCommentPos = j
                                                     Exit For
                                                 End If
