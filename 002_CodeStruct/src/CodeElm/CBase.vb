@@ -118,7 +118,7 @@ Public Class CBase
         Dim oFrag As CCodeFragment = v_sStart
         Do Until oFrag Is Nothing
 
-            sCodeBuf &= " " & oFrag.Code
+            sCodeBuf &= " " & oFrag.SubOperatorBef.Trim & oFrag.Code
 
             If oFrag.HasChild = True Then
                 ' A child chain is merged recursively and placed right after its parent fragment's
@@ -128,10 +128,6 @@ Public Class CBase
 
             If oFrag.SubCode.Trim.Length > 0 Then
                 sCodeBuf &= " " & oFrag.SubCode
-            End If
-
-            If oFrag.SubOperatorBef.Trim.Length > 0 Then
-                sCodeBuf &= oFrag.SubOperatorBef & " " & sCodeBuf
             End If
 
             If oFrag.SubOperatorAft.Trim.Length > 0 Then
