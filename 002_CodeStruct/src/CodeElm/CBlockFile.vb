@@ -109,7 +109,7 @@ Namespace CodeElm
             For Each oElm As CCodeFragment In v_oTargetElm.DefineList
                 Dim oDirective As New CDirective
                 oDirective.Parse(oElm)
-                Me.IncludeList.Add(oDirective)
+                Me.DefineList.Add(oDirective)
                 oDirective.ParentElm = Me
                 oDirective.ParentBlock = Me
             Next
@@ -149,10 +149,9 @@ Namespace CodeElm
                     oClassBlock.CodeElmList.Add(oFuncBlock)
                 Else
                     Me.CodeElmList.Add(oFuncBlock)
+                    oFuncBlock.ParentElm = Me
+                    oFuncBlock.ParentBlock = Me
                 End If
-
-                oFuncBlock.ParentElm = Me
-                oFuncBlock.ParentBlock = Me
 
             Next
 
