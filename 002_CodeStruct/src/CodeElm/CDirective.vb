@@ -41,7 +41,7 @@ Public Class CDirective
             '古い形式の処理
             Dim asCodeBuf() As String = v_oTargetElm.Code.Split(" "c)
             Me.Keyword = asCodeBuf(0)
-            Me.Target = asCodeBuf(1)
+            Me.Target = If(asCodeBuf.Length > 1, asCodeBuf(1), Me.Target)
             If Me.Target.IndexOf(";") > 0 Then
                 Me.Target = Target.Replace(";", "")
             End If
