@@ -329,12 +329,15 @@ Finish:
             Elm = ElmSub
           End If
         Else
-          If (ElmSub.Code = "case") Or (ElmSub.Code = "default") Then
-            ElmSub.SubComment = sComment
-          Else
-            If (ElmSub.ElmPre IsNot Nothing) Then
-              ElmSub.ElmPre.SubComment = sComment
+          If (sComment.Length > 0) Then
+            If (ElmSub.Code = "case") Or (ElmSub.Code = "default") Then
+              ElmSub.SubComment = sComment
+            Else
+              If (ElmSub.ElmPre IsNot Nothing) Then
+                ElmSub.ElmPre.SubComment = sComment
+              End If
             End If
+            sComment = ""
           End If
           ElmSub = ElmSub.ElmNext
           FirstFlag = False
@@ -352,6 +355,7 @@ Finish:
             Elm = ElmS.GetSwitchingConts(0)
           Else
             Elm = ElmS.ElmNext
+            If (Elm Is Nothing) Then Exit While
           End If
         End If
         Dim sCond As String = ""
