@@ -223,7 +223,7 @@ Namespace CodeElm
       Dim ForVarCnt As Integer = 0
       While (Elm IsNot Nothing)
         If (Elm.Code + Elm.SubCode).Contains(";") Then ForVarCnt += 1
-        If ForVarCnt = 1 AndAlso Elm.ElmPre IsNot Nothing Then
+        If ForVarCnt = 1 AndAlso (Elm.Code + Elm.SubCode).Contains(";") AndAlso Elm.ElmPre IsNot Nothing Then
           Me.ForVarStart = Elm.ElmPre.Code
         End If
         If ForVarCnt = 2 AndAlso Elm.ElmPre IsNot Nothing AndAlso Elm.ElmPre.Code <> ";" Then
