@@ -28,10 +28,11 @@ Namespace CodeElm
     Public Proc As CBlock 'CSentenceLines
 
     ''' <summary>
-    ''' One CCatch models both catch and finally; an empty ExceptionStr marks finally.
+    ''' One CCatch models both catch and finally; an empty ExceptionStr marks finally unless IsBareCatch is set.
     ''' </summary>
     Public Class CCatch
       Public ExceptionStr As String = ""
+      Public IsBareCatch As Boolean = False
       Public Proc As New CBlock  'CSentenceLines
     End Class
 
@@ -62,13 +63,15 @@ Namespace CodeElm
           If ChildElm.Code = "(" Then  ' catch
             oCatch.ExceptionStr = ChildElm.ElmChild.GetCodeToEnd
             oCatch.Proc.Parse(ChildElm.ElmNext.ElmChild)
-          Else ' finally
+          Else ' finally, or catch without an exception
             oCatch.ExceptionStr = ""
+            oCatch.IsBareCatch = (Elm.Code = "catch")
             oCatch.Proc.Parse(ChildElm.ElmChild)
           End If
         Else
           ' A catch or finally with no child is kept with an empty body.
           oCatch.ExceptionStr = ""
+          oCatch.IsBareCatch = (Elm.Code = "catch")
           oCatch.Proc.Code = ""
         End If
         Me.ExceptionList.Add(oCatch)
@@ -82,11 +85,13 @@ Namespace CodeElm
       sb.AppendLine("try")
       sb.AppendLine(Me.Proc.GetCode)
       For Each oCatch As CCatch In ExceptionList
-        ' Only a non-empty ExceptionStr is written as catch; every empty one is written as
-        ' finally.
+        ' A non-empty ExceptionStr or IsBareCatch is written as catch; any other empty one is
+        ' written as finally.
         If oCatch.ExceptionStr.Length > 0 Then
           sb.Append("catch")
           sb.AppendLine("(" & oCatch.ExceptionStr & ")")
+        ElseIf oCatch.IsBareCatch Then
+          sb.AppendLine("catch")
         Else
           sb.Append("finally")
         End If
