@@ -68,10 +68,11 @@ Public Class CUnitCall
                 oElm = oElm.ElmNext
             Loop While oElm IsNot Nothing
 
-            oElmStartArg = oElm.ElmChild
+            oElmStartArg = Nothing
+            If oElm IsNot Nothing Then oElmStartArg = oElm.ElmChild
 
             ' Array allocation keeps the size text in CallPhrase and parses no arguments.
-            If oElm.ElmChild.Code = "[" Then
+            If oElmStartArg IsNot Nothing AndAlso oElmStartArg.Code = "[" Then
                 'NEWで配列を定義する場合。
                 IsNewArray = True
                 CallPhrase &= oElm.ElmChild.GetCodeToEndWithoutBlankWithChild
@@ -87,7 +88,8 @@ Public Class CUnitCall
         If Not IsSpecialName() Then
             Dim sPhrase As String = CallPhrase
             ' Only the last two "." parts are examined. "a.b.c" gives VarNm "b" and FuncNm "c". If
-            ' either part contains "->", that part is split on "->" below instead.
+            ' the last part contains "->", it is split on "->" below instead. If only the part before
+            ' it does, the two parts are joined with "->" and split below.
             If sPhrase.Contains(".") Then
                 'value0.value1->value2の場合に、
                 '先頭からsplit(".")を実行する場合と逆になる場合が発生するので
@@ -97,7 +99,7 @@ Public Class CUnitCall
                 If sElm2.IndexOf("->") >= 0 Then
                     sPhrase = sElm2
                 ElseIf sElm1.IndexOf("->") >= 0 Then
-                    sPhrase = sElm1
+                    sPhrase = sElm1 & "->" & sElm2
                 Else
                     VarNm = sElm1
                     FuncNm = sElm2
@@ -307,11 +309,11 @@ Public Class CUnitCall
         ' Takes the type of the first declaration whose name equals VarNm and drops everything
         ' from the first "*", so "Foo *" gives "Foo". Because the test is nIdx > 0, a type that
         ' starts with "*" is kept whole.
+        Dim oArg As CUnit
+        For Each oArg In ArgList
+            oArg.SetClassNmToMethodCall(v_lstListOfVars)
+        Next
         If Me.IsClassMethod Then
-            Dim oArg As CUnit
-            For Each oArg In ArgList
-                oArg.SetClassNmToMethodCall(v_lstListOfVars)
-            Next
 
 
             Dim oLst As CList
