@@ -375,6 +375,7 @@ Public Class CApConf
         oXml = New CXml().LoadData(CMainCtrl.GetWithUserLocalPath(m_sApEnvPath))
 
         'Past Project Paths
+        m_lstPastPrjInfo.Clear()
         Dim xndPastPrj As CXml.NodeTree = oXml.GetChild("PAST_PRJ")
         If Not IsNothing(xndPastPrj) Then
             Dim nds As CList = xndPastPrj.ChildNodes
@@ -399,6 +400,7 @@ Public Class CApConf
 
             ' Called even when DEF_FONT is missing (Nothing). Every target then gets the
             ' default font, so the font list always has one entry per target.
+            m_lstFont.Clear()
             pLoadDefFont(.GetChild("DEF_FONT"))
 
             If .ChildExists("ARW_DEF_SHAPE") Then
