@@ -32,6 +32,13 @@ Public Class CCmdOprt
 
     Private m_sFailedCmd As String = ""
 
+    ''' <summary>
+    ''' Number of lines kept so far in each list
+    ''' </summary>
+    Private m_lStdErrCnt As Integer = 0
+
+    Private m_lStdOutCnt As Integer = 0
+
 #Region "プロパティなど"
 
     ''' <summary>
@@ -241,19 +248,22 @@ Public Class CCmdOprt
         '標準エラー、標準出力から実行結果を取り出して一時保存。
 
         Dim lIdx As Integer = 0
-        ' Standard error is read to its end before standard output is read at all.
+        ' Standard output is collected in the background while standard error is read to its end.
+        Dim tStdOut As System.Threading.Tasks.Task(Of String) = oPrc.StandardOutput.ReadToEndAsync()
         Dim sLine As String = oPrc.StandardError.ReadLine()
 
-        lIdx = 0
+        lIdx = m_lStdErrCnt
+        Dim lFirstIdx As Integer = lIdx
 
         While Not (IsNothing(sLine))
             ' Blank or whitespace-only lines are dropped and take no index, so Idx counts only
-            ' kept lines of one stream, starting at 0 for each command.
+            ' kept lines of one stream, continuing across commands and calls.
             If (sLine.Trim.Length > 0) Then
                 Dim oInfo As New BuildErrInfo(Me)
                 oInfo.Msg = sLine
                 oInfo.IsStdErr = True
                 oInfo.Idx = lIdx
+                oInfo.m_iFirstIdx = lFirstIdx
                 lIdx += 1
                 ' Nothing here clears the lists, so lines from every command and every call
                 ' are appended after earlier ones.
@@ -262,9 +272,13 @@ Public Class CCmdOprt
             sLine = oPrc.StandardError.ReadLine()
         End While
 
-        Dim sStdOut As String = oPrc.StandardOutput.ReadLine()
+        m_lStdErrCnt = lIdx
 
-        lIdx = 0
+        Dim oOutReader As New System.IO.StringReader(tStdOut.Result)
+        Dim sStdOut As String = oOutReader.ReadLine()
+
+        lIdx = m_lStdOutCnt
+        lFirstIdx = lIdx
 
         While Not (IsNothing(sStdOut))
             If (sStdOut.Trim.Length > 0) Then
@@ -272,11 +286,14 @@ Public Class CCmdOprt
                 oInfo.Msg = sStdOut
                 oInfo.IsStdErr = False
                 oInfo.Idx = lIdx
+                oInfo.m_iFirstIdx = lFirstIdx
                 lIdx += 1
                 m_lstStdOutList.AddInfo(oInfo)
             End If
-            sStdOut = oPrc.StandardOutput.ReadLine()
+            sStdOut = oOutReader.ReadLine()
         End While
+
+        m_lStdOutCnt = lIdx
 
     End Sub
 
@@ -339,6 +356,11 @@ Public Class CCmdOprt
 
         Private m_bIsStdErr As Boolean = False
 
+        ''' <summary>
+        ''' Idx of the first kept line of the same command and stream
+        ''' </summary>
+        Friend m_iFirstIdx As Integer = 0
+
         Public Property IsStdErr() As Boolean
             Get
                 Return m_bIsStdErr
@@ -395,9 +417,9 @@ Public Class CCmdOprt
 
                 If (m_bIsStdErr) Then
                     With m_oCtrl.m_lstStdErrList
-                        ' Walks backwards from the line just before: for Idx 3 it checks
-                        ' entries 2, 1 and 0.
-                        For lIdx As Integer = v_iIdx - 1 To 0 Step -1
+                        ' Walks backwards from the line just before down to the first line
+                        ' of the same command.
+                        For lIdx As Integer = v_iIdx - 1 To m_iFirstIdx Step -1
                             Dim sFilePath As String = _
                                 DirectCast(.GetInfo(lIdx), BuildErrInfo).pGetFilePath()
                             If (sFilePath.Length > 0) Then
@@ -407,7 +429,7 @@ Public Class CCmdOprt
                     End With
                 Else
                     With m_oCtrl.m_lstStdOutList
-                        For lIdx As Integer = v_iIdx - 1 To 0 Step -1
+                        For lIdx As Integer = v_iIdx - 1 To m_iFirstIdx Step -1
                             Dim sFilePath As String = _
                                 DirectCast(.GetInfo(lIdx), BuildErrInfo).pGetFilePath()
                             If (sFilePath.Length > 0) Then
