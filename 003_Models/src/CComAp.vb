@@ -186,7 +186,7 @@ Public Class CComAp
           ByVal v_sDefPath As String _
         ) As String
         Return GetPathByDlg( _
-          False, _
+          v_bIsOpen, _
           v_sTitle, _
           "", _
           v_sDefPath, _
