@@ -247,11 +247,11 @@ Public Class CComMnuInsert
         Dim acsList As CNodeList = CType(v_oTag, CNodeList)
 
         Select Case v_sMenuKey
-            Case CStr(EMenu.LOGIC_ADD)
+            Case EMenu.LOGIC_ADD.ToString
                 Throw New Exception("未対応")
             Case Else
                 Select Case v_sMenuKey
-                    Case CStr(EMenu.DT), CStr(EMenu.DT_I), CStr(EMenu.DT_O), CStr(EMenu.EVNT), CStr(EMenu.NESTED_LOGIC), CStr(EMenu.LOGIC_ADD), CStr(EMenu.LOGIC_SELECT)
+                    Case EMenu.DT.ToString, EMenu.DT_I.ToString, EMenu.DT_O.ToString, EMenu.EVNT.ToString, EMenu.NESTED_LOGIC.ToString, EMenu.LOGIC_ADD.ToString, EMenu.LOGIC_SELECT.ToString
                         '何もしない
                     Case Else
                         Me.m_pnlTargetPanel.RaiseAddedEvent(v_sMenuKey)
