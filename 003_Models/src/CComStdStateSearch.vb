@@ -38,12 +38,12 @@ Public Class CComStdStateSearch
     End If
 
     ' A cached group is kept only while the keyword still equals its state variable name;
-    ' otherwise a new lookup runs.
+    ' otherwise a new lookup runs, which finds nothing while no state list is set.
     If IsNothing(m_recStdElm) = False AndAlso v_sKeyWord <> m_recStdElm.StateVarNmForMdl Then
       m_recStdElm = Nothing
     End If
 
-    If IsNothing(m_recStdElm) = True Then
+    If IsNothing(m_recStdElm) = True AndAlso IsNothing(m_acsStdList) = False Then
       With m_acsStdList
         For i = 0 To .Count - 1
           recSt = CType(.GetElm(i), Logics.Exp.CLogicState)
