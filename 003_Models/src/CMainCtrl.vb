@@ -993,7 +993,7 @@ Public Class CMainCtrl
     Public Shared Function SearchMdlTitleByCode(ByVal v_sCode As String) As String
         ' Only a code value lookup is done here, unlike HighlightString, which tries name or
         ' description first. With no match, the code is returned unchanged.
-        If CurMdlCtrl Is Nothing Then
+        If CurPrj Is Nothing OrElse CurMdlCtrl Is Nothing Then
             Return v_sCode
         End If
 
