@@ -18,7 +18,7 @@ Public Class CMainEditionMsgRes
     Private m_saDfdCntRestriction As String() = _
         {
             EDITION_BE & "では" & CWordRes.Inst.ELM_NM_DFD() & "は2個までしか作成できません。", _
-            "It is not able to create more than two " & CWordRes.Inst.ELM_NM_DFD() & " in" & EDITION_BE & "." _
+            "It is not able to create more than two " & CWordRes.Inst.ELM_NM_DFD() & " in " & EDITION_BE & "." _
         }
 
     ''' <summary>
@@ -29,7 +29,7 @@ Public Class CMainEditionMsgRes
     Private m_saPrcCntRestriction As String() = _
         {
             EDITION_BE & "では" & CWordRes.Inst.WORKER() & "は8個までしか作成できません。", _
-            "It is not able to create more than 8 " & CWordRes.Inst.WORKER() & " in" & EDITION_BE & "." _
+            "It is not able to create more than 8 " & CWordRes.Inst.WORKER() & " in " & EDITION_BE & "." _
         }
 
     ''' <summary>
@@ -54,13 +54,13 @@ Public Class CMainEditionMsgRes
     Private m_saDtCntRestriction As String() = _
         {
             EDITION_BE & "では" & CWordRes.Inst.ELM_NM_DATA_ELM() & "は15個までしか作成できません。", _
-            "It is not able to create more than 15 " & CWordRes.Inst.ELM_NM_DATA_ELM() & " in" & EDITION_BE & "." _
+            "It is not able to create more than 15 " & CWordRes.Inst.ELM_NM_DATA_ELM() & " in " & EDITION_BE & "." _
         }
 
     Private m_saGrpDtCntRestriction As String() = _
         {
             EDITION_BE & "ではグループ内データは3個までしか作成できません。", _
-            "It is not able to create more than 3 Process in" & EDITION_BE & "." _
+            "It is not able to create more than 3 grouped data in " & EDITION_BE & "." _
         }
 
 #End Region
