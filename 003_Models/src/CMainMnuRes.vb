@@ -32,7 +32,7 @@ Partial Public Class CMainMnuRes
     Private m_saRegOnly() As String = New String() {"レジスタモデルのみ", "Only Platform Register Model"}
     Private m_saPrint() As String = New String() {"印刷(&P)", "&Print"}
     Private m_saPrintPreview() As String = New String() {"印刷プレビュー", "Print Preview"}
-    Private m_saExit() As String = New String() {"終了(X)", "E&xit"}
+    Private m_saExit() As String = New String() {"終了(&X)", "E&xit"}
     Private m_saPrjConfig() As String = New String() {"プロジェクト構成", "Project Configuration"}
 
     ''' <summary>
