@@ -122,10 +122,9 @@ Public Class CWordResLogics
     Public Function ELM_NM_LOGIC_STD_STATE_VAR() As String
         ' Both labels are built from the state model name on the first call and then cached, with
         ' an empty index 0 as the trigger. In English this gives "State variable of State Model".
-        ' A later change to the language does not rebuild them.
         If m_oRes.m_saElmNmLogicStdStateVar(0).Length = 0 Then
-            m_oRes.m_saElmNmLogicStdStateVar(0) = ELM_NM_LOGIC_STATE() & "の状態変数"
-            m_oRes.m_saElmNmLogicStdStateVar(1) = "State variable of " & ELM_NM_LOGIC_STATE()
+            m_oRes.m_saElmNmLogicStdStateVar(0) = m_oRes.m_saElmNmLogicState(0) & "の状態変数"
+            m_oRes.m_saElmNmLogicStdStateVar(1) = "State variable of " & m_oRes.m_saElmNmLogicState(1)
         End If
         Return m_oRes.m_saElmNmLogicStdStateVar(CInt(m_oRes.pLang))
     End Function
