@@ -16,7 +16,7 @@ Public Class CComDtCnstSearch
         EVNT
     End Enum
 
-    Private m_acsDtList As CBaseList
+    Private m_acsDtList As New CBaseList
     Private m_acsGrpDtList As New CBaseList
     Private m_acsConstList As CIoValAcs
     Private m_acsEventList As CBaseList
