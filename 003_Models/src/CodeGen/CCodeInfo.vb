@@ -916,7 +916,7 @@ Public Class CCodeInfo
 
             ' Constants appear only in the class-dependent part, never in file-dependent code.
             pAddToStrBuff(m_sbConst, sbOutput)
-            pAddToStrBuff(m_sbVar, sbOutput)
+            If IsJavaLike Then pAddToStrBuff(m_sbVar, sbOutput)
             pAddToStrBuff(m_sbCodeText, sbOutput)
             pAddToStrBuff(m_sbFunc, sbOutput)
 
