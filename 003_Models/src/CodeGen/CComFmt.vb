@@ -528,7 +528,7 @@ Public Class CComFmt
 
         ''' <summary>
         ''' The call runs when the counter equals OFFSET, and then the counter is reset on reaching
-        ''' FREQ. With FREQ 4 and OFFSET 1 the counter cycles 0,1,2,3,4 and the call runs when it is
+        ''' FREQ-1. With FREQ 4 and OFFSET 1 the counter cycles 0,1,2,3 and the call runs when it is
         ''' 1.
         ''' </summary>
         Private Function pMakeFreqOffsetOprt(ByVal v_recTask As Mdl.Tmg.Tsk.CWorkerGroup, ByVal v_sCode As String) As String
@@ -538,7 +538,7 @@ Public Class CComFmt
             oblk2.AddIfElse(sFnc, v_sCode)
 
             Dim oblk3 As New CCom.MakeBlock.IfModule
-            sFnc = CComFmt.Com2.GtEqFmt(FreqCntrNm, FreqCntNm)
+            sFnc = CComFmt.Com2.GtEqFmt(FreqCntrNm, "( " & FreqCntNm & " - 1 )")
             Dim sOprt As String = CComFmt.Com2.CnterResetOprt(FreqCntrNm)
             oblk3.AddIfElse(sFnc, sOprt)
             oblk3.AddIfElse("", CComFmt.Com2.CountupOprt(FreqCntrNm))
