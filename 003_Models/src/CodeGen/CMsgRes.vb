@@ -248,7 +248,7 @@ Public Class CMsgRes
 
     Private m_saNoOutPutPrc As String() = New String() { _
         "@1を出力するプロセスがありません。", _
-        "This data is not linked to a process." _
+        "There is no process that outputs @1." _
     }
 
     Public Shared ReadOnly Property NO_USED_PROC() As String
@@ -259,7 +259,7 @@ Public Class CMsgRes
 
     Private m_saNoUsedProc As String() = New String() { _
         "@1を使用するプロセスがありません。", _
-        "This data is not linked to a process." _
+        "There is no process that uses @1." _
     }
 
     ''' <summary>
