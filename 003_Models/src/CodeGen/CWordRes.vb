@@ -356,7 +356,7 @@ Public Class CWordRes
     '''     分周カウンタ
     ''' </summary>
     Private m_saTaskFreqCounter() As String = New String() { _
-    "分周カウンタ", "Delay Counter" _
+    "分周カウンタ", "Frequency Divider Counter" _
     }
 
     ''' <summary>
