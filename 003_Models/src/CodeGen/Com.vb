@@ -850,7 +850,9 @@ Public Class CCom
         Dim sIntDis As String = CComFmt.Com2.ToCommentWithBlank(.Nm & " " & Mdl.CWordRes.Inst.INT_DIS)
         Dim sIntEna As String = CComFmt.Com2.ToCommentWithBlank(.Nm & " " & Mdl.CWordRes.Inst.INT_ENA)
 
-        Return v_sCode
+        Return sIntDis & vbCrLf &
+               v_sCode & vbCrLf &
+               sIntEna
       End With
     End Function
 
