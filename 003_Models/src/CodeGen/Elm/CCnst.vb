@@ -58,9 +58,8 @@ Public Class CCnst
     End Function
     Public Function GetDef(ByVal v_bIsJavaLike As Boolean) As String
 
-        ' ValType is not passed on, so GetDef never writes a cast. Only the five-argument Format
-        ' writes one.
-        Return Format(Nm, Val, Note, v_bIsJavaLike)
+        ' ValType is passed on, so the C form writes a cast when a type is set.
+        Return Format(Nm, Val, ValType, Note, v_bIsJavaLike)
     End Function
 
     ' Is finalized by making macro or const character
