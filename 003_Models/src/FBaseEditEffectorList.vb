@@ -162,6 +162,8 @@ Public Class FBaseEditEffectorList
 
     Private Sub pnlParamMake_ParamOrderUpdate(v_pnlParamList As TComPnlModifierList) Handles m_pnlModifierList.ParamOrderUpdate
 
+        If IsNothing(m_pnlSettingsList) Then Exit Sub
+
         ' Current panel values are read into the data before the panel is rebuilt in the new
         ' order, so entered values are not lost.
         With m_pnlSettingsList
@@ -171,6 +173,8 @@ Public Class FBaseEditEffectorList
     End Sub
 
     Private Sub pnlParamMake_ParamUpdate(v_pnlParamList As TComPnlModifierList, v_recParam As CSubParamInf, v_eModKind As TComPnlModifierList.EParamModKind) Handles m_pnlModifierList.ParamUpdate
+
+        If IsNothing(m_pnlSettingsList) Then Exit Sub
 
         ' Each add, delete or change in the parameter list is mirrored in the settings panel
         ' before formulas are recalculated.
