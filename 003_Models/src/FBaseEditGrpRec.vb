@@ -156,6 +156,7 @@ Partial Public Class FBaseEditGrpRec
 
     recDtAsChild = CType(v_oTag, Mdl.Worker.Dt.CDt)
     recDtBase = CType(grdList.GetSelectedRecord, Mdl.Worker.Dt.CDtBase)
+    If IsNothing(recDtBase) = True Then Exit Sub
 
     ' For example, "MoveG1" dispatches as "Move"; every added key is at least four characters
     ' long.
@@ -166,7 +167,6 @@ Partial Public Class FBaseEditGrpRec
         recDtAsChild.Commit()
         recDtBase.Commit()
         pUpdateOprt(False)
-        Throw New Exception("未対応")
       Case "Copy"
         ' The selected record is copied into the target group, and only the target is committed.
         recDtAsChild.CopyChild(recDtBase)
