@@ -772,6 +772,7 @@ Public Class FPrjInfo
                 v_grdCmd.AddData(v_asCurs)
                 v_asCurs(0) = v_oStreamReader.ReadLine()
             Loop
+            v_oStreamReader.Close()
         End If
     End Sub
 
@@ -794,8 +795,8 @@ Public Class FPrjInfo
             v_oStr = New System.Text.StringBuilder()
 
             With v_grdCmd
-                ' The loop stops at RowCnt - 2, so the last row is never written. With RowCnt 3,
-                ' only rows 0 and 1 go to the file. Empty cells are written as blank lines.
+                ' RowCnt counts the grid's new row, so stopping at RowCnt - 2 writes every data row.
+                ' Empty cells are written as blank lines.
                 For v_i As Integer = 0 To .RowCnt - 1 - 1
                     Dim v_sCmd As String
                     v_sCmd = .CellStr(v_i, 0)
