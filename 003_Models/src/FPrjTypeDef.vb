@@ -8,6 +8,7 @@ Public Class FPrjTypeDef
 		Dim frmMsg As New FPrjTypeDef  ' フォーム クラスのインスタンス
 		frmMsg.Msg = v_sText
 		frmMsg.ShowDialog()
+		frmMsg.Dispose()
 	End Sub
 
 	'***********************************************************
