@@ -67,9 +67,9 @@ Public Class FRepMulti
                 If 0 < sLine.Length Then
                     Dim asCell(2 - 1) As String
                     ' Lines without "=" are ignored; "a=b=c" loads as search "a" and replacement
-                    ' "b".
+                    ' "b=c".
                     If 0 <= sLine.IndexOf("=") Then
-                        Dim aL As String() = sLine.Split("="c)
+                        Dim aL As String() = sLine.Split(New Char() {"="c}, 2)
                         asCell(0) = aL(0)
                         asCell(1) = aL(1)
                         .AddData(asCell)
