@@ -143,6 +143,11 @@ Public Class FrmBehavior
         ' The tree is terminated before the base form closes.
         m_pnlLogicExp.Term()
 
+        If m_bEventSet Then
+            RemoveHandler m_oEventUsedDt.DtChanged, AddressOf pPrcUsedDtChanged
+            m_bEventSet = False
+        End If
+
         MyBase.pCloseForm()
     End Sub
 
@@ -177,6 +182,7 @@ Public Class FrmBehavior
                 ' Subscribes only once, so repeated menu rebuilds do not stack DtChanged handlers.
                 If Not m_bEventSet Then
                     AddHandler .UseDtInfo.DtChanged, AddressOf pPrcUsedDtChanged
+                    m_oEventUsedDt = .UseDtInfo
                     m_bEventSet = True
                 End If
             End With
@@ -195,13 +201,14 @@ Public Class FrmBehavior
     End Sub
 
     Private m_bEventSet As Boolean = False
+    Private m_oEventUsedDt As Mdl.Sb.CUsedDt
 
     Private Sub FrmBehavior_Activated(ByVal sender As Object, _
             ByVal e As System.EventArgs) Handles Me.Activated
         pnlConts.Refresh()
     End Sub
 
-    Private Sub FLogic_GotFocus( ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.GotFocus
+    Private Sub FLogic_GotFocus( ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
         '名称を置換した場合は、表題を更新する
         If m_bNmReplaced Then
             m_pnlLogicExp.UpdateDscnTitle()
