@@ -5,6 +5,9 @@ Namespace Logics
     ''' <summary> 関数機能マップ生成屋さん </summary>
     Public Class CFuncActionMaker
 
+        ''' <summary> Functions on the current link walk path </summary>
+        Private m_oPath As New System.Collections.Generic.List(Of CBlockFunc)
+
 
         ''' <summary> 関数機能マップを作成 </summary>
         Public Shared Function MakeFuncExp(ByVal v_oCodeElm As CBase) As CBoxExpGrp
@@ -173,28 +176,32 @@ Namespace Logics
         End Function
 
         Private Sub pMakeFuncLinkExpCalling(ByVal v_oGrp As CFuncGrpExp, ByVal v_oFuncElm As CBlockFunc)
+            m_oPath.Add(v_oFuncElm)
             ' Only functions that already have a box are followed. The same CBoxExp instance is
             ' added, so the link map shares boxes with the file and class maps. This walk follows
             ' callers only, so a caller's other callees are not included.
             For Each oFunc As CBlockFunc In v_oFuncElm.CallingFuncList
-                If Not oFunc.FuncMapExp Is Nothing Then
+                If Not oFunc.FuncMapExp Is Nothing AndAlso Not m_oPath.Contains(oFunc) Then
                     Dim oChild As CBoxExp = oFunc.FuncMapExp
 
                     v_oGrp.AddNewBox(oChild)
                     Me.pMakeFuncLinkExpCalling(v_oGrp, oChild.CodeElm)
                 End If
             Next
+            m_oPath.Remove(v_oFuncElm)
         End Sub
         Private Sub pMakeFuncLinkExpFuncCall(ByVal v_oGrp As CFuncGrpExp, ByVal v_oFuncElm As CBlockFunc)
+            m_oPath.Add(v_oFuncElm)
             ' This walk follows callees only. A callee's callers are not included.
             For Each oFunc As CBlockFunc In v_oFuncElm.FuncCallList
-                If Not oFunc.FuncMapExp Is Nothing Then
+                If Not oFunc.FuncMapExp Is Nothing AndAlso Not m_oPath.Contains(oFunc) Then
                     Dim oChild As CBoxExp = oFunc.FuncMapExp
 
                     v_oGrp.AddNewBox(oChild)
                     Me.pMakeFuncLinkExpFuncCall(v_oGrp, oChild.CodeElm)
                 End If
             Next
+            m_oPath.Remove(v_oFuncElm)
         End Sub
 
     End Class
