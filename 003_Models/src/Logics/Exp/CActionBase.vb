@@ -286,11 +286,12 @@ Namespace Logics.Exp
             End If
 
             ' The loop needs ParentBehaviorInfo to be set, because each match is described through
-            ' it. After a match has been replaced, the next search starts one character past the
-            ' end index of that match.
+            ' it. After a match has been replaced, the next search starts just after the
+            ' replacement text.
             Do
-                sOutCode = CSrchRep.ReplaceByIdx(sOutCode, typFunc.StartIdx, typFunc.EndIdx, Me.ParentBehaviorInfo.MakeDlyCntDscn(typFunc.ArgStr.Trim()))
-                i = typFunc.EndIdx + 1
+                Dim sDscn As String = Me.ParentBehaviorInfo.MakeDlyCntDscn(typFunc.ArgStr.Trim())
+                sOutCode = CSrchRep.ReplaceByIdx(sOutCode, typFunc.StartIdx, typFunc.EndIdx, sDscn)
+                i = typFunc.StartIdx + sDscn.Length
                 typFunc.MakeFuncInfo(sOutCode, DLY_FNC_NM, i)
             Loop While typFunc.EndIdx >= 0
 
@@ -381,6 +382,8 @@ Namespace Logics.Exp
                 szHi.Height = szHi.Height - 20
                 g.DrawImage( bmp, 0, 10, v_szSize.Width, szHi.Height )
                 g.Dispose()
+                br.Dispose()
+                bmp.Dispose()
                 Return bmpRet
             End If
             Me.MakeViewItem( mgr, v_szSize )
@@ -468,9 +471,13 @@ Os_End:
 			path.AddLine( New Point( x + w, y ), New Point( x, y + h ) )
 			path.AddLine( New Point( x, y + h ), New Point( x - w, y ) )
 			path.AddLine( New Point( x - w, y ), New Point( x, y - h ) )
-			g.DrawPath( New Pen( Color.Gray, 1 ), path )
 			Dim br As New SolidBrush( Me.GetViewBgColor() )
 			g.FillPath( br, path )
+			Dim pn As New Pen( Color.Gray, 1 )
+			g.DrawPath( pn, path )
+			pn.Dispose()
+			br.Dispose()
+			path.Dispose()
 		End Sub
 
 		''' <summary>
@@ -489,15 +496,20 @@ Os_End:
 			path.AddArc( New Rectangle( x - w, y - h, ( w * 2 ), ( h * 2 ) ), 90, 180 )
 			Dim pn As New Pen( CCommon.GetColor( "a3d6cc" ), 6 )
 			pn.StartCap = LineCap.Round
-			pn.CustomEndCap = Me.MakeLineCap( pMakeArrowCap() )
+			Dim clc As CustomLineCap = Me.MakeLineCap( pMakeArrowCap() )
+			pn.CustomEndCap = clc
 			g.DrawPath( pn, path )
 
 			Dim pnAry As New Pen( Color.Gray, 6 )
 			Dim ary() As Single = {0.0F, 0.2F, 0.8F, 1.0F}
 			pnAry.StartCap = pn.StartCap
-			pnAry.CustomEndCap = pn.CustomEndCap
+			pnAry.CustomEndCap = clc
 			pnAry.CompoundArray = ary
 			g.DrawPath( pnAry, path )
+			pnAry.Dispose()
+			pn.Dispose()
+			clc.Dispose()
+			path.Dispose()
 
 		End Sub
 
