@@ -242,12 +242,13 @@ Namespace Logics.Exp
         With v_oItemMgr
           .AddItem(oState)
           Dim rct As Rectangle = .AreaUpdate
-          Dim g As Graphics
           ' Drawing onto a throwaway bitmap lets the manager lay out and measure its items without
           ' a visible surface.
-          g = Graphics.FromImage(New Bitmap(rct.Width, rct.Height))
-          .DrawItem(g)
-          g.Dispose()
+          Using bmp As New Bitmap(rct.Width, rct.Height)
+            Using g As Graphics = Graphics.FromImage(bmp)
+              .DrawItem(g)
+            End Using
+          End Using
         End With
       End If
 
