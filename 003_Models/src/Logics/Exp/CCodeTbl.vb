@@ -122,6 +122,9 @@ Namespace Logics.Exp
 
             ' This runs after the base call, so TblClmCnt is already the reduced count.
             Dim iNewTargetCnt As Integer = TblClmCnt
+            For ifor As Integer = v_iClm To iNewTargetCnt - 1
+                m_saTargetAry(ifor) = m_saTargetAry(ifor + 1)
+            Next ifor
             Dim saTmpAry(iNewTargetCnt - 1) As String
             Util.CCommon.CopyStrAry(m_saTargetAry, saTmpAry)
             ReDim m_saTargetAry(iNewTargetCnt - 1)
@@ -163,7 +166,7 @@ Namespace Logics.Exp
             Return TargetAry(v_iClm)
         End Function
         Public Overrides Function ReplaceValGrpOnDt(ByVal v_recDt As Mdl.Worker.Dt.CDt, ByVal v_recValGrpBef As Mdl.Worker.Dt.CEnum, ByVal v_recValGrpAf As Mdl.Worker.Dt.CEnum) As Boolean
-            Dim bChg As Boolean = False
+            Dim bChg As Boolean = MyBase.ReplaceValGrpOnDt(v_recDt, v_recValGrpBef, v_recValGrpAf)
 
             For ifor As Integer = 0 To m_saTargetAry.Length - 1
                 Dim sbef As String = m_saTargetAry(ifor)
@@ -616,7 +619,7 @@ Namespace Logics.Exp
             End If
         End Function
         Public Overrides Function ReplaceValGrpOnDt(ByVal v_recDt As Mdl.Worker.Dt.CDt, ByVal v_recValGrpBef As Mdl.Worker.Dt.CEnum, ByVal v_recValGrpAf As Mdl.Worker.Dt.CEnum) As Boolean
-            Dim bChg As Boolean = False
+            Dim bChg As Boolean = MyBase.ReplaceValGrpOnDt(v_recDt, v_recValGrpBef, v_recValGrpAf)
 
             For Each oCond As CActionCond In m_lstTargetCondList
                 If oCond.ReplaceValGrpOnDt(v_recDt, v_recValGrpBef, v_recValGrpAf) = True Then bChg = True
