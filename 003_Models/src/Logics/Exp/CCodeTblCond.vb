@@ -172,6 +172,9 @@ Public Class CCodeTblCond
          m_oCondTbl.Val(iRow, v_iClm) = Nothing
       Next
       m_oCondTbl.RemoveClm(v_iClm)
+      For ix As Integer = v_iClm To m_saTargetAry.Length - 2
+         m_saTargetAry(ix) = m_saTargetAry(ix + 1)
+      Next
 
       ' The target array shrinks to the new column count so that TargetCnt keeps matching ClmCnt.
       Dim iClmCnt As Integer = m_oCondTbl.ClmCnt
@@ -189,6 +192,9 @@ Public Class CCodeTblCond
 
    Public Overrides Sub SwapClm(v_iClm1 As Integer, v_iClm2 As Integer)
       m_oCondTbl.SwapClm(v_iClm1, v_iClm2)
+      Dim sTarget As String = m_saTargetAry(v_iClm1)
+      m_saTargetAry(v_iClm1) = m_saTargetAry(v_iClm2)
+      m_saTargetAry(v_iClm2) = sTarget
    End Sub
 
 
@@ -445,7 +451,7 @@ Public Class CCodeTblCond
       Next
       For iRow As Integer = 0 To PtrnCnt - 1
          For iClm As Integer = 0 To TargetCnt - 1
-            Me.Cond(iRow, iClm).ReplaceMdlInfo(v_sSearch, v_sReplace)
+            iCnt = iCnt + Me.Cond(iRow, iClm).ReplaceMdlInfo(v_sSearch, v_sReplace)
          Next
       Next
       Return iCnt
