@@ -205,7 +205,7 @@ Namespace Logics.Exp
         ''' </summary>
         Public Sub AddTrans(ByVal v_recTransPos As CElmTrans)
             v_recTransPos.ParentRec = Me
-            v_recTransPos.ParentList = Me.StatePosList
+            v_recTransPos.ParentList = Me.TransPosList
             TransPosList.AddRec(v_recTransPos)
             ParentBehaviorInfo.AddAction(v_recTransPos.CondProcElm)
         End Sub
