@@ -273,8 +273,8 @@ Namespace Logics
 
             '   insertg inside calling func PosInf
             Dim lstExtFuncList As CList = New CList
-            ' Inside callees of middle-column functions move to the right column. Only their
-            ' presence in the middle column is checked before they are added.
+            ' Inside callees of middle-column functions move to the right column. A callee is
+            ' added only if it is in the middle column and not yet in the right column.
             For Each oFuncPos As CFuncGrpExp.CBoxPosInf In lstCallInsideFuncList
                 Dim tFuncElm2 As CBlockFunc = DirectCast(oFuncPos.Box.CodeElm, CBlockFunc)
                 If Not tFuncElm2.IsCallingInside Then Continue For
@@ -283,7 +283,8 @@ Namespace Logics
                     Dim oExtFunexp As CBoxExp = DirectCast(tInsideCallingElm.FuncMapExp, CBoxExp)
                     Dim oExtFuncBosPos As CBoxPosInf = oExtFunexp.TmpPosNode
                     If Not oExtFuncBosPos Is Nothing _
-                    AndAlso Not lstCallInsideFuncList.ContainsByObj(oExtFuncBosPos) Then
+                    AndAlso lstCallInsideFuncList.ContainsByObj(oExtFuncBosPos) _
+                    AndAlso Not lstCallingList.ContainsByObj(oExtFuncBosPos) Then
                         lstExtFuncList.Add(oExtFuncBosPos, Nothing)
                         lstCallingList.Add(oExtFuncBosPos, Nothing)
                     End If
@@ -753,13 +754,13 @@ Namespace Logics
 
         Public Overrides Function HasDiff(ByVal v_mdlData As CBaseElm) As Boolean
             If MyBase.HasDiff(v_mdlData) Then Return True
-            Dim oBoxExpGrp As CBoxExpGrp = CType(v_mdlData, CBoxExpGrp)
+            Dim oBoxExpGrp As CBoxExpGrp = TryCast(v_mdlData, CBoxExpGrp)
             Return False
         End Function
 
         Public Overrides Sub Copy(ByVal v_mdlData As CBaseElm)
             MyBase.Copy(v_mdlData)
-            Dim oBoxExpGrp As CBoxExpGrp = CType(v_mdlData, CBoxExpGrp)
+            Dim oBoxExpGrp As CBoxExpGrp = TryCast(v_mdlData, CBoxExpGrp)
 
         End Sub
 
