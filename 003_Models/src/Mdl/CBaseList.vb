@@ -801,7 +801,7 @@ Public Class CBaseList
                 End If
 
                 Dim ndGroup As NodeGroup = ndChild
-                Dim mdlGetData As CBaseElm = Nothing
+                Dim mdlGetData As CBaseElm = pGetNewRec()
                 Try
                     mdlGetData.GetInfoByNode(ndGroup)
                     Me.AddRec(mdlGetData)
@@ -1460,6 +1460,11 @@ Public Class CBaseList
     Private Sub m_frmList_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) _
         Handles m_frmEditList.FormClosed
         m_frmEditList = Nothing
+    End Sub
+
+    Private Sub m_frmSearchList_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) _
+        Handles m_frmSearchList.FormClosed
+        m_frmSearchList = Nothing
     End Sub
 
 
