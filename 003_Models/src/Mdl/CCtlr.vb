@@ -165,6 +165,7 @@ Namespace Mdl
             ' Builds new roots, so any tree already held is dropped from this controller and the
             ' icons are added to the image list again.
             pInitMdlCtrl()
+            Return True
         End Function
 
         ''' <summary>
