@@ -198,8 +198,10 @@ Public Class CMdlEffector
     ''' <param name="v_sParamNm">計算式のパラメータ</param>
     Function UpdateFormulaVal(ByVal v_sParamNm As String) As Boolean
         If Me.ChkParamUsedInFormula(v_sParamNm) = True Then
-            Me.UpdateFormulaVal()
+            Return Me.UpdateFormulaVal() = ""
         End If
+
+        Return True
     End Function
     ''' <summary>
     ''' Uses this element as the value source and its own settings. Returns "" on success, or the
@@ -530,6 +532,8 @@ Public Class CMdlEffector
             l_recEnum.GetInfoByNode(l_ndEnum)
             CType(Me.m_acsIoValGrp, CNodeList).AddRec(l_recEnum)
         Next
+
+        Return True
     End Function
 
 #End Region
@@ -734,7 +738,7 @@ Public Class CMdlEffector
                                                      l_oFuncInfo.EndIdx, _
                                                      l_sChgPreOprt)
 
-                l_iStart = l_oFuncInfo.EndIdx + 1
+                l_iStart = l_oFuncInfo.StartIdx + l_sChgPreOprt.Length
             Loop
 
             Return r_sCode
