@@ -765,7 +765,10 @@ Namespace Mdl
 
          ' The update operation started here is ended by CheckOutThisElmIfSharedPrj.
          oPrj.BeginUpdateOprt()
-         If Not oPrj.ChkRecCanBeDeleted(Me) Then Return False
+         If Not oPrj.ChkRecCanBeDeleted(Me) Then
+            oPrj.EndUpdateOprt()
+            Return False
+         End If
          oPrj = Nothing
          Return True
       End Function
@@ -894,7 +897,7 @@ Namespace Mdl
             If HasOptInfo Then
                Dim ndOption As NodeGroup = New NodeGroup("OPTION")
                m_elmEffector.SetInfoToNode(ndOption)
-               Store(m_sContsPath & "/_option.opt", ndOption)
+               Store(v_sFolderDir & "/_option.opt", ndOption)
             End If
 
             Call StoreChildToXmlFile(v_sFolderDir)
