@@ -286,14 +286,14 @@ Public Class CNodeList
         'XMLオブジェクトを生成する
         Dim oXml As New Util.CXml
         oXml.RootNode = MakeNodeTree
-        'データ変更フラグを初期化
-        m_bUpdated = False
         '出力に失敗した場合は
         'ファイル書き込みに失敗しました。ファイル名
         If oXml.StoreDataAs(v_sXmlPath) = False Then
             Util.CMsgMgr.ViewErr(CComMsgRes.FAILED_TO_WRITE, CWordRes.Inst.MODEL_DATA, v_sXmlPath, "")
             Return False
         End If
+        'データ変更フラグを初期化
+        m_bUpdated = False
         Return True
     End Function
 
