@@ -768,10 +768,9 @@ Namespace Mdl
 					Dim ndFormula As Utility.CXml.NodeGroup
 					Dim x As Integer
 					For x = 0 To .Count - 1
-						' Entries are written only when both condition and formula are non-empty.
-						' An entry with a blank condition, such as the one InitOprt adds, is not
-						' saved.
-						If .Key(x).Length > 0 And .Val(x).Length > 0 Then
+						' Entries are written only when the formula is non-empty. An entry with a
+						' blank condition, such as the one InitOprt adds, is saved as well.
+						If .Val(x).Length > 0 Then
 							ndFormula = ndFormulaList.AddGroup()
 							ndFormula.AddData("COND", .Key(x))
 							ndFormula.AddData("FORMULA", .Val(x))
