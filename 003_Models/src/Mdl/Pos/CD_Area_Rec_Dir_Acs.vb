@@ -363,6 +363,7 @@ Public Class CRect : Inherits CFigure
 				Dim recWk As CFigure = CType(.GetElm(ii), CFigure)
 				If IsNothing(recWk.LinkData) = True Then
 					.RemoveRec(ii)
+					fRet = True
 				Else
 					ii += 1
 				End If
@@ -376,6 +377,7 @@ Public Class CRect : Inherits CFigure
 				Dim recWk As CFigure = CType(.GetElm(ii), CFigure)
 				If IsNothing(recWk.LinkData) = True Then
 					.RemoveRec(ii)
+					fRet = True
 				Else
 					ii += 1
 				End If
@@ -688,7 +690,7 @@ Public Class CRect : Inherits CFigure
 		'Clear Pos Link with Area
 		With PosDirInList
 			For ii As Integer = 0 To .Count - 1
-				CType(.GetElm(ii), CLine).PointTo = New Point
+				CType(.GetElm(ii), CLine).PosAreaTo = Nothing
 			Next
 			.ClearRec()
 		End With
