@@ -314,7 +314,11 @@ Partial Public MustInherit Class CFigure
       ' When set, no LINK_DATA node is written, so a later load finds no link key.
       If Not m_bNoLinkKeyOutput Then
         'リンク情報出力
-        pSetInfoToXmlNodeAsKey(v_ndGroup, m_recLinkData, "LINK_DATA")
+        If IsNothing(m_recLinkData) AndAlso m_sLinkDataKey <> "" Then
+          .AddData("LINK_DATA", m_sLinkDataKey)
+        Else
+          pSetInfoToXmlNodeAsKey(v_ndGroup, m_recLinkData, "LINK_DATA")
+        End If
       End If
 
     ' Only the parent's key is stored. GetInfoByNode rebuilds a key-only area from it.
@@ -428,6 +432,7 @@ Partial Public MustInherit Class CFigure
     With DirectCast(v_mdlData, CFigure)
       'リンク先情報
       .m_recLinkData = m_recLinkData
+      .m_sLinkDataKey = m_sLinkDataKey
       .m_oDispItem = m_oDispItem
       .m_recParentPosArea = m_recParentPosArea
       .m_sSubInfo = m_sSubInfo
