@@ -53,9 +53,9 @@ Namespace Mdl.Pos
             m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
             For iRecIdx As Integer = 0 To Me.Count - 1
                 Dim rec As CFigure = CType(GetElm(iRecIdx), CFigure)
-                ' Every figure must have link data here, because its Key is read without a check
-                ' for Nothing.
-                If rec.LinkData.Key = v_sKey Then
+                ' Figures without link data are skipped before their Key is read.
+                If IsNothing(rec.LinkData) = False AndAlso _
+                    rec.LinkData.Key = v_sKey Then
                     m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
                     Return rec.LinkData
                 End If
@@ -125,7 +125,8 @@ Namespace Mdl.Pos
                 'リンクデータの取得
                 Dim recLinkData As CBaseElm = GetLinkRec(iRecIdx)
                 'キーによってデータの比較
-                If v_oLinkData.Key = recLinkData.Key Then
+                If IsNothing(recLinkData) = False AndAlso _
+                    v_oLinkData.Key = recLinkData.Key Then
                     Return True
                 End If
             Next
@@ -169,7 +170,8 @@ Namespace Mdl.Pos
             Dim recPosRec As CFigure = Nothing
             For iRecIdx As Integer = 0 To Me.Count - 1
                 recPosRec = CType(GetElm(iRecIdx), CFigure)
-                If (recPosRec.LinkData.Equals(v_oLinkData) = True) Then
+                If IsNothing(recPosRec.LinkData) = False AndAlso _
+                    (recPosRec.LinkData.Equals(v_oLinkData) = True) Then
                     m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
                     'リストに追加
                     recRemoveList.Add(recPosRec, Nothing)
