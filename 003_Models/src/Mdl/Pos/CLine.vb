@@ -395,19 +395,23 @@ Namespace Mdl.Pos
         ''' <returns>接続オブジェクトが不整合となった場合に True</returns>
         ''' <remarks></remarks>
         Public Overrides Function RemoveNoLinkPos() As Boolean
+            Dim bRet As Boolean = False
             ' 始端
             If Not IsNothing(PosAreaFrom) Then
                 ' An end whose box has lost its LinkData is treated as unattached.
                 If IsNothing(PosAreaFrom.LinkData) Then
                     PosAreaFrom = Nothing
+                    bRet = True
                 End If
             End If
             ' 終端
             If Not IsNothing(PosAreaTo) Then
                 If IsNothing(PosAreaTo.LinkData) Then
                     PosAreaTo = Nothing
+                    bRet = True
                 End If
             End If
+            Return bRet
         End Function
 
         ''' <summary>
