@@ -148,7 +148,7 @@ Namespace Mdl.Tmg.Tsk
                     Return Nothing
                 End Function
                 Protected Overrides Function pCreateClone() As CBaseElm
-                    Return GroupDt.GetNewRec()
+                    Return New CopyInf
                 End Function
                 Public Sub New()
                     MyBase.New()
@@ -375,20 +375,23 @@ Namespace Mdl.Tmg.Tsk
         End Function
         Public Function RemoveDt(v_recIoFlw As Mdl.Worker.Dt.CFlow) As Boolean
             Dim iX As Integer
+            Dim bRet As Boolean = False
 
-            ' Each member of a group is removed on its own, and the results of the individual
-            ' removals are not combined.
+            ' Each member of a group is removed on its own, and True is returned if any
+            ' removal succeeded.
             If v_recIoFlw.DtEntity.IsGrp Then
                 With CType(v_recIoFlw.DtEntity, Mdl.Worker.Dt.CDt).DtList
                     For iX = 0 To .Count - 1
                         Dim recDt As Mdl.Worker.Dt.CDtBase = CType(.GetElm(iX), Mdl.Worker.Dt.CDtBase)
-                        RemoveDt(recDt)
+                        If RemoveDt(recDt) Then
+                            bRet = True
+                        End If
                     Next
                 End With
             Else
-                RemoveDt(v_recIoFlw.DtEntity)
+                bRet = RemoveDt(v_recIoFlw.DtEntity)
             End If
-            Return False
+            Return bRet
         End Function
         Public Function HasThisData(v_recData As Mdl.Worker.Dt.CDtBase) As Boolean
             Dim iX As Integer
