@@ -36,14 +36,13 @@ Namespace Mdl.Tmg.Tsk
                 ''' 同じ次元の繋がり（1しかないはず）を検索
                 Dim cntLoop As Integer
                 Dim recWkTask As CWorkerGroupDt
-                ' Every matching entry copies its CopyInfFr in turn, so when several entries
-                ' match, the last one wins.
+                ' The given entry's CopyInfFr is copied into each matching entry.
                 For cntLoop = 0 To Count - 1
                     recWkTask = CType(GetElm(cntLoop), CWorkerGroupDt)
 
                     If (Not IsNothing(recWkTask.TaskFr)) Then
 
-                        If (recWkTask.TaskFr.Equals(recTaskDt.TaskFr)) Then
+                        If (recWkTask.TaskFr.Equals(recTaskDt.TaskTo)) Then
 
                             Dim recWkTaskDtInfoList As CWorkerGroupDt.GroupDtList = recWkTask.TaskDtInfoList
                             Dim WktaskCnt As Integer
