@@ -203,7 +203,7 @@ Public Class CField
             For lngNo As Integer = 0 To .Count - 1
                 Dim oFig As Pos.CFigure = CType(.GetElm(lngNo), Pos.CFigure)
                 Dim oNowFlow As Dt.CFlow = CType(oFig.LinkData, Dt.CFlow)
-                If oNowFlow.Equals(v_recDt) Then
+                If Not IsNothing(oNowFlow) AndAlso oNowFlow.Equals(v_recDt) Then
                     oFig.LinkData = v_recReplaceDt
                 End If
             Next
