@@ -464,13 +464,13 @@ Public Class CWorker
   Public Overrides Function ChkRelatedMdlCanBeUpdated(v_oPrj As CPrjInfo, v_recNew As CNode) As ESharedElmState
     Dim eState As ESharedElmState = ESharedElmState.MODIFY_OK
     With CType(v_recNew, CWorker)
-      If Not ParentTask.Equals(.ParentTask) Then
-        eState = v_oPrj.ChkRecCanBeModified(ParentTask)
+      If Not Object.Equals(ParentTask, .ParentTask) Then
+        If Not IsNothing(ParentTask) Then eState = v_oPrj.ChkRecCanBeModified(ParentTask)
         If eState <> ESharedElmState.MODIFY_OK Then
           Return eState
         End If
 
-        eState = v_oPrj.ChkRecCanBeModified(.ParentTask)
+        If Not IsNothing(.ParentTask) Then eState = v_oPrj.ChkRecCanBeModified(.ParentTask)
         If eState <> ESharedElmState.MODIFY_OK Then
           Return eState
         End If
@@ -539,11 +539,11 @@ Public Class CWorker
   End Sub
   ''' <summary>
   ''' When the incoming parent task differs, that task is told about this worker together with the
-  ''' current task, before the base update runs. The incoming ParentTask must not be Nothing.
+  ''' current task, before the base update runs. An incoming ParentTask of Nothing is not notified.
   ''' </summary>
   Public Overrides Function UpdateOprt(ByVal v_mdlUpdateInfo As CBaseElm) As Boolean
     With CType(v_mdlUpdateInfo, CWorker).m_recParentTask
-      If Not .Equals(m_recParentTask) Then
+      If Not IsNothing(CType(v_mdlUpdateInfo, CWorker).m_recParentTask) AndAlso Not .Equals(m_recParentTask) Then
         .AddPrcAndDfdUpdate(Me, m_recParentTask)
       End If
     End With
