@@ -406,7 +406,9 @@ Public MustInherit Class CDtBase
 
   Public Shared Function CreateRecByType(ByVal v_eType As EObjType, _
                                        ByVal v_oMdlCtrl As CCtlr) As CDtBase
-    Return DirectCast(GetNewRec(), CDtBase)
+    Dim recNew As CDtBase = DirectCast(GetNewRec(), CDtBase)
+    recNew.ObjType = v_eType
+    Return recNew
   End Function
 
 
