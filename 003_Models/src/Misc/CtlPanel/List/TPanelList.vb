@@ -91,7 +91,7 @@ Public Class TPanelList
         MyBase.Controls.Remove(oPnlRes)
 
         If m_lstElmList.Count > 0 Then
-            DirectCast(m_lstElmList.LastItem, TPanelListElm).NoBottomBargin = False
+            DirectCast(m_lstElmList.LastItem, TPanelListElm).NoBottomBargin = True
         End If
     End Sub
 
@@ -104,7 +104,7 @@ Public Class TPanelList
     End Function
 
     Public Function GetHeightAry() As Integer()
-        Dim ary(m_lstElmList.Count) As Integer
+        Dim ary(m_lstElmList.Count - 1) As Integer
         With m_lstElmList
             For i As Integer = 0 To .Count - 1
                 ary(i) = DirectCast(.Item(i), TPanelListElm).Height
@@ -294,7 +294,7 @@ Public Class TPanelList
         If e.Button = Windows.Forms.MouseButtons.Left Then
             ' The total drag is measured from the press point. Only a downward drag shortens the
             ' row below by that amount.
-            Dim iDistance As Integer = e.Y - m_iMovingDefY
+            Dim iDistance As Integer = m_iMovingY - m_iMovingDefY
             m_iMovingY = 0
 
             Dim oPnl As TPanelListElm = DirectCast(sender, TPanelListElm)
