@@ -40,7 +40,7 @@ Public Class TPanelListElm
             m_oItem = value
 
             ' The item is sized before it is added, so it appears at its final size.
-            pSetItemSize()
+            If m_oItem IsNot Nothing Then pSetItemSize()
             Try
                 Controls.Add(m_oItem)
 
