@@ -18,8 +18,8 @@ Public Class TPanelTbl
         InitializeComponent()
         With DirectCast(m_lblMoving, Windows.Forms.Control)
             .Visible = False
-            ' The color is copied only here, so a later change to ResizingColor does not recolor
-            ' the bar.
+            ' The bar starts with the current color, and ResizingColor recolors it on each later
+            ' change.
             .BackColor = m_clrResizingColor
         End With
         ' The bar stays a hidden child of the panel and is shown only while the mouse is near a
@@ -60,6 +60,7 @@ Public Class TPanelTbl
         End Get
         Set(ByVal value As Color)
             m_clrResizingColor = value
+            DirectCast(m_lblMoving, Windows.Forms.Control).BackColor = value
         End Set
     End Property
 #End Region
@@ -643,15 +644,15 @@ Public Class TPanelTbl
                 For iRow As Integer = 0 To .RowCnt - 1
                     Dim oElmAft As TPanelTblElm = DirectCast(.Val(iRow, 0), TPanelTblElm)
                     Dim iNewHeight As Integer = oElmAft.Height * dRate
-                    If oElmAft.Height <> iNewHeight Then
-                        For iColumn As Integer = 0 To .ClmCnt - 1
-                            oElmAft = DirectCast(.Val(iRow, iColumn), TPanelTblElm)
+                    For iColumn As Integer = 0 To .ClmCnt - 1
+                        oElmAft = DirectCast(.Val(iRow, iColumn), TPanelTblElm)
+                        If oElmAft.Height <> iNewHeight Then
                             oElmAft.Height = iNewHeight
-                            If iRow > 0 Then
-                                oElmAft.Top = oElmBef.Bottom + 1
-                            End If
-                        Next iColumn
-                    End If
+                        End If
+                        If iRow > 0 Then
+                            oElmAft.Top = oElmBef.Bottom + 1
+                        End If
+                    Next iColumn
                     oElmBef = oElmAft
                 Next iRow
             End With
