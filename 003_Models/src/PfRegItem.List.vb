@@ -45,6 +45,9 @@ Partial Public Class TComPnlModifierList
 		If m_mnuParamCopy.MenuCnt = 0 Then
 			Me.lblCopyFrom.Visible = False
 			Me.btnCopyFrom.Visible = False
+		Else
+			Me.lblCopyFrom.Visible = True
+			Me.btnCopyFrom.Visible = True
 		End If
 	End Sub
 	Public Sub SetFormulaMenu(v_mnuRegFormulaAdd As CComMnuMakeFormula)
