@@ -441,7 +441,7 @@ Public Class TActionEditPanel
                                                                                                    lblMark.MouseUp
         Me.m_eMovingMode = EMovingMode.NONE
         ' Repaints the inner panel once the drag has ended.
-        Me.m_pnlLogicExpPanel.Refresh()
+        If Not Me.m_pnlLogicExpPanel Is Nothing Then Me.m_pnlLogicExpPanel.Refresh()
     End Sub
 
     Private Sub pViewIdNmPanel()
