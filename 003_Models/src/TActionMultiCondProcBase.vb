@@ -1671,7 +1671,7 @@ Partial Public Class TActionMultiCondProcBase
 
                 Case EClmMenu.REMOVE_SETTING
                     '列削除
-                    .RemoveSetting(iClm - .SettingTbl.TargetCnt)
+                    .RemoveSetting(iClm - .CondTblBase.TargetCnt)
 
                     '列削除
                     Me.pnlCtlTbl.RemoveClm(iClm)
