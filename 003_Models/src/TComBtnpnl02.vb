@@ -23,6 +23,7 @@ Public Class TComBtnpnl02
     '   class variable.
     '=========================================================================
     Private m_oLogger As CLogMgr.Logger = CMainCtrl.GetLogger("MdlMake.Com.Ctl.Com.Btn.pnl02")
+    Private m_bAddAsShown As Boolean = True
     '=========================================================================
     '   event handler.
     '=========================================================================
@@ -49,9 +50,17 @@ Public Class TComBtnpnl02
                 ' For Add-as the flag sets Visible, not Enabled.
                 btnAddAs.Visible = v_bEnable
                 ' The bar's right edge stays put. With Left 100 and Width 122 it becomes Left 160
-                ' and Width 62. This shift runs on every call, whatever v_bEnable is.
-                Me.Width -= btnAddAs.Width
-                Me.Left += btnAddAs.Width
+                ' and Width 62. Showing it again moves the bar back. The shift runs only when the state changes.
+                If m_bAddAsShown <> v_bEnable Then
+                    m_bAddAsShown = v_bEnable
+                    If v_bEnable Then
+                        Me.Left -= btnAddAs.Width
+                        Me.Width += btnAddAs.Width
+                    Else
+                        Me.Width -= btnAddAs.Width
+                        Me.Left += btnAddAs.Width
+                    End If
+                End If
         End Select
     End Sub
     ''' <summary>button click event</summary>
