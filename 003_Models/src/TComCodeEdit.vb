@@ -114,7 +114,7 @@ Public Partial Class TComCodeEdit
             m_sSelectedText = GetSelection()
 
             With m_mnuTextMenu
-                .MenuEnable(CComMnu.EMenu.SEARCH) = False
+                .MenuEnable(CComMnu.EMenu.SEARCH) = Not String.IsNullOrEmpty(m_sSelectedText)
 
                 If txtData.IsReadonly Then
                     .MenuEnable(CComMnu.EMenu.PASTE) = False
