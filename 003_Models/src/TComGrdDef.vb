@@ -735,10 +735,8 @@ Partial Public Class TComGrdDef
     Public Function FixDataCnt() As Integer
         Dim iFixCnt As Integer = 0
         For iRow As Integer = 0 To RowCnt - 1
-            ' Every row counted here must be a TComGrdDefRow for this cast to succeed.
-            With CType(Me.grdView.Rows(iRow), TComGrdDefRow)
-                If .IsFixData Then iFixCnt += 1
-            End With
+            ' IsFixData reads the new row and rows the user added as not fixed.
+            If Me.IsFixData(iRow) Then iFixCnt += 1
         Next
         Return iFixCnt
     End Function
@@ -1168,6 +1166,8 @@ Partial Public Class TComGrdDef
         ' Removing from the highest index down keeps the lower indexes still in the list pointing
         ' at the same rows.
         For iIdx As Integer = olstIdxWk.Count - 1 To 0 Step -1
+            ' In cell mode a row is listed once per selected cell, so repeated indexes are skipped.
+            If iIdx < olstIdxWk.Count - 1 AndAlso olstIdxWk.Item(iIdx) = olstIdxWk.Item(iIdx + 1) Then Continue For
             Me.RemoveRow(olstIdxWk.Item(iIdx))
         Next
     End Sub
@@ -1357,7 +1357,10 @@ Partial Public Class TComGrdDef
 
             ' // re-select the moved rows or cells
             If v_bToBottom Then
-                For iRow As Integer = Me.RowCnt - .Count To Me.RowCnt - 1
+                ' In FULL_EDITABLE the moved rows end just above the new row.
+                Dim iEndRow As Integer = Me.RowCnt - 1
+                If Me.GridEditMode = EGridEditMode.FULL_EDITABLE Then iEndRow -= 1
+                For iRow As Integer = iEndRow - .Count + 1 To iEndRow
                     If iClmIdx >= 0 Then
                         Me.SetCellSelected(iRow, iClmIdx)
                     Else
@@ -1402,6 +1405,7 @@ Partial Public Class TComGrdDef
                 End If
             End If
         Next
+        Return True
     End Function
     ''' <summary>
     ''' Clears the values of all cell
@@ -1645,6 +1649,15 @@ Partial Public Class TComGrdDef
         ' FULL_EDITABLE is left out.
         If Me.GridEditMode = EGridEditMode.FULL_EDITABLE Then iToRow -= 1
         For iRow As Integer = 0 To iToRow - 1
+            If Not TypeOf Me.grdView.Rows(iRow) Is TComGrdDefRow Then
+                ' A row the user added is replaced by a TComGrdDefRow holding the same values.
+                Me.InsertRow(iRow)
+                For iClm As Integer = 0 To Me.ClmCnt - 1
+                    Me.grdView.Item(iClm, iRow).Value = Me.grdView.Item(iClm, iRow + 1).Value
+                    Me.grdView.Item(iClm, iRow).Tag = Me.grdView.Item(iClm, iRow + 1).Tag
+                Next
+                Me.RemoveRow(iRow + 1)
+            End If
             Me.IsFixData(iRow) = True
         Next
     End Sub
@@ -2518,7 +2531,7 @@ Partial Public Class TComGrdDef
             '// Nothing ReadOnly of Column.
             If .Columns(e.ColumnIndex).ReadOnly Then GoTo FUNC_EXIT
             '// Begin editing the cell
-            .BeginEdit(True)
+            If Not .BeginEdit(True) Then GoTo FUNC_EXIT
 
             ' to drop down ComboBox
             CType(.EditingControl, DataGridViewComboBoxEditingControl).DroppedDown = True
@@ -2527,7 +2540,8 @@ Partial Public Class TComGrdDef
         End With
         ' The normal path ends here, after a writable combo cell has been put into edit mode with
         ' its list dropped down, so one click opens the list. FUNC_EXIT only marks the early exits
-        ' for row headers, non-combo columns and read-only columns.
+        ' for row headers, non-combo columns, read-only columns and a cell that does not enter edit
+        ' mode.
         Return
 FUNC_EXIT:
     End Sub
