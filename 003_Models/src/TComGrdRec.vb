@@ -69,7 +69,7 @@ Partial Public Class TComGrdRec
         End Get
 
         Set(ByVal value As Object)
-            Me.grdList(v_iRow, v_iClm).Value = value
+            Me.grdList(v_iRow, v_iClm) = value
         End Set
     End Property
 
@@ -328,7 +328,7 @@ Partial Public Class TComGrdRec
         For iRow As Integer = 0 To (Me.RowCnt - 1) Step 1
             Dim mdlData2 As CBaseElm = CType(Me(iRow, 0), CBaseElm)
 
-            If (mdlData2.Equals(v_mdlData)) Then
+            If (Not IsNothing(mdlData2) AndAlso mdlData2.Equals(v_mdlData)) Then
                 Me.grdList.RemoveRow(iRow)
                 Exit For
             End If
@@ -423,8 +423,12 @@ Partial Public Class TComGrdRec
 
 
     Public Overloads Function SelectedRowDn() As Boolean
-        Me.m_oDtList.DtAcs.MoveRecs(True, Me.GetSelectedRecords())
+        If (Not Me.m_oDtList.DtAcs.MoveRecs(True, Me.GetSelectedRecords())) Then
+            Return False
+        End If
         Me.grdList.SelectedRowDn()
+
+        Return True
     End Function
 
 
@@ -638,7 +642,7 @@ Partial Public Class TComGrdRec
                     iCurClmWidth += .ClmWidth(iClm2)
                 Next
 
-                If (iCurClmWidth < .Width) Then
+                If (iCurClmWidth + 15 < .Width) Then
                     .ClmWidth(.ClmCnt - 1) = .Width() - iCurClmWidth - 15
                 End If
             End With
