@@ -294,6 +294,7 @@ Partial Public Class TComLblDef
 
         ' InitializeComponent() 呼び出しの後で初期化を追加します。
         lblLabel.AutoSize = False
+        lblLabel.Size = Size
 
     End Sub
 
