@@ -141,7 +141,10 @@ Public Class TComLstDef
          Dim oItm As ListItem = CType(m_lstItemList.Item(v_iIdx), ListItem)
 
          m_lstItemList.Remove(v_iIdx)
-         lstData.Items.Remove(oItm.Title)
+         lstData.Items.RemoveAt(v_iIdx)
+         For ii As Integer = v_iIdx To m_lstItemList.Count - 1
+            CType(m_lstItemList.Item(ii), ListItem).Idx = ii
+         Next
 
          Return oItm.Data
       End If
