@@ -57,6 +57,7 @@ Public Class TComMdlCodeEdit
         End Get
         Set(ByVal value As Boolean)
             m_bEditModeFixMode = value
+            RaiseEvent EditModeFixModeChanged(Me, value)
         End Set
     End Property
 
@@ -265,9 +266,9 @@ Public Class TComMdlCodeEdit
         ' In read-only mode the title is highlighted, which is the looked-up display title when
         ' DscnView is on. In edit mode the code text is highlighted.
         If Me.txtData.IsReadonly Then
-            Me.HighlightText(m_sHighlightTitle)
+            txtData.HighlightText(m_sHighlightTitle)
         Else
-            Me.HighlightText(m_sHighlightText)
+            txtData.HighlightText(m_sHighlightText)
         End If
     End Sub
 
@@ -666,6 +667,7 @@ Public Class TComMdlCodeEdit
                 '検索メニュー項目用のメニュー構築
                 .MenuChecked(CComMnu.EMenu.SEARCH) = False
                 .MenuEnable(MNU_VIEW_HIGHLIGHT) = True
+                .MenuEnable(CComMnu.EMenu.SEARCH) = True
 
                 If IsNothing(oElm) Then
                     .MenuVisible(MNU_VIEW_DEF) = False
@@ -680,7 +682,6 @@ Public Class TComMdlCodeEdit
                         .AddMenu(oFrmWordRes.VIEW_IN_MDLMGR, MNU_VIEW_MDLMGR)
                     End If
                 End If
-                .MenuEnable(CComMnu.EMenu.SEARCH) = False
 
                 'メニュー中の挿入メニューの取り扱い
                 If txtData.IsReadonly Then
@@ -688,7 +689,7 @@ Public Class TComMdlCodeEdit
                     .MenuEnable("Insert") = False
                 Else
                     .MenuEnable(CComMnu.EMenu.PASTE) = True
-                    .MenuVisible("Insert") = False
+                    .MenuEnable("Insert") = True
                     ' The children are rebuilt on every edit-mode right-click, then InsertMenuShow
                     ' lets listeners add items before the text is bound.
                     .RemoveUnderParent("Insert")
