@@ -134,6 +134,7 @@ Public Class TComPnlSettigsList
                 ' Detaching stops removed panels from raising ValueChanged through this list.
                 RemoveHandler l_pnlParam.ValueChanged, AddressOf pValueChanged
                 Controls.Remove(l_pnlParam)
+                l_pnlParam.Dispose()
             Next
         End With
         m_lstItem.Clear()
@@ -241,6 +242,7 @@ Public Class TComPnlSettigsList
         m_lstItem.RemoveByObj(l_pnlParam)
         RemoveHandler l_pnlParam.ValueChanged, AddressOf pValueChanged
         Controls.Remove(l_pnlParam)
+        l_pnlParam.Dispose()
     End Sub
 
     Private Function pChangeParamPanel(ByVal v_recParam As CSubParamInf) As TComPnlParamSetBase
@@ -255,6 +257,7 @@ Public Class TComPnlSettigsList
         AddHandler l_pnlConfParamNew.ValueChanged, AddressOf pValueChanged
 
         Controls.Remove(l_pnlConfParamOld)
+        l_pnlConfParamOld.Dispose()
         Controls.Add(l_pnlConfParamNew)
         Return l_pnlConfParamNew
     End Function
