@@ -146,7 +146,11 @@ Public Class TComRdoSelect
             End If
             ' Idx equals the item's position in m_lstItemList, because AddDataWithToolTip sets it
             ' to Count before adding. The getters rely on this to index the list directly.
-            Return DirectCast(m_lstItemList.Item(m_iSelectedIndex), ListItem).Data.ToString
+            Dim oData As Object = DirectCast(m_lstItemList.Item(m_iSelectedIndex), ListItem).Data
+            If IsNothing(oData) Then
+                Return ""
+            End If
+            Return oData.ToString
         End Get
         Set(ByVal v_sKey As String)
             Dim dt As ListItem = Nothing
@@ -157,7 +161,7 @@ Public Class TComRdoSelect
                     ' Matches on the string form of each item's data. The first match in insertion
                     ' order wins. An unknown key leaves the selection unchanged and raises no
                     ' event.
-                    If dw.Data.ToString.Equals(v_sKey) Then
+                    If IsNothing(dw.Data) = False AndAlso dw.Data.ToString.Equals(v_sKey) Then
                         dt = dw
                         Exit For
                     End If
@@ -197,7 +201,7 @@ Public Class TComRdoSelect
                     Else
                         ' Uses the stored object's own Equals, so a value-equal object matches as
                         ' well as the same instance.
-                        If dw.Data.Equals(v_oData) = True Then
+                        If IsNothing(dw.Data) = False AndAlso dw.Data.Equals(v_oData) = True Then
                             dt = dw
                             Exit For
                         End If
@@ -270,14 +274,14 @@ Public Class TComRdoSelect
         End If
         ' A tooltip is set only after InitToolTipMsg has supplied a ToolTip and the message is
         ' non-empty.
-        If IsNothing(m_oToolTip) = False And 0 < v_sMsg.Length Then
+        If IsNothing(m_oToolTip) = False AndAlso String.IsNullOrEmpty(v_sMsg) = False Then
             m_oToolTip.SetToolTip(rdo, v_sMsg)
         End If
         ' Wraps to a new row when the button passes the group's right edge. grpRdo sits at (0,0),
         ' so its Right equals its width. The new row starts at x=10, 5 px below the previous
         ' button.
         If m_eLayout = ELayout.Horizontal Then
-            If rdo.Right > grpRdo.Right Then
+            If rdo.Right > grpRdo.Right AndAlso IsNothing(m_rdoLastAddDt) = False Then
                 rdo.Location = New Point(10, m_rdoLastAddDt.Bottom + 5)
             End If
         End If
@@ -303,11 +307,13 @@ Public Class TComRdoSelect
             For i = 0 To .Count - 1 Step 1
                 dt = DirectCast(.Item(i), ListItem)
                 grpRdo.Controls.Remove(DirectCast(dt.Ctl, TComRdoDef))
+                DirectCast(dt.Ctl, TComRdoDef).Dispose()
                 dt.Ctl = Nothing
             Next i
         End With
         ' Resetting this makes the next added button start again at the first position.
         m_rdoLastAddDt = Nothing
+        m_iSelectedIndex = -1
         m_lstItemList.Clear()
     End Sub
     Public Overrides Sub InitToolTipMsg(v_oToolTip As ToolTip)
