@@ -88,6 +88,7 @@ Partial Public Class TComReplacerList
                 End If
             Next
         End With
+        Return -1
     End Function
 
     Public Sub SetFix()
