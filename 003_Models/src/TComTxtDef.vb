@@ -99,6 +99,7 @@ Public Class TComTxtDef
     Dim m_bWidhtResizable As Boolean = True
     Dim m_bHeightResizable As Boolean = True
     Dim m_bTextChanged As Boolean = False
+    Private Shared s_oCurTxt As TComTxtDef = Nothing
 #End Region 'Define
 
 #Region "Function"
@@ -154,10 +155,11 @@ Public Class TComTxtDef
     Private Sub TComTxtDef_Disposed( _
                 ByVal sender As Object, _
                 ByVal e As System.EventArgs) Handles Me.Disposed
-        ' The main window's current field is cleared whether or not this control was the one
+        ' The main window's current field is cleared only when this control was the one
         ' registered.
-        If Not IsNothing(CMainCtrl.MainFrm) Then
+        If Not IsNothing(CMainCtrl.MainFrm) AndAlso s_oCurTxt Is Me Then
             CMainCtrl.MainFrm.SetCurText(Nothing)
+            s_oCurTxt = Nothing
         End If
     End Sub
     Private Sub TComTxtDef_Enter( _
@@ -165,6 +167,7 @@ Public Class TComTxtDef
                 ByVal e As System.EventArgs) Handles Me.Enter
         If Not IsNothing(CMainCtrl.MainFrm) Then
             CMainCtrl.MainFrm.SetCurText(Me)
+            s_oCurTxt = Me
         End If
     End Sub
     Private Sub CtlComTxtDef_Resize(
