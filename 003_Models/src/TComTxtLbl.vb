@@ -87,15 +87,15 @@ Public Class TComTxtLbl
                   Select Case sAttrName
                      Case "size"
                         ' size must be an integer string; any other value throws FormatException.
-                        oCurFont = New System.Drawing.Font(oCurFont.Name, Integer.Parse(oAttr.InnerText), oCurFont.Style)
+                        oCurFont = pSwapFont(oCurFont, New System.Drawing.Font(oCurFont.Name, Integer.Parse(oAttr.InnerText), oCurFont.Style))
                      Case "color"
                         .SelectionColor = Color.FromName(oAttr.InnerText)
                      Case "style"
                         Select Case oAttr.InnerText.ToLower
                            Case "bold"
-                              oCurFont = New System.Drawing.Font(oCurFont.Name, oCurFont.Size, Drawing.FontStyle.Bold)
+                              oCurFont = pSwapFont(oCurFont, New System.Drawing.Font(oCurFont.Name, oCurFont.Size, Drawing.FontStyle.Bold))
                            Case "italic"
-                              oCurFont = New System.Drawing.Font(oCurFont.Name, oCurFont.Size, Drawing.FontStyle.Italic)
+                              oCurFont = pSwapFont(oCurFont, New System.Drawing.Font(oCurFont.Name, oCurFont.Size, Drawing.FontStyle.Italic))
                         End Select
                   End Select
                Next
@@ -113,6 +113,13 @@ Public Class TComTxtLbl
          End With
       End If
    End Sub
+
+   Private Function pSwapFont(ByVal v_oOld As Font, ByVal v_oNew As Font) As Font
+      If Not v_oOld Is Me.txtData.Font Then
+         v_oOld.Dispose()
+      End If
+      Return v_oNew
+   End Function
 
    Private Sub TComTxtLbl_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
       Me.txtData.Size = Me.ClientRectangle.Size
