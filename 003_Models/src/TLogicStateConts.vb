@@ -372,6 +372,7 @@ Partial Public Class TLogicStateConts
 #End Region
 #Region "備考"
     Private Sub pViewItemEditFormMemo(ByVal v_recPos As Mdl.Pos.CFigure)
+        RemoveHandler m_oParentCtrl.SubFormUpdated, AddressOf pMemoFormUpdated
         AddHandler m_oParentCtrl.SubFormUpdated, AddressOf pMemoFormUpdated
         Me.pnlBoxView.SelectItem(Nothing)
         m_oParentCtrl.ViewSubForm(New FrmLogicExpMemo, v_recPos, Nothing)
@@ -1667,23 +1668,22 @@ Partial Public Class TLogicStateConts
 
     ''' <summary>
     ''' Undo info is taken before the item enters the model. The list it joins is chosen by
-    ''' EditMode, not by the item's kind, so in Fix or Move mode nothing is added here.
+    ''' the item's kind, whatever the EditMode.
     ''' </summary>
     Private Sub pAddWithUndoInfo(ByVal v_recPos As Mdl.Pos.CFigure)
         pSetUndoMoveInfo(CStr(EUndoId.ADD), v_recPos)
 
         With v_recPos
-            Select Case EditMode
-                Case EChartEditMode.State, EChartEditMode.Start
-                    pAddState(v_recPos)
+            If TypeOf v_recPos Is Mdl.CSubChrtMemoInf Then
+                pAddMemo(v_recPos)
 
-                Case EChartEditMode.Memo
-                    pAddMemo(v_recPos)
+            ElseIf .PosKind = Mdl.Pos.CFigure.EPosKind.AREA Then
+                pAddState(v_recPos)
 
-                Case EChartEditMode.Trans
-                    pAddTrans(v_recPos)
+            Else
+                pAddTrans(v_recPos)
 
-            End Select
+            End If
         End With
     End Sub
 
