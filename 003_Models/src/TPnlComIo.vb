@@ -89,6 +89,9 @@ Public Class TPnlComIo : Inherits TComCtrlDef
     '-------------------------------------------------------------------------
     Public Overloads Sub SetDt(ByVal v_oUsedDt As CUsedDt)
         ' Every later DtChanged reloads both grids from this object.
+        If Not IsNothing(m_oUsedDt) Then
+            RemoveHandler m_oUsedDt.DtChanged, AddressOf pTriggerRecUpdatePrc
+        End If
         m_oUsedDt = v_oUsedDt
 
         'handle
@@ -241,7 +244,8 @@ Public Class TPnlComIo : Inherits TComCtrlDef
         Dim recDt As CDtBase = v_recData
         If grdIn.RecExists(recDt) Then
             grdIn.SetData(recDt)
-        ElseIf grdOut.RecExists(recDt) Then
+        End If
+        If grdOut.RecExists(recDt) Then
             grdOut.SetData(recDt)
         End If
     End Sub
