@@ -272,9 +272,9 @@ Public Class CCommon
 
             Dim l_iTabIdx As Integer = l_sLine.IndexOf(vbTab)
             While l_iTabIdx >= 0
-                ' Tab stops follow TAB_CNT. Example: "a", tab, "b" with 4 becomes "a", three
+                ' Tab stops follow v_iTabCnt. Example: "a", tab, "b" with 4 becomes "a", three
                 ' spaces, "b".
-                Dim l_sBlanc As String = MakeTabBlanc(l_iTabIdx, TAB_CNT)
+                Dim l_sBlanc As String = MakeTabBlanc(l_iTabIdx, v_iTabCnt)
                 l_sLine = CSrchRep.ReplaceByIdx(l_sLine, l_iTabIdx, l_iTabIdx, l_sBlanc)
                 ' The search restarts on the updated line, so each later tab's column already
                 ' counts the spaces inserted for earlier ones.
