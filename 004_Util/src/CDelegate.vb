@@ -215,7 +215,7 @@ Public Class CValSelection
                 With oItem
                     ' This uses the stored value's Equals, so boxed numbers must match in type as
                     ' well as value. An Integer 1 does not match a Long 1.
-                    If .Val.Equals(v_oVal) = True Then Return oItem
+                    If Object.Equals(.Val, v_oVal) = True Then Return oItem
                 End With
             Next
         End With
