@@ -278,9 +278,9 @@ Public Class CEval
                 Case OperatorElm.EKind.LOGIC_AND    '&&なら
                     ' For && and ||, true is exactly the string "1" and any other value counts as
                     ' false.
-                    If vRes1 = "1" And v_sRes2 = "1" Then sRslt = "1"           '真
+                    If vRes1 = "1" And vRes2 = "1" Then sRslt = "1"           '真
                 Case OperatorElm.EKind.LOGIC_OR
-                    If vRes1 = "1" Or v_sRes2 = "1" Then sRslt = "1"           '真
+                    If vRes1 = "1" Or vRes2 = "1" Then sRslt = "1"           '真
                 Case OperatorElm.EKind.EQUAL
                     ' == compares text, not numbers, so "1" and "1.0" are not equal.
                     If vRes1 = vRes2 Then sRslt = "1"                  '真
@@ -473,7 +473,7 @@ Public Class CEval
             ElseIf OperatorElm.IsLogicOperator(vChar) Then  '論理型演算子なら
                 sOprtr = vChar
 
-                If i < v_sFormula.Length Then
+                If i + 1 < v_sFormula.Length Then
                     ' The second character is consumed by i += 1, so both characters form one
                     ' operator.
                     If OperatorElm.IsLogicOperator(v_sFormula(i + 1)) Then  '==, >=, <=, &&, || 直前の文字と合わせた2文字で演算判断。
