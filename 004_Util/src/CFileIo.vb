@@ -146,8 +146,9 @@ Public Class CFileIo
     End Function
     Public Function DelFileWithChk(ByVal v_sPath As String) As Boolean
         If FileExists(v_sPath) Then
-            DelFile(v_sPath)
+            Return DelFile(v_sPath)
         End If
+        Return False
     End Function
     'ディレクトリ削除
     Public Function DelDir(ByVal v_sPath As String) As Boolean
