@@ -140,13 +140,21 @@ Public Class CList
     '指定index位置のアイテムを交換
     Public Sub ExchangeDt(ByVal v_iTargetIdx As Integer, ByVal v_oItem As Object, Optional ByVal v_sKey As String = Nothing)
         Remove(v_iTargetIdx)
-        InsertTo(v_iTargetIdx, v_oItem, v_sKey)
+        If v_iTargetIdx = Count Then
+            Add(v_oItem, v_sKey)
+        Else
+            InsertTo(v_iTargetIdx, v_oItem, v_sKey)
+        End If
     End Sub
     '指定オブジェクトのデータを交換
     Public Sub ExchangeDtByObj(ByVal v_oItemFr As Object, ByVal v_oItemTo As Object, Optional ByVal v_sKey As String = Nothing)
         Dim l_iTargetIdx As Integer = GetIdxByObj(v_oItemFr)
         Remove(l_iTargetIdx)
-        InsertTo(l_iTargetIdx, v_oItemTo, v_sKey)
+        If l_iTargetIdx = Count Then
+            Add(v_oItemTo, v_sKey)
+        Else
+            InsertTo(l_iTargetIdx, v_oItemTo, v_sKey)
+        End If
     End Sub
 
     '以降
@@ -182,19 +190,31 @@ Public Class CList
         Dim l_iIdx2 As Integer = v_iIdx2 + 1
         Dim l_oNode1 As CKeyNode = CType(m_col(l_iIdx1), CKeyNode)
         Dim l_oNode2 As CKeyNode = CType(m_col(l_iIdx2), CKeyNode)
-        ' Key and Data are exchanged between the two nodes in place. The node objects stay where
-        ' they are in m_col, under the keys they were added with.
+        ' Key and Data are exchanged between the two nodes in place. The nodes are then re-added
+        ' at their positions so that the keys in m_col follow the exchanged keys.
         Dim l_oNodeTmp As CKeyNode = New CKeyNode(l_oNode1.Key, l_oNode1.Data)
         l_oNode1.Key = l_oNode2.Key
         l_oNode1.Data = l_oNode2.Data
         l_oNode2.Key = l_oNodeTmp.Key
         l_oNode2.Data = l_oNodeTmp.Data
+        If l_iIdx1 <> l_iIdx2 Then
+            m_col.Remove(Math.Max(l_iIdx1, l_iIdx2))
+            m_col.Remove(Math.Min(l_iIdx1, l_iIdx2))
+            If l_iIdx1 < l_iIdx2 Then
+                pInsertByIdx(l_oNode1, v_iIdx1)
+                pInsertByIdx(l_oNode2, v_iIdx2)
+            Else
+                pInsertByIdx(l_oNode2, v_iIdx2)
+                pInsertByIdx(l_oNode1, v_iIdx1)
+            End If
+        End If
     End Sub
 
     '次に移動
     Public Sub MoveItemNext(ByVal v_sKey As String)
         ' The position is read before the removal shifts the items after it.
         Dim l_iIdx1 As Integer = GetIdx(v_sKey)
+        If l_iIdx1 = Count - 1 Then Return
         Dim l_oNode1 As CKeyNode = CType(m_col(v_sKey), CKeyNode)
 
         m_col.Remove(v_sKey)
@@ -203,6 +223,7 @@ Public Class CList
     '前に移動
     Public Sub MoveItemPrev(ByVal v_sKey As String)
         Dim l_iIdx1 As Integer = GetIdx(v_sKey)
+        If l_iIdx1 = 0 Then Return
         Dim l_oNode1 As CKeyNode = CType(m_col(v_sKey), CKeyNode)
 
         m_col.Remove(v_sKey)
@@ -226,7 +247,11 @@ Public Class CList
 
     'Index指定で値の挿入
     Private Sub pInsertByIdx(ByVal v_oNode As CKeyNode, ByVal v_iIdx As Integer)
-        m_col.Add(v_oNode, v_oNode.Key, v_iIdx + 1)
+        If v_iIdx = m_col.Count Then
+            m_col.Add(v_oNode, v_oNode.Key)
+        Else
+            m_col.Add(v_oNode, v_oNode.Key, v_iIdx + 1)
+        End If
     End Sub
 
     '削除
@@ -263,7 +288,7 @@ Public Class CList
     End Function
     Public Sub RemoveByObj(ByVal v_oObj As Object)
         For index As Integer = 0 To Count - 1
-            If Item(index).Equals(v_oObj) Then
+            If Object.Equals(Item(index), v_oObj) Then
                 ' Only the first match is removed. The loop stops at once because the removal
                 ' shifts the later indexes.
                 Remove(index)
@@ -300,7 +325,7 @@ Public Class CList
     End Function
     Public Function ContainsByObj(ByVal v_oObj As Object) As Boolean
         For index As Integer = 0 To Count - 1
-            If Item(index).Equals(v_oObj) Then
+            If Object.Equals(Item(index), v_oObj) Then
                 Return True
             End If
         Next
@@ -368,7 +393,7 @@ Public Class CList
         With m_col
             For I As Integer = 1 To .Count
                 Dim l_oNode As CKeyNode = CType(m_col(I), CKeyNode)
-                If (l_oNode.Key = v_sKey) Then
+                If (String.Compare(l_oNode.Key & "", v_sKey & "", StringComparison.OrdinalIgnoreCase) = 0) Then
                     Return I - 1
                 End If
             Next
