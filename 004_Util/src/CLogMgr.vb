@@ -84,7 +84,7 @@ Public Class CLogMgr
 
             Dim l_sErrorMessage As String = v_sMsg & vbNewLine & v_oExcption.Message & vbNewLine & v_oExcption.StackTrace
 
-            pDmpData("FATAL", v_oObj.GetType().ToString(), v_sMsg)
+            pDmpData("FATAL", v_oObj.GetType().ToString(), l_sErrorMessage)
         End Sub
         Public Sub DmpErr(ByVal v_oExcption As Exception, ByVal v_sMsg As String, ByVal v_oObj As Object)
             If (m_eLogLevel < CLogMgr.ELogLevel.L2_TO_ERROR) Then
@@ -93,7 +93,7 @@ Public Class CLogMgr
 
             Dim l_sErrorMessage As String = v_sMsg & vbNewLine & v_oExcption.Message & vbNewLine & v_oExcption.StackTrace
 
-            pDmpData("ERROR", v_oObj.GetType().ToString(), v_sMsg)
+            pDmpData("ERROR", v_oObj.GetType().ToString(), l_sErrorMessage)
         End Sub
         Public Sub DmpWarn(ByVal v_sMsg As String, ByVal v_oObj As Object)
             If (m_eLogLevel < CLogMgr.ELogLevel.L3_TO_WARN) Then
