@@ -76,7 +76,9 @@ Public Class CMnu
         ' Assigning to the WithEvents field moves the Handles subscription to the new strip, so
         ' Closed keeps firing. The new strip starts with no items, which keeps it in step with the
         ' cleared registry.
+        Dim mnuOld As ContextMenuStrip = m_mnuContext
         m_mnuContext = New ContextMenuStrip
+        mnuOld.Dispose()
     End Sub
 #End Region
 
