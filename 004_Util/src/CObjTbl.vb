@@ -109,10 +109,10 @@ Public Class CObjTbl
 
         ' Rows are scanned in order, then the columns within each row, so the first equal cell in
         ' row order wins. v_oItem must not be Nothing, since Equals is called on it.
-        For iRowIdx = 0 To m_lstRow.Count
+        For iRowIdx = 0 To m_lstRow.Count - 1
             objRowList = m_lstRow(iRowIdx)
 
-            For iClmIdx = 0 To objRowList.Count
+            For iClmIdx = 0 To objRowList.Count - 1
                 objClmItem = objRowList(iClmIdx)
                 If v_oItem.Equals(objClmItem) Then
                     Return New CCellPos(iRowIdx, iClmIdx)
