@@ -228,8 +228,8 @@ Public Class CSrchRep
 
             iNextPos = iIndexFr + v_sBefNm.Length - 1
             sRepStr = ReplaceByIdx(sRepStr, iIndexFr, iNextPos, sAftNm)
-            ' The search resumes at the last character of the inserted text.
-            iNextPos = iIndexFr + sAftNm.Length - 1
+            ' The search resumes just after the inserted text.
+            iNextPos = iIndexFr + sAftNm.Length
         End While
 
         Return sRepStr
@@ -325,6 +325,9 @@ Public Class CSrchRep
             End If
 
             iFncEndStartPos = SearchFramStartRev(v_sCode, iFncNmEndPos - 1)
+            If (iFncEndStartPos <= 0) Then
+                Return (False)
+            End If
             iFncNmEndPos = SearchWordEndIdx(v_sCode, iFncEndStartPos - 1, True, True)
         End While
 
@@ -394,7 +397,7 @@ Public Class CSrchRep
                         End If
                     End If
 
-                    iKsPos += 1
+                    iKsPos += sWordArr(iLoopCnt).Length
                 Next
 
                 If bSucsess Then
@@ -422,7 +425,8 @@ Public Class CSrchRep
                                                 ByVal v_iIndex As Integer, _
                                                 ByVal v_bRev As Boolean) As Integer
         ' The search regex is the word plus a required non-word character on each side. A side is
-        ' left open when the word sits at that edge of the searched text. When the leading
+        ' left open when the word sits at that edge of the searched text, except that a forward
+        ' search then accepts only the end of the text after the word. When the leading
         ' character is part of the match, the result is the match index + 1. Example: "ab" in
         ' "x=ab;" from 0 matches "=ab;" at 1 and returns 2.
         If v_sCode.Length = 0 Then
@@ -460,6 +464,8 @@ Public Class CSrchRep
             ' 終端にない場合は正規表現の最後に追加する
             If Not v_sCode.EndsWith(v_sWord) Then
                 sRegStr += sNotChar
+            Else
+                sRegStr += "(?:" & sNotChar & "|\z)"
             End If
         Else
             ' (検索開始位置を)後半にない場合は正規表現の最後に追加する
@@ -709,6 +715,11 @@ Public Class CSrchRep
         ' 関数の()がない場合はEXIT
         If (r_iIdxArgFr < 0) Then
             Return (False)
+        End If
+
+        ' Only blanks may stand between the name and its "("; otherwise the next occurrence is tried.
+        If SearchNotChar(srWork, r_iIdxFr + v_sFncNm.Length, " \t\r\n") <> r_iIdxArgFr Then
+            Return GetFuncFramePos(srWork, v_sFncNm, r_iIdxFr + 1, r_iIdxFr, r_iIdxArgFr, r_iIdxTo)
         End If
 
         ' 関数の()の対応する)を取得
@@ -1034,6 +1045,10 @@ Public Class CSrchRep
             m_iStartIdx = SearchWordOnCCode(v_sCode, v_sFuncNm, v_iStartIdx, False)
             If m_iStartIdx < 0 Then
                 Return -1
+            End If
+            ' Only blanks may stand between the name and its "("; otherwise the next occurrence is tried.
+            If SearchNotChar(v_sCode, m_iStartIdx + v_sFuncNm.Length, " \t\r\n") <> v_sCode.IndexOf("(", m_iStartIdx) Then
+                Return MakeFuncInfo(v_sCode, v_sFuncNm, m_iStartIdx + 1)
             End If
 
             ' 関数の終端を検索
