@@ -289,7 +289,7 @@ Public Class CXlsSheet
         Dim pvarCell As Object
 
         pvarCell = pCell(v_oPos.Row, v_oPos.Clm)
-        pvarCell.ColorIndex = v_eColorIdx
+        pvarCell.Interior.ColorIndex = v_eColorIdx
         CXls.ReleaseObj(pvarCell)
     End Sub
     '********************************************************************************
@@ -561,10 +561,10 @@ Public Class CXlsSheet
     Public Sub MergeCellsReleased(ByVal v_sStartRow As Single, ByVal v_sStartClm As Single,
                                   ByVal v_sCountRow As Single, ByVal v_sCountClm As Single)
 
-        ' The end cell is start plus count, not start plus count minus one, so start row 3 with
-        ' count 2 unmerges rows 3 to 5. CInt rounds the Single arguments half to even, so 2.5
+        ' The end cell is start plus count minus one, so start row 3 with
+        ' count 2 unmerges rows 3 to 4. CInt rounds the Single arguments half to even, so 2.5
         ' becomes 2.
-        pSetRange(CInt(v_sStartRow), CInt(v_sStartClm), CInt(v_sStartRow + v_sCountRow), CInt(v_sStartClm + v_sCountClm))
+        pSetRange(CInt(v_sStartRow), CInt(v_sStartClm), CInt(v_sStartRow + v_sCountRow - 1), CInt(v_sStartClm + v_sCountClm - 1))
         m_shtRange.MergeCells = False
         pReleaseRange()
     End Sub
@@ -626,7 +626,7 @@ Public Class CXlsSheet
                 Exit For
             End If
         Next
-        If v_iMinClm = 0 Then
+        If v_iMinClm < 1 Then
             Return -1
         Else
             ' The fine pass walks the window one column at a time and returns the column just
@@ -658,7 +658,7 @@ Public Class CXlsSheet
                 Exit For
             End If
         Next
-        If v_iMinRow = 0 Then
+        If v_iMinRow < 1 Then
             Return -1
         Else
             ' Example: probe 301 is the first with Top past Y, so rows 201 to 301 are checked and
@@ -718,7 +718,9 @@ Public Class CXlsSheet
 
         ' Endpoints are in points from the sheet's top-left corner. pItems reads the Shapes
         ' collection afresh on each access.
-        v_objArrow = pItems.AddLine(v_pnfPosFr.X, v_pnfPosFr.Y, v_pnfPosTo.X, v_pnfPosTo.Y)
+        Dim v_objItems As Object = pItems
+        v_objArrow = v_objItems.AddLine(v_pnfPosFr.X, v_pnfPosFr.Y, v_pnfPosTo.X, v_pnfPosTo.Y)
+        CXls.ReleaseObj(v_objItems)
         With v_objArrow.Line
             ' RGB takes the Office order red + green×256 + blue×65536, so &HFF is pure red and
             ' &HFF0000 is pure blue.
@@ -750,8 +752,10 @@ Public Class CXlsSheet
 
         ' Position and size are in points. Each kind starts from Excel's default fill and border,
         ' and only the properties listed for that kind are changed.
-        v_objTextBox = pItems.AddTextbox(TextOrientation.TXT_HORIZONTAL,
+        Dim v_objItems As Object = pItems
+        v_objTextBox = v_objItems.AddTextbox(TextOrientation.TXT_HORIZONTAL,
                                             v_rcfArea.X, v_rcfArea.Y, v_rcfArea.Width, v_rcfArea.Height)
+        CXls.ReleaseObj(v_objItems)
 
         v_objMsg = v_objTextBox.TextFrame.Characters
         v_objMsg.Text = v_sMsg
@@ -836,8 +840,10 @@ Public Class CXlsSheet
 
         Dim v_objRect As Object
 
-        v_objRect = pItems.AddShape(MsoAutoShapeType.ST_RECTANGLE,
+        Dim v_objItems As Object = pItems
+        v_objRect = v_objItems.AddShape(MsoAutoShapeType.ST_RECTANGLE,
                                          v_rcfArea.X, v_rcfArea.Y, v_rcfArea.Width, v_rcfArea.Height)
+        CXls.ReleaseObj(v_objItems)
 
         With v_objRect
             ' Hiding the fill leaves only the outline. The line weight is in points.
