@@ -112,8 +112,9 @@ Public Class CXml
             '例外発生 → データ無し
             m_ndRoot = New NodeTree()
         End Try
-        ' m_ndRoot is Nothing when the builder returned Nothing: after a failed AddChild or, in
-        ' the old format, an unreadable nodekind. The Catch covers only exceptions.
+        ' The builder returns Nothing after a failed AddChild or, in the old format, an
+        ' unreadable nodekind. The Catch covers only exceptions, so that case is handled here.
+        If m_ndRoot Is Nothing Then m_ndRoot = New NodeTree()
         Return m_ndRoot
     End Function
 
@@ -150,7 +151,7 @@ Public Class CXml
     '''=========================================================
     Public Function StoreDataAs(ByVal v_sXmlPath As String) As Boolean
         Dim oBuff As New CStrBuff
-        Dim oXmlOut As System.Xml.XmlTextWriter
+        Dim oXmlOut As System.Xml.XmlTextWriter = Nothing
 
         ' xmlDocを 内部フォーマットからxml形式に変換
         m_ndRoot.MakeXmlTab(oBuff)
@@ -174,6 +175,12 @@ Public Class CXml
             End With
             oXmlOut = Nothing
         Catch e As Exception
+            If oXmlOut IsNot Nothing Then
+                Try
+                    oXmlOut.Close()
+                Catch
+                End Try
+            End If
             Return False
         End Try
 
@@ -535,6 +542,7 @@ Public Class CXml
         ''' <remarks></remarks>
         '''=========================================================
         Public Overrides Sub AddChild(ByVal v_ndNode As Node)
+            If m_sDataNm.Length = 0 AndAlso v_ndNode IsNot Nothing Then m_sDataNm = v_ndNode.Nm
             Me.m_lstChildNodes.Add(v_ndNode, Nothing)
         End Sub
 
@@ -617,9 +625,10 @@ Public Class CXml
         Public Sub New(ByVal v_sNm As String)
             m_eNodeKind = Node.Kind.List
             m_sNm = v_sNm
-            ' The new-format loader builds arrays with this constructor, so their DataNm is empty.
-            ' Items later added through AddData, AddGroup or AddArray take DataNm as their element
-            ' name, so they get an empty name and MakeXmlTab skips them when saving.
+            ' The new-format loader builds arrays with this constructor; AddChild then takes DataNm
+            ' from the first loaded item. An array with no items keeps an empty DataNm, so items
+            ' later added through AddData, AddGroup or AddArray get an empty name and MakeXmlTab
+            ' skips them when saving.
             m_sDataNm = ""
             m_eDtKind = AryDtKind.DataAry
         End Sub
@@ -1286,7 +1295,8 @@ Public Class CXml
             Dim xmlAtr As Xml.XmlAttribute
 
             ' XmlAttrList is set only by the loaders. For a node built in code it is Nothing and
-            ' this call throws. Attributes added with AddAttr are not seen here.
+            ' "" is returned. Attributes added with AddAttr are not seen here.
+            If m_xmlAttrList Is Nothing Then Return ""
             xmlAtr = CType(m_xmlAttrList.GetNamedItem(v_sNm), Xml.XmlAttribute)
             If IsNothing(xmlAtr) Then
                 GetAttr = ""
@@ -1386,9 +1396,9 @@ Public Class CXml
         ''' <returns>Xmlフォーマット文字列</returns>
         '''=========================================================
         Protected Function pGetAttrFmt(ByVal v_sNm As String, ByVal v_sVal As String) As String
-            ' Neither name nor value is escaped. AddAttr("id", "3") gives ' id = "3" ', so the tag
+            ' The name is not escaped; the value is. AddAttr("id", "3") gives ' id = "3" ', so the tag
             ' reads <Item id = "3" >; spaces around '=' are valid XML.
-            Return " " & v_sNm & " = """ & v_sVal & """ "
+            Return " " & v_sNm & " = """ & If(v_sVal Is Nothing, "", ReplaceXmlSp(v_sVal)) & """ "
         End Function
 
         '''=========================================================
