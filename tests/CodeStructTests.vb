@@ -53,4 +53,10 @@ Public Class CodeStructTests
         Assert.DoesNotContain("case default", sOut)
     End Sub
 
+    <Fact>
+    Public Sub MakeElm_KeepsPreIncrements()
+        Assert.Contains("y = 2;", CMakeFragment.MakeElm("++i;" & vbCrLf & "y = 2;" & vbCrLf).GetCode())
+        Assert.Contains("for (i = 0 ; ++j < n ; i++)", CMakeFragment.MakeElm("for (i = 0; ++j < n; i++) {" & vbCrLf & "x = 1;" & vbCrLf & "}" & vbCrLf).GetCode())
+    End Sub
+
 End Class

@@ -86,4 +86,18 @@ Partial Public Class EditTests
         Assert.Matches("case BEHAVIOR_ELM_\d+_STATE_0:[^:]*if \( a > 0 \) \{\s*\w+ = BEHAVIOR_ELM_\d+_STATE_2;",
                        CType(CompNode().Nodes(0).Tag, CBehavior).ElementLogic.MakeCode())
     End Sub
+
+    ''' <summary> A state's menu adds a state and a transition to it, whatever the chart's edit mode. </summary>
+    <Fact>
+    Public Sub StateChart_StateMenu_AddsStateWithTransition()
+        Dim ctlField As Control = Nothing
+        Dim oFrame As Object = OpenStateChart(False, ctlField)
+        Dim oChart As Object = Fld(oFrame, "pnlChart")
+        Dim oState As CLogicState = CType(Fld(oChart, "pDataInfo"), CLogicState)
+        Fld(oFrame, "rdoEditModeSelect").SelectedData = TLogicStateConts.EChartEditMode.State
+        Menu(CType(Fld(oChart, "m_mnuState"), Util.CMnu), CStr(TLogicStateConts.EStateAddDir.TO_RIGHT), oState.StatePosList.GetElm(1))
+        WithDialogs(Sub() oFrame.ParentForm.Close(), DialogResult.Yes)
+        Assert.Matches("case BEHAVIOR_ELM_\d+_STATE_0:[^:]*\w+ = BEHAVIOR_ELM_\d+_STATE_2;",
+                       CType(CompNode().Nodes(0).Tag, CBehavior).ElementLogic.MakeCode())
+    End Sub
 End Class
