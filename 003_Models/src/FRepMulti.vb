@@ -35,7 +35,7 @@ Public Class FRepMulti
         Dim oList As New CListStr
         Dim sSearch, sReplace As String
         With grdRepList
-            ' Stops one row short of RowCnt, so the last grid row is never collected.
+            ' RowCnt counts the grid's new row, so stopping one short collects every entered row.
             For iIdx As Integer = 0 To .RowCnt - 1 - 1
                 sSearch = .CellStr(iIdx, 0)
                 sReplace = .CellStr(iIdx, 1)
