@@ -1,7 +1,8 @@
 Imports BoxView
 
 ''' <summary>
-''' BoxView's linking of an arrow end to a box (CElmMgr overlap check through CElmBox.LinkArrows).
+''' BoxView's linking of an arrow end to a box (CElmMgr overlap check through CElmBox.LinkArrows),
+''' and a table filled row by row.
 ''' </summary>
 Public Class BoxViewTests
 
@@ -23,6 +24,18 @@ Public Class BoxViewTests
             blk.Rect = New Rectangle(300, 300, 80, 40)
             fld.OverlapChk(blk)
             Assert.Equal(0, blk.LinkArrows(TField.EArrowLinkEdge.EndOfArrow).Count)
+        End Using
+    End Sub
+
+    ''' <summary> A table filled by InitTbl and SetRow, with one cell aligned, draws. </summary>
+    <Fact>
+    Public Sub CElmTable_FilledByInitTblAndSetRow_Draws()
+        Dim tbl As New CElmTable
+        tbl.InitTbl(2, 2)
+        tbl.SetRow(0, {"a", "b"})
+        tbl.SetAlign(1, 1, CElmTable.ETextAlign.MIDDLE_CENTER)
+        Using bmp As New Bitmap(300, 200), g As Graphics = Graphics.FromImage(bmp)
+            tbl.DrawUpdate(g)
         End Using
     End Sub
 

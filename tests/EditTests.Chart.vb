@@ -3,7 +3,7 @@ Imports Models.Logics.Exp
 Imports Models.Mdl.Behavior
 Imports System.Reflection
 
-''' <summary> A behavior's logic chart: deleting blocks, and the case block's cells. </summary>
+''' <summary> A behavior's logic chart: deleting and moving blocks, and the case block's cells and rows. </summary>
 Partial Public Class EditTests
 
     ''' <summary>
@@ -90,6 +90,57 @@ Partial Public Class EditTests
         WithDialogs(Sub() MenuPath(CMainMnuRes.Inst.GEN, CMainMnuRes.Inst.GEN_SRC_CODE).PerformClick())
         Assert.Matches("switch \( m \) \{\s*case 1:\s*a = 1;\s*break;\s*case 2:\s*a = 2;\s*break;\s*default:\s*break;\s*\}",
                        IO.File.ReadAllText(CMainCtrl.CurPrj.GenDirPathAbs & "/Node/Component.c"))
+    End Sub
+
+    ''' <summary>
+    ''' Up to top on a case block's third row puts it first and moves the rows above it down one,
+    ''' in the table and in the generated switch.
+    ''' </summary>
+    <Fact>
+    Public Sub CaseBlock_RowUpToTop_ShiftsTheRowsAbove()
+        NewPrj()
+        Dim oChart As TLogicElementConts = Nothing
+        OpenBehavior(0, oChart)
+        BlockMenu(oChart, Blk(oChart, 0), TLogicElementConts.EElmMenu.G_CASE)
+        Dim pnl As Control = EditBlock(oChart, Blk(oChart, 0))
+        Dim oExp As Object = Fld(pnl, "m_pnlLogicExpPanel")
+        Dim tbl As Object = Fld(oExp, "pnlCtlTbl")
+        Dim mnuRow As Util.CMnu = CType(Fld(oExp, "m_oRowMenu"), Util.CMnu)
+        Menu(mnuRow, CStr(CInt(CComMnu.EMenu.ADD)), 1)
+        TypeInCell(tbl.ClmHeader(0), "m" & vbCr)
+        For i As Integer = 0 To 2
+            TypeInCell(tbl(i, 0), CStr(i + 1) & vbCr)
+            TypeCode(Codes(pnl)(i), "a = " & CStr(i + 1) & ";")
+        Next
+
+        Menu(mnuRow, CStr(CInt(CComMnu.EMenu.UP_TO_TOP)), 2)
+        Assert.Equal({"3", "1", "2"}, Enumerable.Range(0, 3).Select(Function(i) CType(Fld(tbl(i, 0), "lblLabel"), Control).Text))
+        Dim btn As Control = CType(Fld(Fld(pnl, "btnClose"), "btnBase"), Control)
+        WithDialogs(Sub()
+                        WndMsg(btn, &H201, 1)
+                        WndMsg(btn, &H202, 0)
+                    End Sub)
+        Assert.Matches("case 3:\s*a = 3;\s*break;\s*case 1:\s*a = 1;\s*break;\s*case 2:\s*a = 2;", Logic(oChart).MakeCode())
+    End Sub
+
+    ''' <summary>
+    ''' Two blocks taken in a rubber band and dragged together in Move mode: both blocks' records
+    ''' take the new places.
+    ''' </summary>
+    <Fact>
+    Public Sub ChartGroupDrag_MovesEveryBlockRecord()
+        NewPrj()
+        Dim oChart As TLogicElementConts = Nothing
+        OpenBehavior(0, oChart)
+        AddBlock(oChart, CMnuElementPnl.EMenu.CODE, New Point(150, 120))
+        Menu(CType(Fld(oChart, "m_mnuPanel"), Util.CMnu), CStr(CInt(CMnuElementPnl.EMenu.MODE_MOVE)))
+        Dim ptA0 As Point = Blk(oChart, 0).Area.Location
+        Dim ptA1 As Point = Blk(oChart, 1).Area.Location
+
+        Drag(Field(oChart), New Point(3, 3), New Point(400, 250))
+        Drag(Field(oChart), ptA1 + New Size(20, 10), ptA1 + New Size(70, 50))
+        Assert.Equal(ptA0 + New Size(50, 40), Blk(oChart, 0).Area.Location)
+        Assert.Equal(ptA1 + New Size(50, 40), Blk(oChart, 1).Area.Location)
     End Sub
 
 End Class

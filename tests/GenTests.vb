@@ -83,9 +83,13 @@ Public Class GenTests
         Assert.Contains("void Step(int a) { if ( a > 0 ) { g_iCnt = 1; } else { g_iCnt = 2; } while ( g_iCnt < 10 ) { g_iCnt++; } }", sC)
         Assert.Contains("extern void Step(int a);", File.ReadAllText(pPath(infPrj.GenDirPathAbs, "ctl.h")))
 
+        ' In Java the component is a class, and its namespace the package line that opens the file.
         infPrj.GenLang = CComEnumValue.EGenLang.JAVA
+        CType(m_behStep.ParentNode, CComponent).NameSpace_ = "ns1"
         pClickMenu(CMainMnuRes.Inst.GEN_SRC_CODE)
-        Assert.Contains("void Step(int a)", File.ReadAllText(pPath(infPrj.GenDirPathAbs, "ctl.java")))
+        Dim sJava As String = File.ReadAllText(pPath(infPrj.GenDirPathAbs, "ctl.java"))
+        Assert.Contains("void Step(int a)", sJava)
+        Assert.Matches("^package ns1;\s*import <stdio.h>;\s*class ctl\s*\{", sJava)
 
         ' A file that can't be written gives the failure message.
         File.Delete(pPath(infPrj.GenDirPathAbs, "ctl.java"))

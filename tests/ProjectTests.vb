@@ -264,22 +264,34 @@ Public Class ProjectTests
     End Sub
 
     ''' <summary>
-    ''' LoadConf takes the folder and file name from where the file lies; a file without PRJ_NM
-    ''' is refused.
+    ''' LoadConf takes the folder and file name from where the file lies, and the document, memo
+    ''' and shared-project settings that StoreConf wrote; a file without PRJ_NM is refused. The
+    ''' default model loads and says so.
     ''' </summary>
     <Fact>
-    Public Sub LoadConf_TakesRealLocation_MissingNameFails()
+    Public Sub LoadConf_TakesRealLocationAndStoredSettings_MissingNameFails()
         MainForm()
         Dim sDir As String = TempDir()
         Dim infPrj As New CPrjInfo()
         infPrj.ResetInfo(sDir & "/a.mprj", True)
+        infPrj.DocPath = "doc"
+        infPrj.GenDocForFixPath = True
+        infPrj.OutputMemoOfLogic = True
+        infPrj.IsSharedPrj = True
+        infPrj.SharedPrjPath = sDir & "/s.mprj"
+        infPrj.LocalEditorNm = "me"
+        infPrj.UpdateTime = "t1"
         infPrj.StoreConf()
+        Assert.True(infPrj.LoadDefMdl())
         IO.Directory.CreateDirectory(sDir & "/moved")
         IO.File.Copy(sDir & "/a.mprj", sDir & "/moved/z.mprj")
 
         Dim infLoad As New CPrjInfo()
         Assert.True(infLoad.LoadConf(sDir & "/moved/z.mprj"))
         Assert.Equal({"a", "z.mprj", sDir & "/moved"}, {infLoad.PrjNm, infLoad.PrjFileNm, infLoad.PrjDirPath})
+        Assert.Equal(New Object() {"doc", True, True, True, sDir & "/s.mprj", "me", "t1"},
+                     New Object() {infLoad.DocPath, infLoad.GenDocForFixPath, infLoad.OutputMemoOfLogic, infLoad.IsSharedPrj,
+                                   infLoad.SharedPrjPath, infLoad.LocalEditorNm, infLoad.UpdateTime})
 
         IO.File.WriteAllText(sDir & "/noname.mprj", IO.File.ReadAllText(sDir & "/a.mprj").Replace("<PRJ_NM>a</PRJ_NM>", ""))
         Assert.False(New CPrjInfo().LoadConf(sDir & "/noname.mprj"))

@@ -30,7 +30,7 @@ Public Class CElmTable
 
     ''' <summary>
     ''' Both tables are indexed (row, column) by drawing, so they must cover every row and
-    ''' column; SetByTbl is the only shown code that sizes them.
+    ''' column; InitTbl and SetByTbl size them.
     ''' </summary>
     Protected m_oaaColorTbl As Object(,) = New Object(-1, -1) {}
     Protected m_eaaAlignTbl As ETextAlign(,) = New ETextAlign(-1, -1) {} ' text alignment
@@ -59,10 +59,12 @@ Public Class CElmTable
     End Sub
 
     ''' <summary>
-    ''' Clears all rows; every cell starts as an empty string.
+    ''' Clears all rows; every cell starts as an empty string, with no colour or alignment.
     ''' </summary>
     Public Overridable Sub InitTbl(ByVal v_iRowCnt As Integer, ByVal v_iClmCnt As Integer)
         m_colItems.Clear()
+        ReDim m_oaaColorTbl(v_iRowCnt, v_iClmCnt)
+        ReDim m_eaaAlignTbl(v_iRowCnt, v_iClmCnt)
         For iRowIdx As Integer = 0 To v_iRowCnt - 1
             Dim sRowData As String() = New String(v_iClmCnt - 1) {}
             For iClmIdx As Integer = 0 To v_iClmCnt - 1

@@ -3,8 +3,10 @@ Partial Public Class CElmTableImg
 
     Public Overrides Sub InitTbl(v_iRowCnt As Integer, v_iClmCnt As Integer)
         ' Rows are rebuilt from scratch: every cell starts as Nothing, which draws as an empty
-        ' bordered cell.
+        ' bordered cell, with no colour or alignment.
         m_colItems.Clear()
+        m_oaaColorTbl = New Object(v_iRowCnt, v_iClmCnt) {}
+        m_eaaAlignTbl = New ETextAlign(v_iRowCnt, v_iClmCnt) {}
 
         Dim iRow As Integer
         For iRow = 0 To v_iRowCnt - 1

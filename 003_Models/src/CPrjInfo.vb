@@ -778,9 +778,15 @@ Public Class CPrjInfo
       If m_iBuildDely > 0 Then
         .AddData("BUILD_DELAY", CStr(m_iBuildDely))
       End If
-      ' DOC_PATH, GEN_DOC_FOR_FIX_PATH, OUTPUT_MEMO_OF_LOGIC and the shared-project keys are read
-      ' by LoadConf but not written here. GEN_MDL is read by LoadMdlAndGenMdl and is not written
-      ' here either.
+      .AddData("DOC_PATH", m_sDocPath)
+      .AddData("GEN_DOC_FOR_FIX_PATH", CStr(m_bGenDocForFixPath))
+      .AddData("OUTPUT_MEMO_OF_LOGIC", CStr(m_bOutputMemoOfLogic))
+      .AddData("IS_SHARED_PRJ", CStr(m_bIsSharedPrj))
+      .AddData("SHARED_PRJ_PATH", m_sSharedPrjPath)
+      .AddData("LOCAL_EDITOR_NM", m_sLocalEditorNm)
+      .AddData("UPDATE_TIME", m_sUpdateTime)
+      ' GEN_MDL is read by LoadMdlAndGenMdl, whose CPrjGenMdl.LoadFromXml is unsupported, so the
+      ' list it fills stays empty and is not written.
       .AddData("NO_PF", CStr(m_bNoPf))
     End With
     Dim ditc As New CXml
@@ -877,6 +883,7 @@ Public Class CPrjInfo
     Else
       Me.m_oMdlCtrl.BehaviorRoot.Effector.LoadValGrpList(ditc)
     End If
+    Return True
   End Function
   Public Sub ReviewPfLinkForm()
   End Sub

@@ -198,7 +198,7 @@ Public Class FBaseList
             ReSetData()
         End If
     End Sub
-    Private Function pGetCurGrid() As TComGrdRecList
+    Protected Function pGetCurGrid() As TComGrdRecList
         Return CType(m_lstGrdList.Item(m_iCurGridIdx), TComGrdRecList)
     End Function
     Private Sub grdRecList_DblClick(ByVal v_grdList As TComGrdRec, ByVal v_recData As Mdl.CBaseElm) Handles grdRecList.DblClick

@@ -161,8 +161,8 @@ Public Class FBaseListEdit
 		' LinkData is the right-clicked record, set in pMakeGrdMnu.
 		Dim recNode As Mdl.CBaseElm = CType(m_mnuCom.LinkData, Mdl.CBaseElm)
 		Dim acsNode As Mdl.CNodeList = CType(DataInfo, Mdl.CNodeList)
-        ' Menu actions always act on grdRecList.
-        Dim grd As TComGrdRecList = grdRecList
+        ' Menu actions act on the visible grid, which ChangeGrid may have swapped for an added one.
+        Dim grd As TComGrdRecList = pGetCurGrid()
         Select Case v_eMenuItem
             Case CComMnu.EMenu.EDIT
                 recNode.ViewEditForm()

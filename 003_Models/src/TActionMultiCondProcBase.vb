@@ -1594,14 +1594,18 @@ Partial Public Class TActionMultiCondProcBase
                     '行を一番上に
                     If iRow <> 0 Then
                         .MoveRowUpToTop(iRow)
-                        recExp.SwapPtrn(iRow, 0)
+                        For iPtrn As Integer = iRow To 1 Step -1
+                            recExp.SwapPtrn(iPtrn, iPtrn - 1)
+                        Next
                     End If
 
                 Case CComMnu.EMenu.DOWN_TO_BOTTOM
                     '行を一番下に
                     If iRow < .RowCnt - 1 Then
                         .MoveRowDownToBottom(iRow)
-                        recExp.SwapPtrn(iRow, .RowCnt - 1)
+                        For iPtrn As Integer = iRow To .RowCnt - 2
+                            recExp.SwapPtrn(iPtrn, iPtrn + 1)
+                        Next
                     End If
 
             End Select

@@ -56,9 +56,9 @@ Partial Public Class TComGrdRecList2
             Dim state As Logics.Exp.CLogicState.CElmState = CType(v_recData, Logics.Exp.CLogicState.CElmState)
             With state
                 v_colDataInfo.Add(state)
-                ' The ID column shows Dscn. The name column repeats it only for NORMAL states and
+                ' The ID column shows Nm. The name column shows Dscn only for NORMAL states and
                 ' is left blank otherwise.
-                v_colDataInfo.Add(.Dscn)
+                v_colDataInfo.Add(.Nm)
                 If state.StateKind = Logics.Exp.CLogicState.CElmState.EStateKind.NORMAL Then
                     v_colDataInfo.Add(.Dscn)
                 Else

@@ -639,6 +639,8 @@ Public Class TPnlComChart
         With CType(Me.m_lstUndoList.Item(Me.m_iUndoIdx), CUndoInfo)
             If .Disabled Then
                 'ゴミ情報のため処理をしない
+                ' The index goes back, as nothing was replayed.
+                Me.m_iUndoIdx -= 1
                 Util.CMsgMgr.ViewWarn(Models.CComMsgRes.CANT_REDO)
                 Return
             End If
@@ -941,11 +943,11 @@ Public Class TPnlComChart
         End Select
     End Sub
     ''' <summary>
-    ''' Items without a record are ignored. For a group, the arrows listed in LinkFroms and LinkTos
-    ''' are updated as well as the members.
+    ''' Items without a record are ignored, except a group, which has none of its own. For a group,
+    ''' the arrows listed in LinkFroms and LinkTos are updated as well as the members.
     ''' </summary>
     Private Sub bcpnlChartPanel_ItemMoved(ByVal v_oItem As BoxView.CElm) Handles pnlBoxView.ItemMoved
-        If IsNothing(v_oItem.LinkObj) Then Return
+        If IsNothing(v_oItem.LinkObj) AndAlso v_oItem.ItemKind <> BoxView.CElm.EItemKind.GROUP Then Return
         Select Case v_oItem.ItemKind
             Case BoxView.CElm.EItemKind.BLOCK
                 Me.pBlkPosUpdate(v_oItem)

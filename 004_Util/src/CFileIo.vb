@@ -163,7 +163,7 @@ Public Class CFileIo
     End Function
     ''' <summary>
     ''' Returns True even when single deletes fail, and an empty path returns at once. The folder
-    ''' itself is removed only when it had no subfolders when it was listed.
+    ''' itself is removed once no subfolder is left in it.
     ''' </summary>
     Public Function DelDirRecursive(ByVal v_sPath As String) As Boolean
         If v_sPath.Length = 0 Then Return True
@@ -175,7 +175,7 @@ Public Class CFileIo
         For Each sFile As String In sFileArry
             DelFile(sFile)
         Next
-        If sSubDirArry.Length = 0 Then
+        If GetDirsInDir(v_sPath).Length = 0 Then
             DelDir(v_sPath)
         End If
         Return True

@@ -16,6 +16,8 @@ Public Class CLogMgr
         Private m_oParent As Logger = Nothing
 
         Private Shared ms_iIndentCnt As Integer = 0
+        ' Listeners of the files opened so far, keyed by their path.
+        Private Shared ms_lstFileListener As New CList()
 
         '***************************************
         '　プロパティ
@@ -56,10 +58,15 @@ Public Class CLogMgr
                 ElseIf (v_sPath.ToUpper() = "CONSOLE") Then
                     m_oListener = New TextWriterTraceListener(Console.Out)
 
+                ElseIf (ms_lstFileListener.Contains(v_sPath)) Then
+                    ' A file that is already open can't be opened again, so its listener is shared.
+                    m_oListener = ms_lstFileListener.Item(v_sPath)
+
                 Else
                     ' The file is opened in append mode, so earlier output is kept.
                     Dim l_oStrmWriter As New StreamWriter(v_sPath, True)
                     m_oListener = New TextWriterTraceListener(l_oStrmWriter)
+                    ms_lstFileListener.Add(m_oListener, v_sPath)
 
                 End If
             Catch e As Exception

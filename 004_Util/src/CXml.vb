@@ -543,7 +543,9 @@ Public Class CXml
         '''=========================================================
         Public Overrides Sub AddChild(ByVal v_ndNode As Node)
             If m_sDataNm.Length = 0 AndAlso v_ndNode IsNot Nothing Then m_sDataNm = v_ndNode.Nm
-            Me.m_lstChildNodes.Add(v_ndNode, Nothing)
+            ' The loader takes a group with a single child for an array, so the first child is
+            ' also keyed by its name; GetChild and GetChildValAsBool then still find it.
+            Me.m_lstChildNodes.Add(v_ndNode, If(m_lstChildNodes.Count = 0, v_ndNode.Nm, Nothing))
         End Sub
 
         '''=========================================================

@@ -1,7 +1,7 @@
 Namespace SimpleCode
 ''' <summary>
-''' A class is laid out like a file without includes or a header: an optional namespace line, the
-''' declaration, then the members inside braces.
+''' A class is laid out like a file without includes or a header: the declaration, then the
+''' members inside braces. Its namespace is the Java package line that the file writes first.
 ''' </summary>
 Public Class CClass
     Inherits CFile
@@ -14,11 +14,6 @@ Public Class CClass
     Public Overrides Function MakeCode() As String
         Dim sb As New Util.CStrBuff
 
-        If NameSpace_.Length > 0 Then
-            sb.Append("namespace ")
-            sb.AppendLine(NameSpace_)
-            sb.AppendLine("")
-        End If
         sb.AppendLine(DeclareCode)
         sb.AppendLine("{")
 

@@ -242,11 +242,19 @@ Public Class CFile
 #End Region
 
     ''' <summary>
-    ''' Includes come first, then the members; a class reuses only the member part.
+    ''' Includes come first, then the members; a class reuses only the member part. A class's
+    ''' namespace goes before the includes, as a Java package line must open the file.
     ''' </summary>
     Public Overrides Function MakeCode() As String
         Dim sbCode As New Util.CStrBuff
 
+        For Each oClass As CClass In m_lstClassList
+            If oClass.NameSpace_.Length > 0 Then
+                sbCode.Append("package ")
+                sbCode.AppendLine(oClass.NameSpace_ & ";")
+                sbCode.AppendLine("")
+            End If
+        Next
         sbCode.AppendLine(GetIncludeCode())
         pMakeCodeWithoutInc(sbCode)
 

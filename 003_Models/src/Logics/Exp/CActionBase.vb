@@ -249,8 +249,8 @@ Namespace Logics.Exp
 
 		''' <summary>
 		''' Turns generated code into display text. Empty code is returned unchanged, and the parent
-		''' behavior may rewrite the code first. Each call to the delay function is then replaced by
-		''' the text from MakeDlyCntDscn, which gets the trimmed argument.
+		''' behavior may rewrite the code first. With a parent behavior, each call to the delay
+		''' function is then replaced by the text from MakeDlyCntDscn, which gets the trimmed argument.
 		''' </summary>
 		Public Function MakeViewCode( ByVal v_sCode As String ) As String
 
@@ -269,7 +269,9 @@ Namespace Logics.Exp
 				sOutCode = Me.ParentBehaviorInfo.Behavior.MakeViewCode( v_sCode )
 			End If
 
-			If sOutCode.IndexOf( DLY_FNC_NM ) < 0 Then
+			' Delay calls are described through the parent behavior, so without one the code is
+			' shown as it is.
+			If sOutCode.IndexOf( DLY_FNC_NM ) < 0 OrElse Me.ParentBehaviorInfo Is Nothing Then
 				Return sOutCode
 			End If
 
@@ -285,9 +287,8 @@ Namespace Logics.Exp
                 Return sOutCode
             End If
 
-            ' The loop needs ParentBehaviorInfo to be set, because each match is described through
-            ' it. After a match has been replaced, the next search starts just after the
-            ' replacement text.
+            ' After a match has been replaced, the next search starts just after the replacement
+            ' text.
             Do
                 Dim sDscn As String = Me.ParentBehaviorInfo.MakeDlyCntDscn(typFunc.ArgStr.Trim())
                 sOutCode = CSrchRep.ReplaceByIdx(sOutCode, typFunc.StartIdx, typFunc.EndIdx, sDscn)

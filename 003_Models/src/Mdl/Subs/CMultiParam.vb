@@ -183,8 +183,9 @@ Namespace Mdl.Subs
             Dim sValAry(recParamLst.Count - 1) As String
             Dim iParamIdx As Integer
             For iParamIdx = 0 To recParamLst.Count - 1
-                recParamLst.GetParam(iParamIdx)
                 Dim recRegBase As CNode = recParamLst.GetParamInfo(iParamIdx).RegBase
+                ' Each entry's value is its register base's setting of that parameter.
+                sValAry(iParamIdx) = recRegBase.Effector(recParamLst.GetParam(iParamIdx))
             Next
 
             'パターンテーブルを調べる

@@ -482,7 +482,7 @@ Namespace Mdl.Worker.Dt
 
         ''' <summary>
         ''' The value group and the default value are saved as keys, not content. GetInfoByNode only
-        ''' records those keys.
+        ''' records those keys, and rebuilds the child list with its child kind.
         ''' </summary>
         Public Overrides Sub SetInfoToNode(ByVal v_ndGroup As Util.CXml.NodeGroup)
             m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_IN, Me)
@@ -522,6 +522,8 @@ Namespace Mdl.Worker.Dt
             m_sSymbol = v_ndGroup.GetChildVal("SYMBOL_NAME")
             m_sDefValInput = v_ndGroup.GetChildVal("DEFAULT_VALUE_STR")
             m_eIo = CType(CInt(v_ndGroup.GetChildVal("IO")), CComEnumValue.IoKind)
+            m_eChildKind = CType(CInt(v_ndGroup.GetChildVal("CHILD_KIND")), CDtBase.EObjType)
+            m_acsDtList.CreateRecByType(CType(v_ndGroup.GetChild("DT_LST"), Util.CXml.NodeTree), m_eChildKind, MyCtrl)
 
             m_oLogger.DmpTrace(CLogMgr.ETraceIO.TRACE_OUT, Me)
         End Sub

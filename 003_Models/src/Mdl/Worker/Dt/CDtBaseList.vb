@@ -59,7 +59,7 @@ Public Class CDtBaseList
                      ByVal v_eType As CDtBase.EObjType, _
                      ByVal v_oMdlCtrl As CCtlr)
     For Each ndChild As Util.CXml.Node In v_ndGroup.ChildNodes
-      Dim recDt As CDtBase = Nothing
+      Dim recDt As CDtBase = CDtBase.CreateRecByType(v_eType, v_oMdlCtrl)
 
       recDt.GetInfoByNode(ndChild)
       AddRec(recDt)

@@ -198,7 +198,10 @@ Public Class TPanelTbl
 
     Public Sub MoveRowUpToTop(ByVal v_iRow As Integer)
         If v_iRow = 0 Then Exit Sub
-        SwapRow(v_iRow, 0)
+        ' The row is swapped up one step at a time, so the rows above it each move down one.
+        For iRow As Integer = v_iRow To 1 Step -1
+            SwapRow(iRow, iRow - 1)
+        Next iRow
     End Sub
 
     Public Sub MoveRowDown(ByVal v_iRow As Integer)
@@ -209,7 +212,9 @@ Public Class TPanelTbl
 
     Public Sub MoveRowDownToBottom(ByVal v_iRow As Integer)
         If v_iRow = (RowCnt() - 1) Then Exit Sub
-        SwapRow(v_iRow, (RowCnt - 1))
+        For iRow As Integer = v_iRow To RowCnt - 2
+            SwapRow(iRow, iRow + 1)
+        Next iRow
     End Sub
 
     Public Sub MoveClmLeft(ByVal v_iClm As Integer)
@@ -219,7 +224,9 @@ Public Class TPanelTbl
 
     Public Sub MoveClmLeftToStart(ByVal v_iClm As Integer)
         If v_iClm = 0 Then Exit Sub
-        SwapClm(v_iClm, 0)
+        For iClm As Integer = v_iClm To 1 Step -1
+            SwapClm(iClm, iClm - 1)
+        Next iClm
     End Sub
 
     Public Sub MoveClmRight(ByVal v_iClm As Integer)
@@ -229,7 +236,9 @@ Public Class TPanelTbl
 
     Public Sub MoveClmRightToEnd(ByVal v_iClm As Integer)
         If v_iClm = (ClmCnt() - 1) Then Exit Sub
-        SwapClm(v_iClm, (ClmCnt() - 1))
+        For iClm As Integer = v_iClm To ClmCnt() - 2
+            SwapClm(iClm, iClm + 1)
+        Next iClm
     End Sub
 
     Public Sub SwapRow(ByVal v_iRow1 As Integer, ByVal v_iRow2 As Integer)
