@@ -202,7 +202,7 @@ Public Class SearchTests
     <Fact>
     Public Sub Logging_StartUsesTheConfBesideTheProgram()
         ' Started in the program's folder, as the start command does.
-        Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
+        Environment.CurrentDirectory = IO.Path.GetDirectoryName(GetType(SearchTests).Assembly.Location)
         Restart()
         Dim sConf As String = CMainCtrl.GetWithAppPath(CMainFileRes.Inst.APP_LOG_PATH).Replace("\", "/")
         Dim xAll As XElement = XElement.Load(sConf).Elements("LOGGER").Single(Function(x) x.Element("CATEGORY").Value = "ALL")
